@@ -1,0 +1,40 @@
+Public Class frmexnetsim
+
+    Private Sub butback_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butback.Click
+        Dim frmsingle As New frmsingleuser
+        frmsingle.Show()
+        Me.Dispose(False)
+    End Sub
+
+    Private Sub butnext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butnext.Click
+
+        If rdonetsim.Checked = True Then
+
+            Dim task As New Process
+            ' The simulator is looked up in the application's own folder and gets one fixed
+            ' argument.
+            Dim process1 As New ProcessStartInfo(My.Application.Info.DirectoryPath & "\Juniper-Demo.exe", "jncia")
+            Me.Hide()
+            task.StartInfo = process1
+            task.Start()
+            ' This blocks the UI thread until the simulator exits, and this form stays hidden
+            ' meanwhile.
+            task.WaitForExit()
+            Me.Show()
+        ElseIf rdoexsim.Checked = True Then
+            Dim fmod As New frmmode
+            fmod.rdoprevreport.Visible = True
+            fmod.Show()
+            Me.Dispose(False)
+        End If
+    End Sub
+
+    Private Sub butexit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butexit.Click
+        Me.Close()
+    End Sub
+
+    Private Sub frmexnetsim_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Closing this screen, including through Exit, ends the whole application.
+        Application.Exit()
+    End Sub
+End Class

@@ -1,0 +1,50 @@
+Partial Class frmipv4properties
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents optusefolloipadd As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents optipaddautomatically As System.Windows.Forms.RadioButton
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents grpdefgateway As System.Windows.Forms.GroupBox
+    Friend WithEvents txtdefgate4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtdefgate1 As System.Windows.Forms.TextBox
+    Friend WithEvents lbldefgate3 As System.Windows.Forms.Label
+    Friend WithEvents lbldefgate1 As System.Windows.Forms.Label
+    Friend WithEvents txtdefgate3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtdefgate2 As System.Windows.Forms.TextBox
+    Friend WithEvents lbldefgate2 As System.Windows.Forms.Label
+    Friend WithEvents grpsubnetmask As System.Windows.Forms.GroupBox
+    Friend WithEvents txtsubnetmask4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtsubnetmask1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblsubnetmask3 As System.Windows.Forms.Label
+    Friend WithEvents lblsubnetmask1 As System.Windows.Forms.Label
+    Friend WithEvents txtsubnetmask3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtsubnetmask2 As System.Windows.Forms.TextBox
+    Friend WithEvents lblsubnetmask2 As System.Windows.Forms.Label
+    Friend WithEvents grpstartipadd As System.Windows.Forms.GroupBox
+    Friend WithEvents txtstartipadd4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtstartipadd1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblstartipadd3 As System.Windows.Forms.Label
+    Friend WithEvents lblstartipadd1 As System.Windows.Forms.Label
+    Friend WithEvents txtstartipadd3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtstartipadd2 As System.Windows.Forms.TextBox
+    Friend WithEvents lblstartipadd2 As System.Windows.Forms.Label
+    Friend WithEvents lbldefgateway As System.Windows.Forms.Label
+    Friend WithEvents lblsubnetmask As System.Windows.Forms.Label
+    Friend WithEvents lblstartipaddress As System.Windows.Forms.Label
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents optusefollodnsserveradd As System.Windows.Forms.RadioButton
+    Friend WithEvents grpdnsserveraddress As System.Windows.Forms.GroupBox
+    Friend WithEvents grpaltdnsserver As System.Windows.Forms.GroupBox
+    Friend WithEvents txtaltdns4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtaltdns1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblaltdns3 As System.Windows.Forms.Label
+    Friend WithEvents lblaltdna1 As System.Windows.Forms.Label
+    Friend WithEvents txtaltdns3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtaltdns2 As System.Windows.Forms.TextBox
+    Friend WithEvents lblaltans2 As System.Windows.Forms.Label
+    Friend WithEvents grpprefdns As System.Windows.Forms.GroupBox
+End Class
