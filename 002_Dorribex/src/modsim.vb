@@ -44,6 +44,8 @@ Module modsim
     Public gblnnetdgmclose As Boolean
     Public gblnnetdes As Boolean
     Public gintprevlabind As Integer = 0
+    Public gstrprevlabname As String = ""
+    Public prev_strjfilepath As String = ""
     Public blnisfrunning As Boolean
     ''' <summary>
     ''' gintlabind is the labind key into Lab_Exercises, Lab_Answers and LabConsole_Answers; 0 means

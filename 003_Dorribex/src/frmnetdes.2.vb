@@ -211,7 +211,7 @@ Partial Public Class frmnetdes
         strdevmodeldescription = strdet
         ' When there is no path, the picture from the previous device stays shown.
         If impath <> "" Then
-            picdevmodel.Image = Global.Junipe.modjunosnetdes.ScaleImage(System.Drawing.Image.FromFile(App_path() & "\" & impath), picdevmodel.Height, picdevmodel.Width)
+            picdevmodel.Image = Global.Dorribex.modjunosnetdes.ScaleImage(System.Drawing.Image.FromFile(App_path() & "\" & impath), picdevmodel.Height, picdevmodel.Width)
         End If
 
         ' booldoinvoke is set False before every forced repaint in this form, and the repaint

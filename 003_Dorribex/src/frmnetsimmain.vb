@@ -127,10 +127,10 @@ Public Class frmnetsimmain
 
         Try
 
-            images.Add(Image.FromFile(strdirectory & "\juniperconsolesim.jpg"))
-            images.Add(Image.FromFile(strdirectory & "\juniperguisim.jpg"))
-            images.Add(Image.FromFile(strdirectory & "\junipernetdes.jpg"))
-            images.Add(Image.FromFile(strdirectory & "\junipernetwessmanual.jpg"))
+            images.Add(Image.FromStream(New MemoryStream(File.ReadAllBytes(strdirectory & "\juniperconsolesim.jpg"))))
+            images.Add(Image.FromStream(New MemoryStream(File.ReadAllBytes(strdirectory & "\juniperguisim.jpg"))))
+            images.Add(Image.FromStream(New MemoryStream(File.ReadAllBytes(strdirectory & "\junipernetdes.jpg"))))
+            images.Add(Image.FromStream(New MemoryStream(File.ReadAllBytes(strdirectory & "\junipernetwessmanual.jpg"))))
 
             imagenames.Add("Network Simulator Console based")
             imagenames.Add("Network Simulator GUI based")

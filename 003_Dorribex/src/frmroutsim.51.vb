@@ -638,14 +638,14 @@ Partial Public Class frmroutsim
     End Sub
 
     Private Function IsInsideFolder(ByVal baseFolder As String, ByVal candidate As String) As Boolean
-        Dim fullBase As String = Path.GetFullPath(baseFolder)
+        Dim fullBase As String = System.IO.Path.GetFullPath(baseFolder)
         ' The trailing separator stops a sibling such as "user_conf2" from passing as inside
         ' "user_conf".
-        If Not fullBase.EndsWith(Path.DirectorySeparatorChar.ToString()) Then
-            fullBase &= Path.DirectorySeparatorChar
+        If Not fullBase.EndsWith(System.IO.Path.DirectorySeparatorChar.ToString()) Then
+            fullBase &= System.IO.Path.DirectorySeparatorChar
         End If
         ' GetFullPath resolves ".." segments. The comparison ignores case, as Windows paths do.
-        Return Path.GetFullPath(candidate).StartsWith(fullBase, StringComparison.OrdinalIgnoreCase)
+        Return System.IO.Path.GetFullPath(candidate).StartsWith(fullBase, StringComparison.OrdinalIgnoreCase)
     End Function
 #End Region
 

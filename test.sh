@@ -1,0 +1,7 @@
+#!/bin/sh
+# Builds the solution and runs the tests under Mono and Xvfb.
+set -e
+cd "$(dirname "$0")"
+dotnet build Dorribex.sln
+cd tests/Dorribex.Tests/bin/Debug/net48
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" Dorribex.Tests.dll -noshadow -parallel none
