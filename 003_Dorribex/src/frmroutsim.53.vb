@@ -598,7 +598,7 @@ Partial Public Class frmroutsim
         Dim temprest As String
         ' The RTF is split on paragraph marks, and the part before the last one is taken as the
         ' line being edited.
-        strarray = Split(Me.txtconsole.Rtf, "\par")
+        strarray = Split(console_rtf(), "\par")
         If strarray(UBound(strarray)) <> "" Then
             temprest = strarray(UBound(strarray) - 1)
         Else

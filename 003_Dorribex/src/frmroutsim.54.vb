@@ -47,7 +47,7 @@ Partial Public Class frmroutsim
             ' The box's RTF ends paragraphs with \par, so the text after the last \par is not the
             ' typed line and the element before it is taken. Characters RTF escapes, such as a
             ' backslash or braces, arrive here in escaped form.
-            question_split = Split(txtconsole.Rtf, "\par")
+            question_split = Split(console_rtf(), "\par")
             partial_cmd = question_split(UBound(question_split) - 1)
 
             ' Cutting from where the prompt starts drops any RTF control words before it on the
@@ -263,9 +263,8 @@ no_to_processing:
         cmd_status = ""
 
         not_bkspace = True
-        ' SendKeys.Send only queues the key, so this backspace is handled after the current key
-        ' event ends. not_bkspace is set first so it is already true by then.
-        SendKeys.Send("{BACKSPACE}")
+        ' The "?" is not put into the box.
+        drop_keychar = True
 
     End Sub
     ''' <summary>
@@ -296,7 +295,7 @@ no_to_processing:
         Dim tab_output_cmd_split() As String
         Dim q As Integer
         cmd_save = ""
-        question_split = Split(txtconsole.Rtf, "\par")
+        question_split = Split(console_rtf(), "\par")
         partial_cmd = question_split(UBound(question_split) - 1)
         partial_cmd = partial_cmd.Trim()
 
@@ -433,8 +432,8 @@ no_to_processing_tabkey:
                 txtconsole.SelectionLength = Len(txtconsole.Text)
                 txtconsole.SelectedText = txtconsole.Text & tab_detection2
                 not_bkspace = True
-                ' The queued backspace and End run after this handler, acting on the rebuilt text.
-                SendKeys.Send("{BACKSPACE}")
+                ' The Tab is not put into the box; the queued End runs after this handler.
+                drop_keychar = True
                 SendKeys.Send("{END}")
             End If
         ElseIf intkey = 32 Then 'space
@@ -470,7 +469,7 @@ no_to_processing_tabkey:
                 txtconsole.SelectedText = txtconsole.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Ambigiuos Command" & cmd_status & Chr(13) & Chr(10) & cmd_banner & Chr(13) & Chr(10) & cli_prompt & partial_cmd
             End If
             not_bkspace = True
-            SendKeys.Send("{BACKSPACE}")
+            drop_keychar = True
             SendKeys.Send("{END}")
             cmd_status = ""
         End If

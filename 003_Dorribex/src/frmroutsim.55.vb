@@ -15,7 +15,7 @@ Partial Public Class frmroutsim
 
         command_typed = ""
         'read data from the console line
-        str = Split(Trim(txtconsole.Rtf), "\par")
+        str = Split(Trim(console_rtf()), "\par")
         ' The RTF is split on paragraph marks, and the typed line is the third piece from the end
         ' because the trailing pieces hold the closing RTF text. At least three pieces are needed
         ' here.

@@ -330,6 +330,10 @@ Partial Public Class frmroutsim
         Dim cline As String
         Call condition_progressbarcheckfor_consolelab()
         txtconsole.ReadOnly = False
+        ' The Enter paragraph goes in here, before KeyPress reads the line, as RichEdit does it;
+        ' Mono's box would put it in after KeyPress, and a Tab on KeyDown.
+        If e.KeyCode = Keys.Return Then txtconsole.SelectedText = vbLf
+        e.Handled = (e.KeyCode = Keys.Return Or e.KeyCode = Keys.Tab)
         ' No console editing while a delete, ping or telnet response is being shown.
         If del_response = True Or ping_res_display = True Or telnet_res_display = True Then
             Exit Sub
@@ -340,7 +344,7 @@ Partial Public Class frmroutsim
         ' The text is split on "\par" to find the console line just finished. The check above
         ' guarantees at least one "\par", so UBound(cmd) is at least 1 and index UBound-1 is
         ' valid. Only a non-empty last piece gets the current line trimmed.
-        cmd = Split(Trim(txtconsole.Rtf), "\par")
+        cmd = Split(Trim(console_rtf()), "\par")
         If cmd(UBound(cmd)) <> "" Then
             cline = cmd(UBound(cmd) - 1)
             cline = cline.Trim
@@ -359,20 +363,15 @@ Partial Public Class frmroutsim
                 End If
                 uparrow_cmd = uparrow_cmd - 1
                 If uparrow_cmd >= 0 Then
-                    txtconsole.SelectionStart = 0
                     ' c keeps everything before the current line. The whole text is then replaced
                     ' by c, the prompt and the history entry.
-                    txtconsole.SelectionLength = Len(txtconsole.Text) - Len(cline)
-                    c = txtconsole.SelectedText
+                    c = Strings.Left(txtconsole.Text, Len(txtconsole.Text) - Len(cline))
                     txtconsole.SelectionStart = 0
                     txtconsole.SelectionLength = Len(txtconsole.Text)
                     txtconsole.SelectedText = c & cli_prompt & cmdhis(uparrow_cmd)
                 End If
-                ' The sent Down key comes back through this handler. Setting from_up makes the
-                ' Down branch swallow it once instead of stepping history.
-                SendKeys.Send("{DOWN}")
-                SendKeys.Send("{END}")
-                from_up = True
+                ' The caret stays at the end of the replaced line.
+                e.Handled = True
             End If
         ElseIf e.KeyCode = Keys.Down And not_first_cmd = True Then
             If from_up = True Then
@@ -386,9 +385,7 @@ Partial Public Class frmroutsim
                 End If
                 uparrow_cmd = uparrow_cmd + 1
                 If uparrow_cmd <= UBound(cmdhis) Then
-                    txtconsole.SelectionStart = 0
-                    txtconsole.SelectionLength = Len(txtconsole.Text) - Len(cline)
-                    c = txtconsole.SelectedText
+                    c = Strings.Left(txtconsole.Text, Len(txtconsole.Text) - Len(cline))
                     txtconsole.SelectionStart = 0
                     txtconsole.SelectionLength = Len(txtconsole.Text)
                     txtconsole.SelectedText = c & cli_prompt & cmdhis(uparrow_cmd)
@@ -437,6 +434,9 @@ Partial Public Class frmroutsim
 
             Call procfor_keyascii3()
         End If
+        ' Enter is already in the box; a key its handler has dealt with is not put in.
+        e.Handled = (asciival = Keys.Return Or drop_keychar)
+        If drop_keychar Then not_bkspace = False : drop_keychar = False
     End Sub
 
     Private Sub txtconsole_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtconsole.MouseMove
