@@ -220,6 +220,7 @@ Public Class frmnetsimmain
         ElseIf reg_left = "" And reg_top = "" And reg_width = "" And reg_height = "" Then
             Exit Sub
         Else
+            StartPosition = FormStartPosition.Manual
             Left = reg_left : Top = reg_top : Width = reg_width : Height = reg_height
         End If
     End Sub
