@@ -49,7 +49,7 @@ Public Class frmimageresize
     End Sub
 
     Private Sub frmimageresize_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        imgOriginal = Image.FromFile(My.Application.Info.DirectoryPath + "\" + strtemptext)
+        imgOriginal = Image.FromStream(New IO.MemoryStream(ReadAllBytes(My.Application.Info.DirectoryPath + "\" + strtemptext)))
         picBox.Image = imgOriginal
         mousePB = False
         ' Lets the form get key presses before the focused child control, so the zoom keys work

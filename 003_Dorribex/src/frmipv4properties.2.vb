@@ -825,7 +825,22 @@ Partial Public Class frmipv4properties
 
     End Sub
 
-    Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Takes an address from the DHCP pool, or saves the typed one once it passes the checks; a
+    ''' typed address that fails them keeps the dialog open.
+    ''' </summary>
+    Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
+        If optipaddautomatically.Checked = True Then
+            fetchipaddfromdhcpserver1()
+        ElseIf validateipmaskdefgateway() = True Then
+            saveipaddmaskanddefgateway()
+        Else
+            Exit Sub
+        End If
         Me.Close()
     End Sub
 

@@ -708,7 +708,7 @@ Partial Public Class frmipv4properties
     ''' Switching DNS to automatic empties and disables the DNS boxes. It also unchecks the manual
     ''' DNS option so only one is selected.
     ''' </summary>
-    Private Sub optdnsserveraddauto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optdnsserveraddauto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optdnsserveraddauto.Click
 
         Me.txtprefdns1.Enabled = False
         Me.txtprefdns1.Text = ""

@@ -176,7 +176,7 @@ Partial Public Class frmipv4properties
         End If
     End Sub
 
-    Private Sub txtprefdns1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtprefdns1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtprefdns1.KeyDown
         If e.KeyCode = Keys.Right Then
             txtprefdns2.Focus()
         End If
@@ -184,7 +184,7 @@ Partial Public Class frmipv4properties
     End Sub
 
 
-    Private Sub txtprefdns1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtprefdns1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtprefdns1.KeyPress
         If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         Else
@@ -193,7 +193,7 @@ Partial Public Class frmipv4properties
         End If
     End Sub
 
-    Private Sub txtprefdns1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtprefdns1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtprefdns1.TextChanged
         If Len(txtprefdns1.Text) >= 3 Then
             If Val(txtprefdns1.Text) >= 0 And Val(txtprefdns1.Text) <= 255 Then
                 txtprefdns2.Focus()
@@ -206,7 +206,7 @@ Partial Public Class frmipv4properties
         End If
     End Sub
 
-    Private Sub txtprefdns2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtprefdns2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtprefdns2.KeyDown
         If e.KeyCode = Keys.Right Then
             txtprefdns3.Focus()
         ElseIf e.KeyCode = Keys.Left Then
@@ -215,7 +215,7 @@ Partial Public Class frmipv4properties
     End Sub
 
 
-    Private Sub txtprefdns2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtprefdns2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtprefdns2.KeyPress
         If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         Else
@@ -225,7 +225,7 @@ Partial Public Class frmipv4properties
     End Sub
 
 
-    Private Sub txtprefdns2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtprefdns2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtprefdns2.TextChanged
         If Len(txtprefdns2.Text) >= 3 Then
             If Val(txtprefdns2.Text) >= 0 And Val(txtprefdns2.Text) <= 255 Then
                 txtprefdns3.Focus()
@@ -238,7 +238,7 @@ Partial Public Class frmipv4properties
         End If
     End Sub
 
-    Private Sub txtprefdns3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtprefdns3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtprefdns3.KeyDown
         If e.KeyCode = Keys.Right Then
             txtprefdns4.Focus()
         ElseIf e.KeyCode = Keys.Left Then
@@ -247,7 +247,7 @@ Partial Public Class frmipv4properties
     End Sub
 
 
-    Private Sub txtprefdns3_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtprefdns3_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtprefdns3.KeyPress
         If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         Else
@@ -256,7 +256,7 @@ Partial Public Class frmipv4properties
         End If
     End Sub
 
-    Private Sub txtprefdns3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtprefdns3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtprefdns3.TextChanged
         If Len(txtprefdns3.Text) >= 3 Then
             If Val(txtprefdns3.Text) >= 0 And Val(txtprefdns3.Text) <= 255 Then
                 txtprefdns4.Focus()
@@ -274,14 +274,14 @@ Partial Public Class frmipv4properties
     ''' The last preferred DNS box only handles Left. Right does not cross into the alternate DNS
     ''' group, but a full box does.
     ''' </summary>
-    Private Sub txtprefdns4_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtprefdns4_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtprefdns4.KeyDown
         If e.KeyCode = Keys.Left Then
             txtprefdns3.Focus()
         End If
     End Sub
 
 
-    Private Sub txtprefdns4_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtprefdns4_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtprefdns4.KeyPress
         If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         Else
@@ -292,7 +292,7 @@ Partial Public Class frmipv4properties
     ''' <summary>
     ''' A full last preferred DNS box advances to the first alternate DNS box.
     ''' </summary>
-    Private Sub txtprefdns4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtprefdns4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtprefdns4.TextChanged
         If Len(txtprefdns4.Text) >= 3 Then
             If Val(txtprefdns4.Text) >= 0 And Val(txtprefdns4.Text) <= 255 Then
                 txtaltdns1.Focus()

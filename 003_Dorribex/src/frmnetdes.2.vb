@@ -43,6 +43,28 @@ Partial Public Class frmnetdes
         TableLayoutPanel1.RowStyles(2).SizeType = SizeType.Absolute
         TableLayoutPanel1.RowStyles(2).Height = 0
     End Sub
+    ''' <summary>
+    ''' Fills the palette: one root per device_name of Device_Models with its models under it, in
+    ''' device_id order. Root i and its models show icon i, so the models of each kind must follow
+    ''' the icon order below.
+    ''' </summary>
+    Private Sub adding_imageto_treeview()
+        Dim imglist As New ImageList
+        For Each strimg As String In New String() {"router.ico", "switch.ico", "Pc04.ico", "serial.ico"}
+            imglist.Images.Add(New Icon(CStr(App_path() & "\" & strimg)))
+        Next
+        treDevices.ImageList = imglist
+        Dim cmd As New OleDbCommand("select device_name,device_model from Device_Models order by device_id", con)
+        Dim dr As OleDbDataReader = cmd.ExecuteReader()
+        Dim tn As TreeNode = Nothing
+        While dr.Read()
+            If tn Is Nothing OrElse tn.Text <> dr(0) Then
+                tn = treDevices.Nodes.Add(dr(0), dr(0), treDevices.Nodes.Count, treDevices.Nodes.Count)
+            End If
+            tn.Nodes.Add(dr(1), dr(1), tn.ImageIndex, tn.ImageIndex)
+        End While
+        dr.Close()
+    End Sub
     'Description:delete all tables contents
     'in the form load.
     Private Sub delete_tableentries()
@@ -102,19 +124,41 @@ Partial Public Class frmnetdes
         Me.Close()
     End Sub
 
-    Private Sub treDevices_AfterCollapse(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    ''' <summary>
+    ''' Exit offers to save a design not saved yet (Cancel & Exit does not), keeps the window place
+    ''' for procto_restoreformsettings and lets the main window open the designer again.
+    ''' </summary>
+    Private Sub frmnetdes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If blncancelclk = False And picedit = True And mnusave_file = False Then
+            If MsgBox("Do you want to save the network", vbYesNoCancel + vbQuestion, "Save the Network?") = vbYes Then
+                procto_quitwithsaving()
+            End If
+        End If
+        If WindowState = FormWindowState.Maximized Then
+            SaveSetting("Juniper", "frmnetdes", "Max", 2)
+        ElseIf WindowState = FormWindowState.Normal Then
+            SaveSetting("Juniper", "frmnetdes", "Left", Me.Left)
+            SaveSetting("Juniper", "frmnetdes", "Top", Me.Top)
+            SaveSetting("Juniper", "frmnetdes", "Width", Me.Width)
+            SaveSetting("Juniper", "frmnetdes", "Height", Me.Height)
+            SaveSetting("Juniper", "frmnetdes", "Max", 0)
+        End If
+        gblnnetdes = False
+    End Sub
+
+    Private Sub treDevices_AfterCollapse(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treDevices.AfterCollapse
         nodeclick = False
     End Sub
 
-    Private Sub treDevices_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub treDevices_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treDevices.AfterExpand
         nodeclick = False
     End Sub
 
-    Private Sub treDevices_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
+    Private Sub treDevices_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles treDevices.BeforeExpand
         nodeclick = False
 
     End Sub
-    Private Sub treDevices_GiveFeedback(ByVal sender As Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs)
+    Private Sub treDevices_GiveFeedback(ByVal sender As Object, ByVal e As System.Windows.Forms.GiveFeedbackEventArgs) Handles treDevices.GiveFeedback
         Try
             e.UseDefaultCursors = False
             If (e.Effect And DragDropEffects.Move) = DragDropEffects.Move Then
@@ -129,7 +173,7 @@ Partial Public Class frmnetdes
 
         End Try
     End Sub
-    Private Sub treDevices_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub treDevices_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles treDevices.MouseDown
         Dim tre As TreeView
         Dim tn As TreeNode
         Dim bm As Bitmap
@@ -165,9 +209,10 @@ Partial Public Class frmnetdes
                     ElseIf seldev = "Serial" Or seldev = "Gigabit Ethernet" Or seldev = "Fast Ethernet" Or seldev = "T1" Or seldev = "E1" Or seldev = "Ethernet" Or seldev = "T3" Or seldev = "Sonet" Then
                         strico = App_path() & "\serial.ico"
                     End If
-                    bm = New Bitmap(strico)
+                    bm = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(strico)))
                     ' The bitmap is only the drag image. The drop reads seldev, not this data.
-                    tre.DoDragDrop(bm, DragDropEffects.Copy)
+                    ' Given as Bitmap data by name: Mono does not infer the format from the object.
+                    tre.DoDragDrop(New DataObject(DataFormats.Bitmap, bm), DragDropEffects.Copy)
 
 
                 End If
@@ -178,7 +223,7 @@ Partial Public Class frmnetdes
 
     End Sub
 
-    Private Sub picnetwork_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picnetwork_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picnetwork.Click
         lblnetworkdes.Visible = False
         picdevmodel.Visible = False
         TableLayoutPanel1.RowStyles(2).SizeType = SizeType.Absolute
@@ -211,7 +256,7 @@ Partial Public Class frmnetdes
         strdevmodeldescription = strdet
         ' When there is no path, the picture from the previous device stays shown.
         If impath <> "" Then
-            picdevmodel.Image = Global.Dorribex.modjunosnetdes.ScaleImage(System.Drawing.Image.FromFile(App_path() & "\" & impath), picdevmodel.Height, picdevmodel.Width)
+            picdevmodel.Image = Global.Dorribex.modjunosnetdes.ScaleImage(System.Drawing.Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(App_path() & "\" & impath))), picdevmodel.Height, picdevmodel.Width)
         End If
 
         ' booldoinvoke is set False before every forced repaint in this form, and the repaint
@@ -256,7 +301,7 @@ Partial Public Class frmnetdes
         Return strpath
     End Function
 
-    Private Sub picnetwork_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picnetwork_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles picnetwork.DoubleClick
         If conmove = False Then
             For i As Integer = 0 To dv - 1
                 If dbclickx >= useddev(0, i) And dbclickx <= useddev(0, i) + 30 And dbclicky >= useddev(1, i) And dbclicky <= useddev(1, i) + 30 Then
@@ -269,7 +314,7 @@ Partial Public Class frmnetdes
     End Sub
 
 
-    Private Sub picnetwork_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub picnetwork_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picnetwork.DragDrop
 
         ' The drag event gives screen coordinates. The cursor position converted to canvas
         ' coordinates is what gets stored as the device position.

@@ -291,7 +291,7 @@ Partial Public Class frmnetdes
         picnetwork.Invalidate()
         picnetwork.Refresh()
     End Sub
-    Private Sub picnetwork_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub picnetwork_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picnetwork.DragEnter
         'Check whether user has dragged an image into picturebox - Only accept bitmap   
         Try
             If e.Data.GetDataPresent(DataFormats.Bitmap) Then
@@ -303,7 +303,7 @@ Partial Public Class frmnetdes
             MessageBox.Show("Drag Enter error")
         End Try
     End Sub
-    Private Sub picnetwork_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picnetwork_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picnetwork.MouseDown
         Dim valid_int As Boolean
         Dim add_int As Integer = 0
 

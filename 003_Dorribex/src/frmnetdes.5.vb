@@ -12,7 +12,7 @@ Imports System.Threading.Thread
 Partial Public Class frmnetdes
     Inherits System.Windows.Forms.Form
 
-    Private Sub picnetwork_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picnetwork_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picnetwork.MouseMove
         Dim ins As OleDbCommand
         Dim apath As String = App_path()
         line_startx = e.X
@@ -272,7 +272,7 @@ Partial Public Class frmnetdes
         End If
     End Function
 
-    Private Sub picnetwork_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picnetwork_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picnetwork.MouseUp
         picnetwork.Cursor = Cursors.Default
         ' line_draw is cleared so later moves no longer drag a cable end.
         If dv > 0 Then
@@ -283,7 +283,7 @@ Partial Public Class frmnetdes
         line_draw = False
 
     End Sub
-    Private Sub picnetwork_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub picnetwork_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picnetwork.Paint
 
         Dim dv_x1 As Integer
         Dim dv_x2 As Integer
@@ -291,16 +291,15 @@ Partial Public Class frmnetdes
         Dim fnt As New Font("Arial", 10, FontStyle.Regular)
         Dim b As New SolidBrush(Color.Black)
         Dim dv_tx As Integer, dv_ty As Integer
-        ' Paint draws only when booldoinvoke is False and sets it True after a full pass, so every
-        ' caller clears it before Invalidate/Refresh or nothing is redrawn.
-        If booldoinvoke = True Then Exit Sub
+        ' Every paint draws: under Mono a dialog closing over the canvas repaints it after the
+        ' caller's own Refresh, when booldoinvoke is True again, and that paint would erase it.
         Try
             If strico <> "" Then
                 For i = 0 To dv
                     If useddev(0, i) <> "" And useddev(1, i) <> "" Then
                         ' Icon files are loaded per paint and disposed at once, so the file is not
                         ' held open between paints.
-                        Dim img As New Bitmap(useddev(4, i))
+                        Dim img As New Bitmap(New MemoryStream(ReadAllBytes(useddev(4, i))))
                         dv_x1 = useddev(0, i)
                         dv_x2 = useddev(1, i)
                         e.Graphics.DrawImage(img, dv_x1, dv_x2)
@@ -321,7 +320,6 @@ Partial Public Class frmnetdes
                     e.Graphics.DrawString(devtexttodraw(0), fnt, b, dv_tx, dv_ty)
                 Next
             End If
-            ' Later paints from any other cause are skipped until the flag is cleared again.
             booldoinvoke = True
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -345,12 +343,12 @@ Partial Public Class frmnetdes
             End If
         Next
     End Sub
-    Private Sub mnuconfdev_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuconfdev_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuconfdev.Click
         Dim frmipa As New frmIPassign
         frmipa.ShowDialog()
 
     End Sub
-    Private Sub mnudevprop_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnudevprop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnudevprop.Click
         For i = 0 To dv - 1
             ' Hit box here is 30 pixels; every matching device opens its own dialog.
             If dbclickx >= useddev(0, i) And dbclickx <= (useddev(0, i) + 30) And dbclicky >= useddev(1, i) And dbclicky <= (useddev(1, i) + 30) Then
@@ -364,7 +362,7 @@ Partial Public Class frmnetdes
         fdevstats.ShowDialog()
     End Sub
 
-    Private Sub mnuremcon_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuremcon_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuremcon.Click
         Dim f As New frmremcon
         f.ShowDialog()
         booldoinvoke = False
@@ -511,7 +509,7 @@ Partial Public Class frmnetdes
         clbl_name = h_name1
 
     End Sub
-    Private Sub mnuremdev_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuremdev_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuremdev.Click
         If (dv > 0) Then
             Dim result As Integer = MsgBox("Are you sure you want to remove the device", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Confirm Remove Device")
             If result = vbYes Then

@@ -437,6 +437,17 @@ Partial Public Class frmnetdes
             paintpic(strfile)
         End If
     End Sub
+    ''' <summary>
+    ''' Clears the design before a saved one is loaded, as New does. The lines, ln and the edit
+    ''' flags are left to procto_openconf, and paintpic reloads dv, r, s and p.
+    ''' </summary>
+    Private Sub pgmexit()
+        delete_tableentries()
+        dv = 0
+        rec = 0
+        nodeclick = False
+        ReDim strint_text(0)
+    End Sub
     Private Sub line_startendx_fromfile(ByVal strfilename As String)
         Dim strline, strfield As String
         Dim str_insrt As String = ""

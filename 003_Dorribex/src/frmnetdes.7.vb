@@ -186,6 +186,60 @@ Partial Public Class frmnetdes
 
 
     End Sub
+    ''' <summary>
+    ''' Writes the design in the layout its readers take: opennetmap reads each device (model in
+    ''' angle brackets, [hostname], x, y, then 11 lines per IP_Info row), line_startendx_fromfile the
+    ''' line end rows (one value a line, then EOR), paintpic the device counters, the description
+    ''' and, last of all, the connector lines.
+    ''' </summary>
+    Private Sub savenetmap(ByVal strfilename As String)
+        Dim fnos As Integer = FreeFile()
+        Dim cmd As OleDbCommand
+        Dim dr, drint As OleDbDataReader
+        FileOpen(fnos, strfilename, OpenMode.Output)
+        cmd = New OleDbCommand("SELECT devicetemplate.device, hostnames.hostname, hostnames.xpos, hostnames.ypos FROM devicetemplate INNER JOIN hostnames ON devicetemplate.Sno = hostnames.devtempid", con)
+        dr = cmd.ExecuteReader()
+        While dr.Read()
+            PrintLine(fnos, "<" & dr(0) & ">")
+            PrintLine(fnos, "[" & dr(1) & "]")
+            PrintLine(fnos, CStr(dr(2)))
+            PrintLine(fnos, CStr(dr(3)))
+            cmd = New OleDbCommand("select mediatype,ipadd,maskadd,connected,todevice,tointerface,lineno,media_cat,label_x,label_y,Srno from IP_Info where hostname = ?", con)
+            cmd.Parameters.AddWithValue("?", dr(1))
+            drint = cmd.ExecuteReader()
+            While drint.Read()
+                For i As Integer = 0 To drint.FieldCount - 1
+                    PrintLine(fnos, CStr(drint(i)))
+                Next
+            End While
+            drint.Close()
+        End While
+        dr.Close()
+        PrintLine(fnos, "<line_startendpoint_inforamtion>")
+        cmd = New OleDbCommand("select * from linestart_endx", con)
+        dr = cmd.ExecuteReader()
+        While dr.Read()
+            For i As Integer = 0 To dr.FieldCount - 1
+                PrintLine(fnos, CStr(dr(i)))
+            Next
+            PrintLine(fnos, "EOR")
+        End While
+        dr.Close()
+        PrintLine(fnos, "<deviceindex>")
+        PrintLine(fnos, CStr(r))
+        PrintLine(fnos, CStr(s))
+        PrintLine(fnos, CStr(p))
+        save_network_destofile(fnos)
+        PrintLine(fnos, "<connectors>")
+        For i As Integer = 0 To ln - 1
+            PrintLine(fnos, CStr(Line1(i).X1))
+            PrintLine(fnos, CStr(Line1(i).X2))
+            PrintLine(fnos, CStr(Line1(i).Y1))
+            PrintLine(fnos, CStr(Line1(i).Y2))
+            PrintLine(fnos, Line1(i).BorderColor.Name)
+        Next
+        FileClose(fnos)
+    End Sub
     Private Sub cmdexpconf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdexpconf.Click
         procto_exportconf()
     End Sub

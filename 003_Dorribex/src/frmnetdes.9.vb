@@ -62,7 +62,7 @@ Partial Public Class frmnetdes
         End If
 a:
     End Function
-    Private Sub mnunew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnunew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnunew.Click
         Dim intanswer As Integer
         If picedit = True And mnusave_file = False Then
             intanswer = MsgBox("Do you want to save the network", vbYesNoCancel + vbQuestion, "Save the Network?")
@@ -106,7 +106,13 @@ a:
         txtnetdes.Text = ""
         txtnetdes.Text = "Please enter the description of the lab here"
     End Sub
-    Private Sub txtnetdes_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Saves the design as Save does, before it is cleared.
+    ''' </summary>
+    Private Sub procto_quitwithsaving()
+        procto_saveconftofile()
+    End Sub
+    Private Sub txtnetdes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtnetdes.Click
         ' Only the first click clears the placeholder; the new-diagram handler resets the flag so
         ' it clears again.
         If init_txtclk = False Then
@@ -115,7 +121,7 @@ a:
         End If
 
     End Sub
-    Private Sub txtnetlabel_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtnetlabel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtnetlabel.Click
         If init_txtclk1 = False Then
             init_txtclk1 = True
             txtnetlabel.Text = ""
@@ -128,11 +134,11 @@ a:
         Me.Close()
     End Sub
 
-    Private Sub Panel1_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Panel1_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel1.MouseEnter
         ' The panel needs focus to receive mouse wheel events.
         Panel1.Focus()
     End Sub
-    Private Sub Panel1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Panel1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseWheel
         ' Each wheel event moves 2 units whatever the Delta size. The value is clamped because
         ' setting it outside Minimum to Maximum throws.
         If e.Delta > 0 Then
@@ -156,7 +162,7 @@ a:
         End If
     End Sub
 
-    Private Sub Panel1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs)
+    Private Sub Panel1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles Panel1.Scroll
         If dv > 0 Then
             booldoinvoke = False
             picnetwork.Invalidate()
@@ -179,12 +185,12 @@ a:
         End If
     End Sub
 
-    Private Sub picdevmodel_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub picdevmodel_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picdevmodel.DoubleClick
         Dim frmresize As New frmimageresize(strdevmodelimgpath, strdevmodeldescription)
         frmresize.ShowDialog()
     End Sub
 
-    Private Sub buthide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub buthide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buthide.Click
         lblnetworkdes.Visible = False
         picdevmodel.Visible = False
         ' The row gets an absolute height of 0 so the hidden controls take no space.
