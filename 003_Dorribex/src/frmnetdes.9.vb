@@ -30,7 +30,10 @@ Partial Public Class frmnetdes
         picnetwork.DrawToBitmap(b, picnetwork.ClientRectangle)
         ' The captured bitmap becomes the box's image, so that is what gets saved.
         picnetwork.Image = b
-        picnetwork.Image.Save(flname)
+        ' Written through a stream: under Mono the file name given to GDI+ keeps its backslashes.
+        Using fsjpg As New IO.FileStream(flname, IO.FileMode.Create)
+            picnetwork.Image.Save(fsjpg, Imaging.ImageFormat.Jpeg)
+        End Using
         picnetwork.Refresh()
     End Sub
     Private Function procto_savelabtitandlabdes() As Boolean
