@@ -48,8 +48,8 @@ Module modsim
     Public prev_strjfilepath As String = ""
     Public blnisfrunning As Boolean
     ''' <summary>
-    ''' gintlabind is the labind key into Lab_Exercises, Lab_Answers and LabConsole_Answers; 0 means
-    ''' no lab is selected, and save_labcompleted then does nothing.
+    ''' gintlabind is the labind key into Lab_DemoExercises, Lab_DemoAnswers and
+    ''' LabDemoConsole_Answers; 0 means no lab is selected, and save_labcompleted then does nothing.
     ''' </summary>
     Public gintlabind As Integer
     Public gblnlabsuccess As Boolean
@@ -1654,30 +1654,30 @@ Module modsim
             Exit Sub
         End If
 
-        cmd = New OleDb.OleDbCommand("select * from Lab_Exercises where labind=" & gintlabind, con)
+        cmd = New OleDb.OleDbCommand("select * from Lab_DemoExercises where labind=" & gintlabind, con)
         da = cmd.ExecuteReader()
         If da.HasRows Then
             da.Read()
-            ' Column 6 of the Lab_Exercises row is read as the completed flag; with no row it
+            ' Column 6 of the Lab_DemoExercises row is read as the completed flag; with no row it
             ' stays False.
             lab_completed = da(6)
 
         End If
         da.Close()
         If lab_completed = True Then
-            cmd = New OleDb.OleDbCommand("update Lab_Exercises set lab_reset=no", con)
+            cmd = New OleDb.OleDbCommand("update Lab_DemoExercises set lab_reset=no", con)
             cmd.ExecuteNonQuery()
             Exit Sub
         End If
 
-        cmd = New OleDb.OleDbCommand("select count(*) from Lab_Answers where labind=" & gintlabind, con)
+        cmd = New OleDb.OleDbCommand("select count(*) from Lab_DemoAnswers where labind=" & gintlabind, con)
         da = cmd.ExecuteReader()
         If da.HasRows Then
             da.Read()
             intcnt = da(0)
         End If
         da.Close()
-        cmd = New OleDb.OleDbCommand("select count(*) from Lab_Answers where labind=" & gintlabind & " and labsuccess=yes", con)
+        cmd = New OleDb.OleDbCommand("select count(*) from Lab_DemoAnswers where labind=" & gintlabind & " and labsuccess=yes", con)
         da = cmd.ExecuteReader()
         If da.HasRows Then
             da.Read()
@@ -1694,10 +1694,10 @@ Module modsim
             End If
         End If
         If strlabcomp = True Then
-            cmd = New OleDb.OleDbCommand("update Lab_Exercises set last_attempted=yes,lab_completed=yes where labind=" & gintlabind, con)
+            cmd = New OleDb.OleDbCommand("update Lab_DemoExercises set last_attempted=yes,lab_completed=yes where labind=" & gintlabind, con)
             cmd.ExecuteNonQuery()
         Else
-            cmd = New OleDb.OleDbCommand("update Lab_Exercises set last_attempted=yes,lab_completed=No where labind=" & gintlabind, con)
+            cmd = New OleDb.OleDbCommand("update Lab_DemoExercises set last_attempted=yes,lab_completed=No where labind=" & gintlabind, con)
             cmd.ExecuteNonQuery()
         End If
         ' The commit must come first: the files written next are built from the committed tables
@@ -1729,7 +1729,7 @@ Module modsim
 
             ' Only the bare file name is stored; functocheck_labattempted later rebuilds the full
             ' path under user_conf.
-            cmd = New OleDb.OleDbCommand("update Lab_Exercises set lab_conf_filename=? where labind=" & gintlabind, con)
+            cmd = New OleDb.OleDbCommand("update Lab_DemoExercises set lab_conf_filename=? where labind=" & gintlabind, con)
             cmd.Parameters.AddWithValue("?", strfilename)
             cmd.ExecuteNonQuery()
             strfilename = App_path() & "\user_conf\" & strfilename
@@ -1783,7 +1783,7 @@ Module modsim
         Dim strsavedata, strcommand, strprompt As String
         Dim intfileindex As Integer
         strtmpuserconsolecommands = ""
-        cmd = New OleDb.OleDbCommand("select * from LabConsole_Answers where labind=" & gintlabind & " and userans=yes", con)
+        cmd = New OleDb.OleDbCommand("select * from LabDemoConsole_Answers where labind=" & gintlabind & " and userans=yes", con)
         da = cmd.ExecuteReader()
         While da.Read
             strcommand = da(1)
@@ -3145,7 +3145,7 @@ Module modsim
     ''' <summary>
     ''' Returns the saved configuration file name for the current lab when the learner has attempted
     ''' it before and the file is still in user_conf; otherwise returns an empty string.
-    ''' Lab_Exercises is read by position: column 1 is the lab name, column 4 the attempted flag and
+    ''' Lab_DemoExercises is read by position: column 1 is the lab name, column 4 the attempted flag and
     ''' column 7 the file name, where a null name or NA counts as none. lab_name is updated only
     ''' when the row exists.
     ''' </summary>
@@ -3158,7 +3158,7 @@ Module modsim
 
         functocheck_labattempted = ""
         strtxt = ""
-        cmd = New OleDb.OleDbCommand("select * from Lab_Exercises where labind=" & gintlabind, con)
+        cmd = New OleDb.OleDbCommand("select * from Lab_DemoExercises where labind=" & gintlabind, con)
         da = cmd.ExecuteReader()
         If da.HasRows Then
             da.Read()
