@@ -58,7 +58,7 @@ Public Class frmlabs
         save_formsettingstoregistry()
         mnulabmanual = False
         adobereader.Dispose()
-        frmroutsim.cmdlabmanual.Enabled = True
+        Application.OpenForms.OfType(Of frmroutsim)().First().cmdlabmanual.Enabled = True
         gintprevlabind = 0
         gstrprevlabname = ""
 
@@ -1662,9 +1662,8 @@ Public Class frmlabs
                     Dim frmobj As New frmroutsim
                 End If
 
-                ' Resetting the loaded lab also resets the simulator through frmroutsim's default
-                ' instance.
-                frmroutsim.proctoreset_defvalues()
+                ' Resetting the loaded lab also resets the open console.
+                Application.OpenForms.OfType(Of frmroutsim)().First().proctoreset_defvalues()
                 View_LabManual()
 
                 MsgBox("Lab has been reset to default values", MsgBoxStyle.OkOnly, "Reset Lab")
