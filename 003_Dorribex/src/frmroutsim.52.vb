@@ -412,6 +412,7 @@ up:         tmp1 = Split(tmp, " ")
                 txtincsteps(i).Left = txtlabsteps(i).Left
             End If
             txtlabsteps(j).Visible = True
+            txtincsteps(i).Visible = True
             j = j + 1
             i = i + 1
             diff = inc1
