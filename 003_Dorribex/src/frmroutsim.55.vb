@@ -471,6 +471,9 @@ Partial Public Class frmroutsim
             txtincsteps(intcnt).Font = New Font("Arial", 10, FontStyle.Regular)
 
             txtlabsteps(intcnt).AutoSize = True
+            ' Mono sizes a bordered auto-size label too short for its text under the default text
+            ' rendering and then draws no text.
+            txtlabsteps(intcnt).UseCompatibleTextRendering = True
             txtlabsteps(intcnt).BorderStyle = Windows.Forms.BorderStyle.FixedSingle
 
             If intcnt = 0 Then
