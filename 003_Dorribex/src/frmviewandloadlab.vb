@@ -20,9 +20,9 @@ Public Class frmviewandloadlab
 
         Dim objlabs As frmlabs = Application.OpenForms.OfType(Of frmlabs)().First()
 
-        Me.Close()
         objlabs.mnuloadlab.Enabled = True
         objlabs.mnuloadlab.PerformClick()
+        Me.Close()
 
     End Sub
 
