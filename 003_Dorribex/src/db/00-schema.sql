@@ -379,20 +379,20 @@ CREATE TABLE ACL_temp (
 );
 CREATE TABLE ACLfilterinout_pmt (
   int_name TEXT COLLATE NOCASE,
-  filter_input TEXT COLLATE NOCASE,
-  filter_output TEXT COLLATE NOCASE,
+  filter_input TEXT COLLATE NOCASE DEFAULT '',
+  filter_output TEXT COLLATE NOCASE DEFAULT '',
   ref INT
 );
 CREATE TABLE ACLfilterinout_rol (
   int_name TEXT COLLATE NOCASE,
-  filter_input TEXT COLLATE NOCASE,
-  filter_output TEXT COLLATE NOCASE,
+  filter_input TEXT COLLATE NOCASE DEFAULT '',
+  filter_output TEXT COLLATE NOCASE DEFAULT '',
   ref INT
 );
 CREATE TABLE ACLfilterinout_temp (
   int_name TEXT COLLATE NOCASE,
-  filter_input TEXT COLLATE NOCASE,
-  filter_output TEXT COLLATE NOCASE,
+  filter_input TEXT COLLATE NOCASE DEFAULT '',
+  filter_output TEXT COLLATE NOCASE DEFAULT '',
   ref INT
 );
 CREATE TABLE Address_Book (
@@ -1284,7 +1284,7 @@ CREATE TABLE vlan_details_pmt (
   l3interface TEXT COLLATE NOCASE DEFAULT 'UA',
   port_mode TEXT COLLATE NOCASE DEFAULT 'UA',
   dev_ref INT DEFAULT 0,
-  logical_interface_number TEXT COLLATE NOCASE DEFAULT 'UA',
+  logical_interface_number INT DEFAULT 0,
   address TEXT COLLATE NOCASE DEFAULT 'UA'
 );
 CREATE TABLE vlan_details_roll (
@@ -1297,7 +1297,7 @@ CREATE TABLE vlan_details_roll (
   l3interface TEXT COLLATE NOCASE DEFAULT 'UA',
   port_mode TEXT COLLATE NOCASE DEFAULT 'UA',
   dev_ref INT DEFAULT 0,
-  logical_interface_number TEXT COLLATE NOCASE DEFAULT 'UA',
+  logical_interface_number INT DEFAULT 0,
   address TEXT COLLATE NOCASE DEFAULT 'UA'
 );
 CREATE TABLE vlan_details_temp (
@@ -1310,7 +1310,7 @@ CREATE TABLE vlan_details_temp (
   l3interface TEXT COLLATE NOCASE DEFAULT 'UA',
   port_mode TEXT COLLATE NOCASE DEFAULT 'UA',
   dev_ref INT DEFAULT 0,
-  logical_interface_number TEXT COLLATE NOCASE DEFAULT 'UA',
+  logical_interface_number INT DEFAULT 0,
   address TEXT COLLATE NOCASE DEFAULT 'UA'
 );
 CREATE TABLE vlan_interfacedet_pmt (
@@ -1373,7 +1373,7 @@ CREATE TABLE vstp_interfacedet_pmt (
   cost INT DEFAULT 0,
   edge TEXT COLLATE NOCASE DEFAULT 'UA',
   mode TEXT COLLATE NOCASE DEFAULT 'UA',
-  norootport BIT DEFAULT 0,
+  norootport TEXT COLLATE NOCASE DEFAULT 'UA',
   port_priority INT DEFAULT 0
 );
 CREATE TABLE vstp_interfacedet_roll (
@@ -1388,7 +1388,7 @@ CREATE TABLE vstp_interfacedet_roll (
   cost INT DEFAULT 0,
   edge TEXT COLLATE NOCASE DEFAULT 'UA',
   mode TEXT COLLATE NOCASE DEFAULT 'UA',
-  norootport BIT DEFAULT 0,
+  norootport TEXT COLLATE NOCASE DEFAULT 'UA',
   port_priority INT DEFAULT 0
 );
 CREATE TABLE vstp_interfacedet_temp (
@@ -1403,6 +1403,6 @@ CREATE TABLE vstp_interfacedet_temp (
   cost INT DEFAULT 0,
   edge TEXT COLLATE NOCASE DEFAULT 'UA',
   mode TEXT COLLATE NOCASE DEFAULT 'UA',
-  norootport BIT DEFAULT 0,
+  norootport TEXT COLLATE NOCASE DEFAULT 'UA',
   port_priority INT DEFAULT 0
 );
