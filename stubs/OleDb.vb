@@ -1,8 +1,8 @@
 ' Stand-in for the Jet OLE DB provider (System.Data.OleDb), which Mono does not implement: the
 ' classes and members the program calls. Each statement is handed to SQLite through
 ' Mono.Data.Sqlite on the file named by Data Source, after the Jet dialect the code writes is
-' turned into SQLite's (delete *, yes/no, bare Index, "5and", deep "in (select" nesting, "?" bound
-' by position). Compiled as source into the program so that it wins over Mono's own types.
+' turned into SQLite's (delete *, yes/no, deep "in (select" nesting, "?" bound by position).
+' Compiled as source into the program so that it wins over Mono's own types.
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -32,7 +32,7 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Sub Open()
-            If Not IO.File.Exists(strfile) Then Throw New OleDbException("Could not find file '" & strfile & "'.")
+            If Not IO.File.Exists(strfile) Then Throw New IO.FileNotFoundException("Could not find file '" & strfile & "'.")
             sqlite = New SqliteConnection("Data Source=" & strfile & ";Version=3")
             sqlite.Open()
             Using cmd As New SqliteCommand("PRAGMA synchronous=OFF; PRAGMA journal_mode=MEMORY", sqlite)
@@ -60,26 +60,13 @@ Namespace Global.System.Data.OleDb
         End Function
     End Class
 
-    Public Class OleDbException
-        Inherits Exception
-        Public Sub New(ByVal message As String, Optional ByVal inner As Exception = Nothing)
-            MyBase.New(message, inner)
-        End Sub
-    End Class
-
-    Public Class OleDbParameter
-        Public Property ParameterName As String
-        Public Property Value As Object
-    End Class
-
+    ''' <summary>The values given, in order: Jet binds "?" by position whatever name they carry.</summary>
     Public Class OleDbParameterCollection
-        Inherits List(Of OleDbParameter)
+        Inherits List(Of Object)
 
-        Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As OleDbParameter
-            Dim p As New OleDbParameter With {.ParameterName = parameterName, .Value = value}
-            Add(p)
-            Return p
-        End Function
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
+            Add(value)
+        End Sub
     End Class
 
     Public Class OleDbCommand
@@ -90,10 +77,6 @@ Namespace Global.System.Data.OleDb
         Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal cmdText As String)
-            CommandText = cmdText
         End Sub
 
         Public Sub New(ByVal cmdText As String, ByVal conn As OleDbConnection)
@@ -119,17 +102,14 @@ Namespace Global.System.Data.OleDb
                 Throw New InvalidOperationException("ExecuteReader: Connection property has not been initialized.")
             End If
             Dim cmd As New SqliteCommand(JetSql.Translate(CommandText, Connection.sqlite), Connection.sqlite)
-            ' Jet binds "?" by position whatever name AddWithValue was given.
-            For Each p As OleDbParameter In Parameters
-                cmd.Parameters.Add(New SqliteParameter With {.Value = If(p.Value, DBNull.Value)})
+            For Each v As Object In Parameters
+                cmd.Parameters.Add(New SqliteParameter With {.Value = If(v, DBNull.Value)})
             Next
             Return cmd
         End Function
     End Class
 
     Public Class OleDbDataReader
-        Implements IDisposable
-
         Private ReadOnly rdr As SqliteDataReader
 
         Friend Sub New(ByVal reader As SqliteDataReader)
@@ -149,12 +129,6 @@ Namespace Global.System.Data.OleDb
         Public ReadOnly Property FieldCount As Integer
             Get
                 Return rdr.FieldCount
-            End Get
-        End Property
-
-        Public ReadOnly Property IsClosed As Boolean
-            Get
-                Return rdr.IsClosed
             End Get
         End Property
 
@@ -178,20 +152,21 @@ Namespace Global.System.Data.OleDb
             Return rdr.GetFieldType(i)
         End Function
 
-        ''' <summary>Values typed as Jet returns them: yes/no as Boolean, whatever text it was stored as.</summary>
+        ''' <summary>Values typed as Jet returns them: yes/no as Boolean, also where it was stored as text.</summary>
         Public Function GetValue(ByVal i As Integer) As Object
             If rdr.GetFieldType(i) Is GetType(Boolean) AndAlso Not rdr.IsDBNull(i) Then
-                Dim raw As String = Convert.ToString(CType(rdr, IDataRecord).GetValue(i)).Trim()
-                Return Not (raw = "0" OrElse raw = "" OrElse String.Equals(raw, "False", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(raw, "no", StringComparison.OrdinalIgnoreCase))
+                Try
+                    Return rdr.GetBoolean(i)
+                Catch ex As InvalidCastException
+                    ' Stored as text ("True", "False"): Mono reads only numbers as Boolean.
+                    Dim raw As String = rdr.GetString(i).Trim()
+                    Return Not (raw = "" OrElse String.Equals(raw, "False", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(raw, "no", StringComparison.OrdinalIgnoreCase))
+                End Try
             End If
             Return rdr.GetValue(i)
         End Function
 
         Public Sub Close()
-            rdr.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
             rdr.Close()
         End Sub
     End Class
@@ -223,8 +198,6 @@ Namespace Global.System.Data.OleDb
     Friend Module JetSql
         Private ReadOnly deletestar As New Regex("\bdelete\s*\*\s*from\b", RegexOptions.IgnoreCase)
         Private ReadOnly yesno As New Regex("(?<![\w\[.@$])(yes|no)(?![\w\]])", RegexOptions.IgnoreCase)
-        Private ReadOnly bareindex As New Regex("(?<![\w\[.])Index(?![\w\]])", RegexOptions.IgnoreCase)
-        Private ReadOnly gluedand As New Regex("(\d)(and|or)\b", RegexOptions.IgnoreCase)
         Private ReadOnly subselect As New Regex("\(\s*select\b", RegexOptions.IgnoreCase)
         ' SQLite's parser refuses "in (select" nested about nine deep; deeper ones are run first.
         Private Const MaxNesting As Integer = 7
@@ -232,9 +205,7 @@ Namespace Global.System.Data.OleDb
         Public Function Translate(ByVal sql As String, ByVal conn As SqliteConnection) As String
             sql = OutsideQuotes(sql, Function(s)
                                          s = deletestar.Replace(s, "delete from")
-                                         s = yesno.Replace(s, Function(m) If(m.Value.ToLower() = "yes", "1", "0"))
-                                         s = bareindex.Replace(s, "[Index]")
-                                         Return gluedand.Replace(s, "$1 $2")
+                                         Return yesno.Replace(s, Function(m) If(m.Value.ToLower() = "yes", "1", "0"))
                                      End Function)
             Do While Nesting(sql) > MaxNesting
                 sql = MaterializeInnermost(sql, conn)
