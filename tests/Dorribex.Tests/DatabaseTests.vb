@@ -33,6 +33,15 @@ Public Class DatabaseTests
         Return found
     End Function
 
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>Runs a private routine of a new console window.</summary>
+    Private Shared Function OnConsole(ByVal routine As String, ByVal ParamArray args() As Object) As Object
+        Using frm As New frmroutsim
+            Return GetType(frmroutsim).GetMethod(routine, Hidden).Invoke(frm, args)
+        End Using
+    End Function
+
     <Fact>
     Public Sub DeleteTableEntryEmptiesWorkingAndCommittedCopiesOnly()
         For Each t As String In {"stp_details_temp", "stp_details_pmt", "stp_details_roll"}
@@ -115,7 +124,8 @@ Public Class DatabaseTests
         Assert.Equal(2, modsim.dev_used_ind)
         Assert.Equal("EX3200-24T", modsim.device_cat)
         ' A completed lab (column 6) takes "update Lab_Exercises set lab_reset=no".
-        Exec("update Lab_Exercises set lab_reset=1")
+        Exec("delete * from Lab_Exercises")
+        Exec("insert into Lab_Exercises(labind, lab_reset) values(1, yes)")
         modsim.gintlabind = 1
         modsim.strjfilepath = "lab.tbl"
         modsim.save_labcompleted()
@@ -138,6 +148,40 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub VlanWithoutUnitIsLeftOutOfTheUnitConfiguration()
+        Exec("insert into dev_names values(1, 'R1')")
+        Exec("insert into vlan_details_pmt(vlan_id, vlan_name, dev_ref) values(10, 'v10', 1)")
+        ' The unit is written as the typed word, as frmroutsim.15 binds it.
+        Exec("insert into vlan_details_pmt(vlan_id, vlan_name, dev_ref, logical_interface_number, address) values(20, 'v20', 1, '20', '10.0.20.1')")
+        modsim.system_device = "R1"
+        Dim conf As String = OnConsole("functo_retvlanintdet")
+        Assert.Equal(2, Split(conf, " unit ").Length)
+        Assert.Contains(" unit 20{", conf)
+    End Sub
+
+    <Fact>
+    Public Sub InterfaceWithOnlyAnInputFilterPassesOutboundTraffic()
+        Exec("insert into interface_details_pmt(interface_name, interface_ip, dev_num) values('ge-0/0/0', '10.0.0.1', 1)")
+        ' The row as frmroutsim.12 writes it for "input": filter_output is left to its default. The
+        ' lookup binds @int_name and @ref to its two "?" by position.
+        Exec("insert into ACLfilterinout_pmt(int_name, filter_input, ref) values('ge-0/0/0', 'f1', 1)")
+        Assert.True(OnConsole("input_output_filtercheck", "10.0.0.1", "outbound_check"))
+    End Sub
+
+    <Fact>
+    Public Sub VstpNoRootPortShowsTheWordStoredOrUnassigned()
+        Exec("insert into interface_details_pmt(interface_name, dev_num) values('ge-0/0/1', 1)")
+        Exec("insert into interface_details_pmt(interface_name, dev_num) values('ge-0/0/2', 1)")
+        ' As frmroutsim.14 stores "no-root-port" (word 6) for ge-0/0/1; ge-0/0/2 keeps the default.
+        Exec("insert into vstp_interfacedet_pmt(dev_name, vlan_name, int_name, norootport) values('R1', 'v10', 'ge-0/0/1', 'no-root-port')")
+        Exec("insert into vstp_interfacedet_pmt(dev_name, vlan_name, int_name) values('R1', 'v10', 'ge-0/0/2')")
+        modsim.system_device = "R1"
+        Dim conf As String = OnConsole("functoret_vstpintdet", "v10", 1)
+        Assert.Contains("no-root-port = no-root-port", conf)
+        Assert.Contains("no-root-port = unassigned", conf)
+    End Sub
+
+    <Fact>
     Public Sub ThirteenthLevelHelpQueryNestsTwelveSubqueries()
         For i As Integer = 1 To 12
             Exec(String.Format("insert into commands{0}(cmd_index, ref, command) values({0}, {1}, 'w{0}')", i, i - 1))
@@ -145,12 +189,11 @@ Public Class DatabaseTests
         Exec("insert into commands13(cmd_index, ref, command, command_desc) values(13, 12, 'worDS', 'this branch')")
         Exec("insert into commands13(cmd_index, ref, command, command_desc) values(14, 11, 'words', 'other branch')")
         Using frm As New frmroutsim
-            Dim f As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-            GetType(frmroutsim).GetField("cmdindex", f).SetValue(frm, Enumerable.Range(0, 26).ToArray())
-            GetType(frmroutsim).GetField("cmd_typed_split", f).SetValue(frm, Enumerable.Range(0, 13).Select(Function(i) "w" & i).Concat({"words"}).ToArray())
-            GetType(frmroutsim).GetField("cmd_help", f).SetValue(frm, "")
-            GetType(frmroutsim).GetMethod("check_help_commandinthirteenthlevel_withoutspace", f).Invoke(frm, {False})
-            Assert.Equal(vbCrLf & "worDS" & Space(35) & "this branch", GetType(frmroutsim).GetField("cmd_help", f).GetValue(frm))
+            GetType(frmroutsim).GetField("cmdindex", Hidden).SetValue(frm, Enumerable.Range(0, 26).ToArray())
+            GetType(frmroutsim).GetField("cmd_typed_split", Hidden).SetValue(frm, Enumerable.Range(0, 13).Select(Function(i) "w" & i).Concat({"words"}).ToArray())
+            GetType(frmroutsim).GetField("cmd_help", Hidden).SetValue(frm, "")
+            GetType(frmroutsim).GetMethod("check_help_commandinthirteenthlevel_withoutspace", Hidden).Invoke(frm, {False})
+            Assert.Equal(vbCrLf & "worDS" & Space(35) & "this branch", GetType(frmroutsim).GetField("cmd_help", Hidden).GetValue(frm))
         End Using
     End Sub
 End Class
