@@ -177,9 +177,9 @@ Partial Public Class frmroutsim
             cmd_help = cmd_help & helpvariablevalue
         End If
         While s.Read
-            ' Only children whose ref equals cmdindex(9) are listed, under the same edit and
+            ' Only children whose ref equals cmdindex(10) are listed, under the same edit and
             ' leaf_stmt rule as the other levels.
-            If s("ref") = cmdindex(9) And (s("leaf_stmt") = False Or cmd_typed_split(0) <> "edit") Then
+            If s("ref") = cmdindex(10) And (s("leaf_stmt") = False Or cmd_typed_split(0) <> "edit") Then
                 If s("command") = "end_cmd" Then
                     cmd_help = cmd_help & vbNewLine & "carriage return"
                 Else

@@ -24,7 +24,7 @@ Partial Public Class frmroutsim
             ' cmdindex(1) to cmdindex(10). All ten must be set before this call.
             Dim selectstr As String = "SELECT * From commands11 WHERE commands11.command like ? and ref in(SELECT commands10.cmd_index From commands10 WHERE commands10.cmd_index like '" & cmdindex(10) & "' and ref in(SELECT commands9.cmd_index From commands9 WHERE commands9.cmd_index like '" & cmdindex(9) & "' and ref in(SELECT commands8.cmd_index From commands8 WHERE commands8.cmd_index like '" & cmdindex(8) & "' and ref in(SELECT commands7.cmd_index From commands7 WHERE commands7.cmd_index like '" & cmdindex(7) & "' and ref in(SELECT commands6.cmd_index From commands6 WHERE commands6.cmd_index like '" & cmdindex(6) & "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" & cmdindex(5) & "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" & cmdindex(4) & "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" & cmdindex(3) & "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & cmdindex(2) & "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "')))))))))) "
             Dim cmd As New OleDb.OleDbCommand(selectstr, con)
-            cmd.Parameters.AddWithValue("?", cmd_typed_split(11))
+            cmd.Parameters.AddWithValue("?", cmd_typed)
             Dim dr As OleDb.OleDbDataReader
             ' A data reader cannot report its row count, so this first pass only counts rows. No
             ' rows leads to the angle bracket placeholder search, several rows are listed, and one
@@ -49,7 +49,7 @@ Partial Public Class frmroutsim
                     ' The first reader has been used up, so the same query is run again to read
                     ' the rows a second time.
                     cmd = New OleDb.OleDbCommand(selectstr, con)
-                    cmd.Parameters.AddWithValue("?", cmd_typed_split(11))
+                    cmd.Parameters.AddWithValue("?", cmd_typed)
                     dr = cmd.ExecuteReader()
 
                     While dr.Read
@@ -78,7 +78,7 @@ Partial Public Class frmroutsim
             ElseIf recordcount = 1 Then
 
                 cmd = New OleDb.OleDbCommand(selectstr, con)
-                cmd.Parameters.AddWithValue("?", cmd_typed_split(11))
+                cmd.Parameters.AddWithValue("?", cmd_typed)
                 dr = cmd.ExecuteReader
                 ' Read is not checked here because the counting pass found exactly one row.
                 dr.Read()
@@ -127,7 +127,7 @@ Partial Public Class frmroutsim
         If Not leaf_stmt Or cmd_typed_split(0) <> "edit" Then
             Dim selectstr As String = "SELECT * From commands12 WHERE commands12.command like ? and ref in(SELECT commands11.cmd_index From commands11 WHERE commands11.cmd_index like '" & cmdindex(11) & "' and ref in(SELECT commands10.cmd_index From commands10 WHERE commands10.cmd_index like '" & cmdindex(10) & "' and ref in(SELECT commands9.cmd_index From commands9 WHERE commands9.cmd_index like '" & cmdindex(9) & "' and ref in(SELECT commands8.cmd_index From commands8 WHERE commands8.cmd_index like '" & cmdindex(8) & "' and ref in(SELECT commands7.cmd_index From commands7 WHERE commands7.cmd_index like '" & cmdindex(7) & "' and ref in(SELECT commands6.cmd_index From commands6 WHERE commands6.cmd_index like '" & cmdindex(6) & "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" & cmdindex(5) & "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" & cmdindex(4) & "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" & cmdindex(3) & "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & cmdindex(2) & "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "'))))))))))) "
             Dim cmd As New OleDb.OleDbCommand(selectstr, con)
-            cmd.Parameters.AddWithValue("?", cmd_typed_split(12))
+            cmd.Parameters.AddWithValue("?", cmd_typed)
             Dim dr As OleDb.OleDbDataReader
             ' The count decides the branch below. Zero rows sends the word to the level 12
             ' placeholder search.
@@ -147,7 +147,7 @@ Partial Public Class frmroutsim
 
 
                     cmd = New OleDb.OleDbCommand(selectstr, con)
-                    cmd.Parameters.AddWithValue("?", cmd_typed_split(12))
+                    cmd.Parameters.AddWithValue("?", cmd_typed)
                     dr = cmd.ExecuteReader()
 
                     While dr.Read
@@ -168,7 +168,7 @@ Partial Public Class frmroutsim
             ElseIf recordcount = 1 Then
 
                 cmd = New OleDb.OleDbCommand(selectstr, con)
-                cmd.Parameters.AddWithValue("?", cmd_typed_split(12))
+                cmd.Parameters.AddWithValue("?", cmd_typed)
                 dr = cmd.ExecuteReader
                 dr.Read()
                 ' The 12th word goes to commands(11), one position below the level number.
@@ -266,7 +266,7 @@ Partial Public Class frmroutsim
         If Not leaf_stmt Or cmd_typed_split(0) <> "edit" Then
             Dim selectstr As String = "SELECT * From commands13 WHERE commands13.command like ? and ref in(SELECT commands12.cmd_index From commands12 WHERE commands12.cmd_index like '" & cmdindex(12) & "' and ref in(SELECT commands11.cmd_index From commands11 WHERE commands11.cmd_index like '" & cmdindex(11) & "' and ref in(SELECT commands10.cmd_index From commands10 WHERE commands10.cmd_index like '" & cmdindex(10) & "' and ref in(SELECT commands9.cmd_index From commands9 WHERE commands9.cmd_index like '" & cmdindex(9) & "' and ref in(SELECT commands8.cmd_index From commands8 WHERE commands8.cmd_index like '" & cmdindex(8) & "' and ref in(SELECT commands7.cmd_index From commands7 WHERE commands7.cmd_index like '" & cmdindex(7) & "' and ref in(SELECT commands6.cmd_index From commands6 WHERE commands6.cmd_index like '" & cmdindex(6) & "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" & cmdindex(5) & "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" & cmdindex(4) & "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" & cmdindex(3) & "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & cmdindex(2) & "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "')))))))))))) "
             Dim cmd As New OleDb.OleDbCommand(selectstr, con)
-            cmd.Parameters.AddWithValue("?", cmd_typed_split(13))
+            cmd.Parameters.AddWithValue("?", cmd_typed)
             Dim dr As OleDb.OleDbDataReader
             dr = cmd.ExecuteReader()
             While dr.Read()
@@ -285,7 +285,7 @@ Partial Public Class frmroutsim
 
 
                     cmd = New OleDb.OleDbCommand(selectstr, con)
-                    cmd.Parameters.AddWithValue("?", cmd_typed_split(13))
+                    cmd.Parameters.AddWithValue("?", cmd_typed)
                     dr = cmd.ExecuteReader()
 
                     While dr.Read
@@ -306,7 +306,7 @@ Partial Public Class frmroutsim
             ElseIf recordcount = 1 Then
 
                 cmd = New OleDb.OleDbCommand(selectstr, con)
-                cmd.Parameters.AddWithValue("?", cmd_typed_split(13))
+                cmd.Parameters.AddWithValue("?", cmd_typed)
                 dr = cmd.ExecuteReader
                 dr.Read()
 
