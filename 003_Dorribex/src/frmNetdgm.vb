@@ -86,7 +86,7 @@ Public Class frmNetdgm
         Call procto_restoreformsettings()
         gblnnetdgmclose = False
         xstr = InStrRev(ndgmpath, ".")
-        picnetdgm.Load(ndgmpath)
+        picnetdgm.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(ndgmpath)))
         ' Coordinates are imported from file only when gblnopenexp is False. When it is True,
         ' clicks are matched against the hostnames table instead.
         If gblnopenexp = False Then
