@@ -1,7 +1,8 @@
 ' Stand-in for the Jet OLE DB provider (System.Data.OleDb), which Mono does not implement: the
 ' classes and members the program calls. Each statement is handed to SQLite through
 ' Mono.Data.Sqlite on the file named by Data Source, after the Jet dialect the code writes is
-' turned into SQLite's (delete *, yes/no, deep "in (select" nesting, "?" bound by position).
+' turned into SQLite's (delete *, yes/no, bare Index, "5and", deep "in (select" nesting, "?" bound
+' by position).
 ' Compiled as source into the program so that it wins over Mono's own types.
 Imports System.Text
 Imports System.Text.RegularExpressions
@@ -198,6 +199,9 @@ Namespace Global.System.Data.OleDb
     Friend Module JetSql
         Private ReadOnly deletestar As New Regex("\bdelete\s*\*\s*from\b", RegexOptions.IgnoreCase)
         Private ReadOnly yesno As New Regex("(?<![\w\[.@$])(yes|no)(?![\w\]])", RegexOptions.IgnoreCase)
+        ' Bare Index and a number glued to and/or occur in the exam program's SQL (001_MiveMex).
+        Private ReadOnly bareindex As New Regex("(?<![\w\[.])Index(?![\w\]])", RegexOptions.IgnoreCase)
+        Private ReadOnly gluedand As New Regex("(\d)(and|or)\b", RegexOptions.IgnoreCase)
         Private ReadOnly subselect As New Regex("\(\s*select\b", RegexOptions.IgnoreCase)
         ' SQLite's parser refuses "in (select" nested about nine deep; deeper ones are run first.
         Private Const MaxNesting As Integer = 7
@@ -205,7 +209,9 @@ Namespace Global.System.Data.OleDb
         Public Function Translate(ByVal sql As String, ByVal conn As SqliteConnection) As String
             sql = OutsideQuotes(sql, Function(s)
                                          s = deletestar.Replace(s, "delete from")
-                                         Return yesno.Replace(s, Function(m) If(m.Value.ToLower() = "yes", "1", "0"))
+                                         s = yesno.Replace(s, Function(m) If(m.Value.ToLower() = "yes", "1", "0"))
+                                         s = bareindex.Replace(s, "[Index]")
+                                         Return gluedand.Replace(s, "$1 $2")
                                      End Function)
             Do While Nesting(sql) > MaxNesting
                 sql = MaterializeInnermost(sql, conn)

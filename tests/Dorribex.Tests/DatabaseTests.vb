@@ -114,13 +114,13 @@ Public Class DatabaseTests
         modsim.fetch_deviceused_index()
         Assert.Equal(2, modsim.dev_used_ind)
         Assert.Equal("EX3200-24T", modsim.device_cat)
-        ' A completed lab (column 6) takes "update Lab_Exercises set lab_reset=no".
-        Exec("update Lab_Exercises set lab_reset=1")
+        ' A completed lab (column 6) takes "update Lab_DemoExercises set lab_reset=no".
+        Exec("update Lab_DemoExercises set lab_reset=1")
         modsim.gintlabind = 1
         modsim.strjfilepath = "lab.tbl"
         modsim.save_labcompleted()
         modsim.gintlabind = 0
-        Assert.Equal(False, Rows("select lab_reset from Lab_Exercises").Single()(0))
+        Assert.All(Rows("select lab_reset from Lab_DemoExercises"), Sub(r) Assert.Equal(False, r(0)))
     End Sub
 
     <Fact>
