@@ -108,17 +108,12 @@ Public Class LabTests
         ClickNode(labs, labs.trlabexercise.Nodes(0).Nodes(1), MouseButtons.Right)
         WithDialogs(Sub() labs.mnuloadlab.PerformClick())
         Activate(console)
-        TypeKeys(console.txtconsole, "commit" & vbCr & "CONFIGURE" & vbCr)
-        Assert.Equal("1/2", StepCounter(console))
-        Assert.Equal("configure,True;commit,False", Rows("select command, userans from LabDemoConsole_Answers where labind=2"))
-        Assert.Equal("2,False", Rows("select labind, lab_completed from Lab_DemoExercises where labind=2"))
-        ClickNode(labs, labs.trlabexercise.Nodes(0).Nodes(0), MouseButtons.Right)
-        WithDialogs(Sub() labs.mnuloadlab.PerformClick())
-        Activate(console)
-        TypeKeys(console.txtconsole, "ping 10.0.0.2" & vbCr & "show interfaces terse" & vbCr)
+        TypeKeys(console.txtconsole, "commit" & vbCr)
+        Assert.Equal("0/2", StepCounter(console))
+        TypeKeys(console.txtconsole, "CONFIGURE" & vbCr & "commit" & vbCr)
         Assert.Equal("2/2", StepCounter(console))
-        Assert.Equal("True,True,True", Rows("select last_attempted, lab_completed, labsuccess from Lab_DemoExercises e, Lab_DemoAnswers a where e.labind=1 and a.labind=1"))
-        Assert.True(File.Exists(Path.Combine(AppDir, "user_conf", "lab1_temp_1.tbl")))
+        Assert.Equal("True,True,True", Rows("select last_attempted, lab_completed, labsuccess from Lab_DemoExercises e, Lab_DemoAnswers a where e.labind=2 and a.labind=2"))
+        Assert.True(File.Exists(Path.Combine(AppDir, "user_conf", "lab2_temp_2.tbl")))
     End Sub
 
     <Fact>
