@@ -72,6 +72,7 @@ Partial Public Class frmroutsim
                             cli_command.ExecuteNonQuery()
                         Else
                             txtconsole.Text = modsim.cli_prompt
+                            txtconsole.SelectionStart = txtconsole.TextLength
                             SendKeys.Send("{BACKSPACE}")
                             SendKeys.Send("{END}")
                             Exit Sub

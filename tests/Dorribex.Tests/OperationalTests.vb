@@ -52,7 +52,7 @@ Public Class OperationalTests
             Threading.Thread.Sleep(5)
             Application.DoEvents()
         Next
-        Return frm.txtconsole.Text.Substring(before).Replace(vbCr, "")
+        Return Mid(frm.txtconsole.Text, before + 1).Replace(vbCr, "")
     End Function
 
     ''' <summary>
@@ -116,6 +116,9 @@ Public Class OperationalTests
         Assert.Equal(0, Count("userlogin_info"))
         Assert.Contains("% Destination unreachable", Cmd("telnet 30.0.0.1"))
         Assert.Equal("user@R1>", modsim.cli_prompt)
+        Cmd("quit")
+        Assert.Equal("user@R1>", frm.txtconsole.Text)
+        Assert.Contains("model: M10i", Cmd("show version"))
     End Sub
 
     <Fact>
