@@ -421,7 +421,7 @@ no_to_processing_tabkey:
         If intkey = 9 Then  'tab
             ' These literal spellings must match exactly what the lookups return. These values, or
             ' a word already equal to the match, mean nothing is appended.
-            If tab_detection2 <> "Command Not Found" And tab_detection2 <> "Ambigiuos Command" And tab_detection2 <> "Identifier" And tab_cmd_added <> tab_detection2 Then
+            If tab_detection2 <> "Command Not Found" And tab_detection2 <> "Ambigiuos Command" And tab_detection2 <> "Identifier" And tab_cmd_added <> tab_detection2 And tab_detection2 <> "" Then
                 tab_output_cmd_split = Split(partial_cmd, " ")
                 tab_cmd_added = tab_output_cmd_split(UBound(tab_output_cmd_split))
                 ' Appends only the missing letters: typed "comm" with match "commit" gives "it".
