@@ -24,6 +24,8 @@ Partial Public Class frmroutsim
         If modsim.mode = "cm" Then
             If UBound(Split(cmd_typed, " ")) > 1 Then
                 MsgBox("You must have full version to run this Command")
+                ' Under Mono the box gives the keyboard back to no control.
+                txtconsole.Focus()
                 Exit Function
             End If
         End If

@@ -123,10 +123,12 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub ConfigureEntersConfigurationModeOnlyFromOperationalMode()
+    Public Sub ConfigureEntersConfigurationModeAndQuitClearsTheConsole()
         Assert.Equal("configure" & vbLf & "Entering into Configuration Mode" & vbLf & "[edit]" & vbLf & "user@R1#", Cmd("configure"))
         Assert.Contains("Command not supported in this mode", Cmd("configure"))
         Assert.EndsWith("user@R1>", Cmd("exit"))
+        Cmd("quit")
+        Assert.Equal("user@R1>", frm.txtconsole.Text)
     End Sub
 
     <Fact>
@@ -226,6 +228,7 @@ Public Class ConsoleTests
         Dim before As String = AppFile("jconfig_tmp.jcf")
         Dim seen = WithDialogs(Sub() Cmd("set system host-name R5"))
         Assert.Equal({"You must have full version to run this Command"}, seen)
+        Assert.True(frm.txtconsole.Focused)
         Assert.Equal(before, AppFile("jconfig_tmp.jcf"))
         Assert.Equal("R1", modsim.user_device)
         Assert.Equal({"You must have full version to run this Command"}, WithDialogs(Sub() Cmd("edit interfaces ge-0/0/0")))
