@@ -92,11 +92,13 @@ Partial Public Class frmroutsim
     Private Function commandin_level(ByVal n As Integer) As String
         Dim rows As OleDbDataReader = level_rows(n, cmd_typed_split(n - 1) & "%")
         Dim count As Integer = 0
+        Dim command As String = ""
+        Dim index As Integer
         Dim nextlevel As Boolean
         While rows.Read()
             count = count + 1
-            commands(n - 1) = rows("command")
-            cmdindex(n - 1) = rows("cmd_index")
+            command = rows("command")
+            index = rows("cmd_index")
             nextlevel = rows("nextlevel")
         End While
         rows.Close()
@@ -108,6 +110,8 @@ Partial Public Class frmroutsim
             Return "Command Not Found"
         End If
         cmd_status = ""
+        commands(n - 1) = command
+        cmdindex(n - 1) = index
         Return level_below(n, nextlevel, "Command Not Found")
     End Function
 
