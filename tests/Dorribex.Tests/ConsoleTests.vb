@@ -14,6 +14,7 @@ Public Class ConsoleTests
         FreshDatabase()
         modsim.not_first_cmd = False
         modsim.telnet_session = False
+        modsim.gintlabind = 0
         frm = New frmroutsim
         frm.Show()
         TypeKeys(frm.txtconsole, vbCr)
