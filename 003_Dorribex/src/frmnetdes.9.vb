@@ -30,9 +30,10 @@ Partial Public Class frmnetdes
         picnetwork.DrawToBitmap(b, picnetwork.ClientRectangle)
         ' The captured bitmap becomes the box's image, so that is what gets saved.
         picnetwork.Image = b
-        ' Written through a stream: under Mono the file name given to GDI+ keeps its backslashes.
+        ' Written through a stream (under Mono the file name given to GDI+ keeps its backslashes),
+        ' as PNG data, which is what Save(name) writes for a bitmap drawn in memory.
         Using fsjpg As New IO.FileStream(flname, IO.FileMode.Create)
-            picnetwork.Image.Save(fsjpg, Imaging.ImageFormat.Jpeg)
+            picnetwork.Image.Save(fsjpg, Imaging.ImageFormat.Png)
         End Using
         picnetwork.Refresh()
     End Sub

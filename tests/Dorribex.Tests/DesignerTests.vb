@@ -262,9 +262,12 @@ Public Class DesignerTests
         f.txtnetlabel.Text = "Serial lab"
         f.txtnetdes.Text = "Two routers"
         WithDialogs(Sub() f.cmdexpconf.PerformClick(), FileAnswer("designtest"))
+        Dim canvas = f.picnetwork.Size
         Finish(f)
         Assert.Equal({"Begin R1", "     Begin system"}, File.ReadLines(lab & "jcf").Take(2))
-        Assert.Equal({&HFF, &HD8}, File.ReadAllBytes(lab & "jpg").Take(2).Select(Function(b) CInt(b)))
+        Using picture = Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(lab & "jpg")))
+            Assert.Equal({canvas.Width, canvas.Height, 96}, {picture.Width, picture.Height, CInt(picture.HorizontalResolution)})
+        End Using
         FreshDatabase()
         modsim.net_des = ""
         modsim.load_tables1(lab & "tbl")
