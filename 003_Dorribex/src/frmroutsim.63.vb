@@ -38,13 +38,8 @@ Partial Public Class frmroutsim
     End Function
 
     Private Function firstlevel_rows(ByVal cmd_typed As String) As OleDbDataReader
-        Dim cmd As New OleDbCommand("SELECT * From configmode_cmds1 WHERE command like ?", con)
-        cmd.Parameters.AddWithValue("?", cmd_typed & "%")
-        If prompt <> "#" Then
-            cmd.CommandText = "SELECT * From commands1 WHERE command like ? and commandmode = 'om' and ref = ?"
-            cmd.Parameters.AddWithValue("?", dev_used_ind)
-        End If
-        Return cmd.ExecuteReader()
+        If prompt = "#" Then Return build_command("SELECT * From configmode_cmds1 WHERE command like ?", cmd_typed & "%").ExecuteReader()
+        Return build_command("SELECT * From commands1 WHERE command like ? and commandmode = 'om' and ref = ?", cmd_typed & "%", dev_used_ind).ExecuteReader()
     End Function
 
     ''' <summary>
@@ -52,10 +47,7 @@ Partial Public Class frmroutsim
     ''' pattern. cmd_index is unique in each table, so the parent's index alone fixes the path.
     ''' </summary>
     Private Function level_rows(ByVal n As Integer, ByVal pattern As String) As OleDbDataReader
-        Dim cmd As New OleDbCommand("SELECT * From commands" & n & " WHERE command like ? and ref = ?", con)
-        cmd.Parameters.AddWithValue("?", pattern)
-        cmd.Parameters.AddWithValue("?", cmdindex(n - 2))
-        Return cmd.ExecuteReader()
+        Return build_command("SELECT * From commands" & n & " WHERE command like ? and ref = ?", pattern, cmdindex(n - 2)).ExecuteReader()
     End Function
 
     ''' <summary>

@@ -7,7 +7,7 @@ Partial Public Class frmroutsim
     ''' no row matches.
     ''' </summary>
     Private Function fetchdeviceindex(ByVal strtempdevname As String) As Integer
-        Dim dr As OleDbDataReader = functoret_reader("select * from Device where Device_Name = ?", strtempdevname)
+        Dim dr As OleDbDataReader = build_command("select * from Device where Device_Name = ?", strtempdevname).ExecuteReader()
         Dim intcat As Integer
         If dr.Read() Then intcat = dr.Item(0)
         dr.Close()
@@ -23,7 +23,7 @@ Partial Public Class frmroutsim
         If UBound(all_paths_ind) > 0 Then intpathend = all_paths_ind(1) - 1
         For i As Integer = all_paths_ind(0) To intpathend
             If all_paths(i) <> "" Then
-                Dim dr As OleDbDataReader = functoret_reader("select interface_name,dev_num from interface_details_pmt where interface_ip=?", all_paths(i))
+                Dim dr As OleDbDataReader = build_command("select interface_name,dev_num from interface_details_pmt where interface_ip=?", all_paths(i)).ExecuteReader()
                 Dim strintname As String = ""
                 Dim intdevnum As Integer
                 If dr.Read() Then
@@ -45,7 +45,7 @@ Partial Public Class frmroutsim
     Private Function check_samevlan() As Boolean
         Dim strswitch As String = ""
         Dim strdesport As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select next_dev,next_interface_name from interface_details_pmt where interface_ip=?", des_ip)
+        Dim dr As OleDbDataReader = build_command("select next_dev,next_interface_name from interface_details_pmt where interface_ip=?", des_ip).ExecuteReader()
         If dr.Read() Then
             strswitch = dr(0)
             strdesport = dr(1)
@@ -54,7 +54,7 @@ Partial Public Class frmroutsim
         If fetchdeviceindex(strswitch) <> 2 Then Return True
         Dim intswitchnum As Integer = function_toretdevicenumber(strswitch)
         Dim blnsamevlan As Boolean = False
-        dr = functoret_reader("select next_interface_name from interface_details_pmt where dev_num=? and next_dev=?", function_toretdevicenumber(system_device), strswitch)
+        dr = build_command("select next_interface_name from interface_details_pmt where dev_num=? and next_dev=?", function_toretdevicenumber(system_device), strswitch).ExecuteReader()
         While dr.Read()
             If fetch_vlannameofthe_interface(intswitchnum, dr(0)) = fetch_vlannameofthe_interface(intswitchnum, strdesport) Then blnsamevlan = True
         End While
@@ -86,7 +86,7 @@ Partial Public Class frmroutsim
                 ReDim path(j)
                 path(j) = src_ip
                 strnexthopip = ""
-                Dim dr As OleDbDataReader = functoret_reader("select next_hopip,next_hop_dev,next_hop_intname from IPV6_Info_pmt where ip_fulladd=?", src_ip)
+                Dim dr As OleDbDataReader = build_command("select next_hopip,next_hop_dev,next_hop_intname from IPV6_Info_pmt where ip_fulladd=?", src_ip).ExecuteReader()
                 If dr.Read() Then
                     strnexthopip = dr(0)
                     strnexthopdev = dr(1)
@@ -106,7 +106,7 @@ Partial Public Class frmroutsim
                         Exit Sub
                     End If
                     ' condforipv6_l sizes its stack from this count, so it uses the same filter.
-                    dr = functoret_reader("SELECT count(*) FROM dev_names INNER JOIN IPV6_Info_pmt ON dev_names.dev_num = IPV6_Info_pmt.ref where dev_names.dev_name = ? and IPV6_Info_pmt.ip_fulladd not in (?,'UA','','Unassigned')", strnexthopdev, strnexthopip)
+                    dr = build_command("SELECT count(*) FROM dev_names INNER JOIN IPV6_Info_pmt ON dev_names.dev_num = IPV6_Info_pmt.ref where dev_names.dev_name = ? and IPV6_Info_pmt.ip_fulladd not in (?,'UA','','Unassigned')", strnexthopdev, strnexthopip).ExecuteReader()
                     dr.Read()
                     Dim intcount As Integer = dr(0)
                     dr.Close()
@@ -116,23 +116,11 @@ Partial Public Class frmroutsim
         Next
     End Sub
 
-    Private Function functoret_reader(ByVal strsql As String, ByVal ParamArray values() As String) As OleDbDataReader
-        Dim cmd As New OleDbCommand(strsql, con)
-        add_query_params(cmd, values)
-        Return cmd.ExecuteReader
-    End Function
-
-    Private Function functo_rowexists(ByVal strsql As String, ByVal ParamArray values() As String) As Boolean
-        Dim dr As OleDbDataReader = functoret_reader(strsql, values)
+    Private Function functo_rowexists(ByVal strsql As String, ByVal ParamArray values() As Object) As Boolean
+        Dim dr As OleDbDataReader = build_command(strsql, values).ExecuteReader()
         functo_rowexists = dr.HasRows
         dr.Close()
     End Function
-
-    Private Sub procto_executesql(ByVal strsql As String, ByVal ParamArray values() As String)
-        Dim cmd As New OleDbCommand(strsql, con)
-        add_query_params(cmd, values)
-        cmd.ExecuteNonQuery()
-    End Sub
 
     ''' <summary>
     ''' One "key value;" line at the given depth, or "" when the value is unset (null, "UA", "" or
@@ -168,7 +156,7 @@ Partial Public Class frmroutsim
     ''' </summary>
     Private Function functoret_staticroutes_temp(ByVal strfamily As String, ByVal intdepth As Integer) As String
         Dim strroutes As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select dest_ip,dest_mask,nexthop_ip from static_routes_temp where dev_num=? and dest_ip like ?", function_toretdevicenumber(system_device), strfamily)
+        Dim dr As OleDbDataReader = build_command("select dest_ip,dest_mask,nexthop_ip from static_routes_temp where dev_num=? and dest_ip like ?", function_toretdevicenumber(system_device), strfamily).ExecuteReader()
         While dr.Read()
             strroutes = strroutes & functoret_confline(intdepth, "route " & dr(0) & "/" & dr(1) & " next-hop", dr(2))
         End While
@@ -186,7 +174,7 @@ Partial Public Class frmroutsim
 
     Private Sub save_routingoption_asnumtofile()
         Dim strconf As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select as_number,router_id from BGP_details_temp where dev_num=?", function_toretdevicenumber(system_device))
+        Dim dr As OleDbDataReader = build_command("select as_number,router_id from BGP_details_temp where dev_num=?", function_toretdevicenumber(system_device)).ExecuteReader()
         If dr.Read() Then strconf = functoret_confline(1, "autonomous-system", dr(0)) & functoret_confline(1, "router-id", dr(1))
         dr.Close()
         save_conftext_tofile(functoret_confblock(0, "routing-options", strconf))
@@ -197,7 +185,7 @@ Partial Public Class frmroutsim
     ''' </summary>
     Private Sub save_bgptabledettofile()
         Dim strgroup As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select type_name,hold_time,peer_address,peer_as from BGP_negdetails_temp where dev_num=? and group_name=?", function_toretdevicenumber(system_device), commands(3))
+        Dim dr As OleDbDataReader = build_command("select type_name,hold_time,peer_address,peer_as from BGP_negdetails_temp where dev_num=? and group_name=?", function_toretdevicenumber(system_device), commands(3)).ExecuteReader()
         While dr.Read()
             If dr(2) = "UA" Then
                 strgroup = strgroup & functoret_confline(3, "type", dr(0)) & functoret_confline(3, "hold-time", dr(1)) & functoret_confline(3, "peer-as", dr(3))
@@ -218,15 +206,15 @@ Partial Public Class frmroutsim
     Private Sub save_ripdettofile()
         Dim intdevnum As Integer = function_toretdevicenumber(system_device)
         Dim strgroup As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select export_policy from gropus_temp where dev_num=? and group_name=?", intdevnum, commands(3))
+        Dim dr As OleDbDataReader = build_command("select export_policy from gropus_temp where dev_num=? and group_name=?", intdevnum, commands(3)).ExecuteReader()
         While dr.Read()
             strgroup = strgroup & functoret_confline(3, "export", dr(0))
         End While
         dr.Close()
-        dr = functoret_reader("select interface_name from interface_details_temp where dev_num=? and interface_group=?", intdevnum, commands(3))
+        dr = build_command("select interface_name from interface_details_temp where dev_num=? and interface_group=?", intdevnum, commands(3)).ExecuteReader()
         While dr.Read()
             Dim strimport As String = ""
-            Dim dr1 As OleDbDataReader = functoret_reader("select import_policy from neighbors_temp where dev_num=? and neighbor_name=?", intdevnum, dr(0))
+            Dim dr1 As OleDbDataReader = build_command("select import_policy from neighbors_temp where dev_num=? and neighbor_name=?", intdevnum, dr(0)).ExecuteReader()
             While dr1.Read()
                 strimport = strimport & functoret_confline(4, "import", dr1(0))
             End While
@@ -244,16 +232,16 @@ Partial Public Class frmroutsim
     Private Sub store_policystatement_tofile()
         Dim intdevnum As Integer = function_toretdevicenumber(system_device)
         Dim strpolicy As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select term_name,flowcontrol_action from then_actions_temp where dev_num=? and policy_name=?", intdevnum, commands(2))
+        Dim dr As OleDbDataReader = build_command("select term_name,flowcontrol_action from then_actions_temp where dev_num=? and policy_name=?", intdevnum, commands(2)).ExecuteReader()
         While dr.Read()
             Dim strfrom As String = ""
             Dim strto As String = ""
-            Dim dr1 As OleDbDataReader = functoret_reader("select protocol,prefix_list from from_matchconditions_temp where dev_num=? and policy_name=? and term_name=?", intdevnum, commands(2), dr(0))
+            Dim dr1 As OleDbDataReader = build_command("select protocol,prefix_list from from_matchconditions_temp where dev_num=? and policy_name=? and term_name=?", intdevnum, commands(2), dr(0)).ExecuteReader()
             While dr1.Read()
                 strfrom = strfrom & functoret_confline(4, "protocol", dr1(0)) & functoret_confline(4, "prefix-list", dr1(1))
             End While
             dr1.Close()
-            dr1 = functoret_reader("select protocol from to_matchconditions_temp where dev_num=? and policy_name=? and term_name=?", intdevnum, commands(2), dr(0))
+            dr1 = build_command("select protocol from to_matchconditions_temp where dev_num=? and policy_name=? and term_name=?", intdevnum, commands(2), dr(0)).ExecuteReader()
             While dr1.Read()
                 strto = strto & functoret_confline(4, "protocol", dr1(0))
             End While
@@ -269,10 +257,10 @@ Partial Public Class frmroutsim
     ''' </summary>
     Private Sub proctostore_ospfdettofile()
         Dim strareas As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select area_index,area_num from area_temp where dev_num=?", function_toretdevicenumber(system_device))
+        Dim dr As OleDbDataReader = build_command("select area_index,area_num from area_temp where dev_num=?", function_toretdevicenumber(system_device)).ExecuteReader()
         While dr.Read()
             Dim strintnames As String = ""
-            Dim dr1 As OleDbDataReader = functoret_reader("select interface_name from ospf_interfaces_temp where ref=?", dr(0))
+            Dim dr1 As OleDbDataReader = build_command("select interface_name from ospf_interfaces_temp where ref=?", dr(0)).ExecuteReader()
             While dr1.Read()
                 strintnames = strintnames & functoret_confline(3, "interface", dr1(0))
             End While
@@ -289,7 +277,7 @@ Partial Public Class frmroutsim
     Private Sub proctosave_vlandet_tofile()
         Dim strnames() As String = {"vlan-id", "description", "l3-interface", "mac-table-aging-time", "primary-vlan", "vlan-range"}
         Dim strvlan As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select vlan_id,description,l3interface,mac_table_aging,primary_vlanname,vlan_range from vlan_details_temp where dev_ref=? and vlan_name=?", function_toretdevicenumber(system_device), commands(1))
+        Dim dr As OleDbDataReader = build_command("select vlan_id,description,l3interface,mac_table_aging,primary_vlanname,vlan_range from vlan_details_temp where dev_ref=? and vlan_name=?", function_toretdevicenumber(system_device), commands(1)).ExecuteReader()
         If dr.Read() Then
             For i As Integer = 0 To UBound(strnames)
                 strvlan = strvlan & functoret_confline(2, strnames(i), dr(i))
@@ -306,10 +294,10 @@ Partial Public Class frmroutsim
     Private Sub save_poedetailsto_conffile()
         Dim intdevnum As Integer = function_toretdevicenumber(system_device)
         Dim strpoe As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select poe_guardband,poe_management from poe_details_temp where dev_ref=?", intdevnum)
+        Dim dr As OleDbDataReader = build_command("select poe_guardband,poe_management from poe_details_temp where dev_ref=?", intdevnum).ExecuteReader()
         If dr.Read() Then strpoe = functoret_confline(1, "guard-band", dr(0)) & functoret_confline(1, "management", dr(1))
         dr.Close()
-        dr = functoret_reader("select int_name,int_status,max_power,priority from poe_intdetails_temp where dev_num=? and (int_name=? or ?='all')", intdevnum, commands(2), commands(2))
+        dr = build_command("select int_name,int_status,max_power,priority from poe_intdetails_temp where dev_num=? and (int_name=? or ?='all')", intdevnum, commands(2), commands(2)).ExecuteReader()
         While dr.Read()
             strpoe = strpoe & functoret_confblock(1, "interface " & dr(0), IIf(dr(1), "", Space(10) & "disable;" & vbCrLf) & functoret_confline(2, "maximum-power", dr(2)) & functoret_confline(2, "priority", dr(3)))
         End While
@@ -323,10 +311,10 @@ Partial Public Class frmroutsim
     ''' </summary>
     Private Sub save_stptable_dettoconffile()
         Dim strstp As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select bridge_priority,forward_delay,hello_time,max_age,stp_status from stp_details_temp where dev_name=?", system_device)
+        Dim dr As OleDbDataReader = build_command("select bridge_priority,forward_delay,hello_time,max_age,stp_status from stp_details_temp where dev_name=?", system_device).ExecuteReader()
         If dr.Read() Then strstp = functoret_confline(2, "bridge-priority", dr(0)) & functoret_confline(2, "forward-delay", dr(1)) & functoret_confline(2, "hello-time", dr(2)) & functoret_confline(2, "max-age", dr(3)) & IIf(dr(4), Space(10) & "disable;" & vbCrLf, "")
         dr.Close()
-        dr = functoret_reader("select int_name,edge,mode,norootport,port_priority from stp_interfacedet_temp where dev_num=? and (int_name=? or ?='all')", function_toretdevicenumber(system_device), commands(3), commands(3))
+        dr = build_command("select int_name,edge,mode,norootport,port_priority from stp_interfacedet_temp where dev_num=? and (int_name=? or ?='all')", function_toretdevicenumber(system_device), commands(3), commands(3)).ExecuteReader()
         While dr.Read()
             strstp = strstp & functoret_confblock(2, "interface " & dr(0), functoret_confline(3, "", dr(1)) & functoret_confline(3, "mode", dr(2)) & IIf(dr(3), Space(15) & "no-root-port;" & vbCrLf, "") & functoret_confline(3, "priority", dr(4)))
         End While
@@ -342,20 +330,20 @@ Partial Public Class frmroutsim
     Private Sub update_address_bookdet()
         Dim intdevnum As Integer = function_toretdevicenumber(system_device)
         If Not functo_rowexists("select * from Address_Book where add_bookname=? and ref=?", commands(2), intdevnum) Then
-            procto_executesql("insert into Address_Book(add_bookname,ref) values(?,?)", commands(2), intdevnum)
+            build_command("insert into Address_Book(add_bookname,ref) values(?,?)", commands(2), intdevnum).ExecuteNonQuery()
         End If
         If commands(3) = "address" Then
             If functo_rowexists("select * from Address_Book_Address where add_bookname=? and address_name=? and ref=?", commands(2), commands(4), intdevnum) Then
-                procto_executesql("update Address_Book_Address set address_prefix=? where add_bookname=? and address_name=? and ref=?", commands(5), commands(2), commands(4), intdevnum)
+                build_command("update Address_Book_Address set address_prefix=? where add_bookname=? and address_name=? and ref=?", commands(5), commands(2), commands(4), intdevnum).ExecuteNonQuery()
             Else
-                procto_executesql("insert into Address_Book_Address(add_bookname,address_name,address_prefix,address_setname,ref) values(?,?,?,'',?)", commands(2), commands(4), commands(5), intdevnum)
+                build_command("insert into Address_Book_Address(add_bookname,address_name,address_prefix,address_setname,ref) values(?,?,?,'',?)", commands(2), commands(4), commands(5), intdevnum).ExecuteNonQuery()
             End If
         ElseIf commands(3) = "address-set" Then
             If Not functo_rowexists("select * from Address_Book_AddressSet where address_setname=? and add_bookname=? and ref=?", commands(4), commands(2), intdevnum) Then
-                procto_executesql("insert into Address_Book_AddressSet(address_setname,add_bookname,ref) values(?,?,?)", commands(4), commands(2), intdevnum)
+                build_command("insert into Address_Book_AddressSet(address_setname,add_bookname,ref) values(?,?,?)", commands(4), commands(2), intdevnum).ExecuteNonQuery()
             End If
             If Not functo_rowexists("select * from Address_Book_Address where add_bookname=? and address_name=? and address_setname=? and ref=?", commands(2), commands(6), commands(4), intdevnum) Then
-                procto_executesql("insert into Address_Book_Address(add_bookname,address_name,address_prefix,address_setname,ref) select add_bookname,address_name,address_prefix,?,ref from Address_Book_Address where add_bookname=? and address_name=? and address_setname='' and ref=?", commands(4), commands(2), commands(6), intdevnum)
+                build_command("insert into Address_Book_Address(add_bookname,address_name,address_prefix,address_setname,ref) select add_bookname,address_name,address_prefix,?,ref from Address_Book_Address where add_bookname=? and address_name=? and address_setname='' and ref=?", commands(4), commands(2), commands(6), intdevnum).ExecuteNonQuery()
             End If
         End If
     End Sub
@@ -366,7 +354,7 @@ Partial Public Class frmroutsim
     Private Sub save_addressbook_dettofile()
         Dim intdevnum As Integer = function_toretdevicenumber(system_device)
         Dim strbook As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select address_name,address_prefix from Address_Book_Address where ref=? and add_bookname=? and address_setname=''", intdevnum, commands(2))
+        Dim dr As OleDbDataReader = build_command("select address_name,address_prefix from Address_Book_Address where ref=? and add_bookname=? and address_setname=''", intdevnum, commands(2)).ExecuteReader()
         While dr.Read()
             strbook = strbook & functoret_confline(2, "address " & dr(0), dr(1))
         End While
@@ -380,7 +368,7 @@ Partial Public Class frmroutsim
     ''' </summary>
     Private Sub save_ipsec_policybased_dettofile()
         Dim strzone As String = ""
-        Dim dr As OleDbDataReader = functoret_reader("select * from ipsec_policybasedvpn_temp where ref=? and from_zone_name=?", function_toretdevicenumber(system_device), commands(3))
+        Dim dr As OleDbDataReader = build_command("select * from ipsec_policybasedvpn_temp where ref=? and from_zone_name=?", function_toretdevicenumber(system_device), commands(3)).ExecuteReader()
         If dr.Read() Then
             Dim strtunnel As String = functoret_confblock(6, "tunnel", functoret_confline(7, "ipsec-vpn", dr(7)) & functoret_confline(7, "pair-policy", dr(8)))
             Dim strthen As String = IIf(strtunnel = "", functoret_confline(5, "", dr(6)), functoret_confblock(5, dr(6), strtunnel))
