@@ -15,7 +15,8 @@ Public Class frmexhibit
         fetch_image()
         ' With SizeMode AutoSize the picture box takes the loaded image's size, so the width and
         ' height read next are the image's own.
-        picexhibit.Load(TempImage1)
+        ' Read through a stream: Mono's image loader does not take the "\" in the path.
+        picexhibit.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(TempImage1)))
         picWidth = picexhibit.Width
         picHeight = picexhibit.Height
         CenterPicture(Panel1, picexhibit, picWidth, picHeight)

@@ -3,7 +3,7 @@ Public Class frmexnetsim
     Private Sub butback_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butback.Click
         Dim frmsingle As New frmsingleuser
         frmsingle.Show()
-        Me.Dispose(False)
+        Me.Dispose()
     End Sub
 
     Private Sub butnext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butnext.Click
@@ -12,8 +12,8 @@ Public Class frmexnetsim
 
             Dim task As New Process
             ' The simulator is looked up in the application's own folder and gets one fixed
-            ' argument.
-            Dim process1 As New ProcessStartInfo(My.Application.Info.DirectoryPath & "\Juniper-Demo.exe", "jncia")
+            ' argument. (Path.Combine: under Mono the program's .config is not found by a "\" path.)
+            Dim process1 As New ProcessStartInfo(IO.Path.Combine(My.Application.Info.DirectoryPath, "Juniper-Demo.exe"), "jncia")
             Me.Hide()
             task.StartInfo = process1
             task.Start()
@@ -25,7 +25,7 @@ Public Class frmexnetsim
             Dim fmod As New frmmode
             fmod.rdoprevreport.Visible = True
             fmod.Show()
-            Me.Dispose(False)
+            Me.Dispose()
         End If
     End Sub
 

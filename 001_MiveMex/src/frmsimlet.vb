@@ -25,6 +25,14 @@ Public Class frmsimlet
     ''' </summary>
     Dim expconf As String
     Dim strhtmlpath As String
+    ''' <summary>
+    ''' Built at run time: the sub-question buttons, the options of a single-answer (radio) or
+    ''' multiple-answer (check box) sub-question, and the sub-question's text.
+    ''' </summary>
+    Dim buttestsimques() As Button
+    Dim rdotestsim() As RadioButton
+    Dim chktestsim() As CheckBox
+    Dim lbltestsimsubques As Label
 
 #Region " For Form Sizing "
     'for jumping to front when form is restored (opened) from task bar

@@ -83,7 +83,7 @@ Public Class frmsimulator
             butreset.Visible = False
             butexpln.Text = "Explanation"
             butshowans.Visible = False
-            show_simulatorcorans()
+            show_simuquesans()
 
         End If
         ' Colors are applied last, so they override the designer colors of these controls.
@@ -154,7 +154,7 @@ Public Class frmsimulator
         intcmdtypedcount = reader_inputcount(0)
         reader_inputcount.Close()
         If intcmdcountwithans <> intcmdtypedcount Then
-            show_simulatorcorans()
+            show_simuquesans()
         End If
     End Sub
     Private Sub populate_simuinstruction()
@@ -600,6 +600,7 @@ Public Class frmsimulator
         If gblnrevbutclk = True Or gblnResOpen = True Then
             strqans = strrevtmp & vbNewLine & strqans
         End If
+        JunosExSim1.Dispshans(strqans)
 
     End Sub
     Private Sub update_attemptedflag()
@@ -693,7 +694,7 @@ Public Class frmsimulator
         ' means it is shown. Changing its designer color would break the toggle.
         If butshowans.BackColor = System.Drawing.Color.FromKnownColor(KnownColor.Control) Then
             butshowans.BackColor = System.Drawing.Color.White
-            show_simulatorcorans()
+            show_simuquesans()
         ElseIf butshowans.BackColor = System.Drawing.Color.White Then
             butshowans.BackColor = System.Drawing.Color.FromKnownColor(KnownColor.Control)
             JunosExSim1.cleartextcontent()

@@ -175,7 +175,7 @@ up:         tmp1 = Split(tmp, " ")
             fetch_labsteps()
         End If
     End Sub
-    Private Sub proctoset_txtcontents()
+    Friend Sub proctoset_txtcontents()
         ' frm_load_labs is a one-shot flag: the welcome text is written only on the first call
         ' after it is set.
         If frm_load_labs Then

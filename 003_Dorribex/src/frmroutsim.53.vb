@@ -180,16 +180,8 @@ Partial Public Class frmroutsim
     ''' to a fresh user prompt in "om" mode.
     ''' </summary>
     Private Sub cmdloadconfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdloadconfig.Click
-
-        Dim str_file, strfsys, varnfname, varfname() As String
-        Dim userfile, indstrfname, slashpos As Integer
         Dim filename As String = ""
-        Dim systemdevice1, pmtentry, defaultentry As Integer
-
         Dim fdlg As New OpenFileDialog
-        Dim progress As Integer
-
-        progress = 10
 
         fdlg.Filter = "jconfig(*.jcf)|*.jcf"
         fdlg.Title = "Load Configuration"
@@ -197,6 +189,18 @@ Partial Public Class frmroutsim
         If (fdlg.ShowDialog = DialogResult.OK) Then
             filename = fdlg.FileName
         End If
+        load_configuration(filename)
+    End Sub
+
+    Friend Sub load_configuration(ByVal filename As String)
+
+        Dim str_file, strfsys, varnfname, varfname() As String
+        Dim userfile, indstrfname, slashpos As Integer
+        Dim systemdevice1, pmtentry, defaultentry As Integer
+        Dim progress As Integer
+
+        progress = 10
+
         If filename <> "" Then
 
             varnfname = functoret_filefor_tableentries(filename)
@@ -382,14 +386,15 @@ Partial Public Class frmroutsim
     ''' path and table entries are read from the same file.
     ''' </summary>
     Private Sub cmdexpfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdexpfile.Click
+        load_exportedfile(fetch_exported_filename())
+    End Sub
 
-        Dim filename, strttbl As String
+    Friend Sub load_exportedfile(ByVal filename As String)
+
+        Dim strttbl As String
         Dim progress As Integer
-        filename = ""
         strttbl = ""
         progress = 10
-
-        filename = fetch_exported_filename()
 
         If filename <> "" Then
 

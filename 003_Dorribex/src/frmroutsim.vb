@@ -70,7 +70,7 @@ Partial Public Class frmroutsim
     Dim ipv6ping As Boolean
     Dim in_check As Boolean
     Dim source_ip As String
-    Dim strconsoleres1 As String
+    Friend strconsoleres1 As String
 
     Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
 

@@ -8,7 +8,7 @@ Partial Public Class frmroutsim
     ''' <summary>
     ''' The diagram is shown modally, so the console is touched only after the dialog closes.
     ''' </summary>
-    Private Sub cmdnetwdgm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdnetwdgm.Click
+    Friend Sub cmdnetwdgm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdnetwdgm.Click
         Dim newform As New frmNetdgm
         newform.ShowDialog()
         If gblnnetdgmclose = False Then
