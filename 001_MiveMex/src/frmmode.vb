@@ -43,7 +43,7 @@ Public Class frmmode
         drqid.Close()
     End Function
 
-    Private Sub frmmode_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmmode_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Application.Exit()
     End Sub
 End Class

@@ -10,7 +10,7 @@ Public Class frmsingleuser
         Me.Dispose()
     End Sub
 
-    Private Sub frmsingleuser_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmsingleuser_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Application.Exit()
     End Sub
 End Class
