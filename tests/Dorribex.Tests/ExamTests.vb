@@ -46,11 +46,8 @@ Public Class ExamTests
         Return ConsoleIn(f).Text.Replace(vbCr, "")
     End Function
 
-    ''' <summary>Rows of a query on the exam database, each row's values joined by ",".</summary>
     Private Shared Function Exam(ByVal sql As String) As String
-        Dim dt As New Data.DataTable
-        Activator.CreateInstance(modexam.con.GetType().Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), sql, modexam.con).Fill(dt)
-        Return String.Join(";", dt.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+        Return QueryRows(modexam.con, sql)
     End Function
 
     ''' <summary>Runs the start (modexam.Main) while act(form) is called on each new window it shows, until act ends the application.</summary>

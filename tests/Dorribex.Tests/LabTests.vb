@@ -46,9 +46,7 @@ Public Class LabTests
     End Function
 
     Private Shared Function Rows(ByVal sql As String) As String
-        Dim dt As New Data.DataTable
-        Activator.CreateInstance(modsim.con.GetType().Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), sql, modsim.con).Fill(dt)
-        Return String.Join(";", dt.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+        Return QueryRows(modsim.con, sql)
     End Function
 
     <Fact>

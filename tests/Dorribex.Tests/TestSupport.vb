@@ -89,6 +89,13 @@ Public Module TestSupport
         Return seen
     End Function
 
+    ''' <summary>Rows of a query on a connection of the programs, values joined by "," and rows by ";".</summary>
+    Public Function QueryRows(ByVal con As Object, ByVal sql As String) As String
+        Dim dt As New Data.DataTable
+        Activator.CreateInstance(con.GetType().Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), sql, con).Fill(dt)
+        Return String.Join(";", dt.Rows.Cast(Of Data.DataRow)().Select(Function(r) String.Join(",", r.ItemArray)))
+    End Function
+
     Public Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) New Control() {c}.Concat(AllControls(c)))
     End Function
