@@ -33,7 +33,7 @@ Public Class frmexnetsim
         Me.Close()
     End Sub
 
-    Private Sub frmexnetsim_FormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosed
+    Private Sub frmexnetsim_FormClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosed
         ' Closing this screen, including through Exit, ends the whole application. (On FormClosed:
         ' Mono's Application.Exit raises FormClosing again, without end.)
         Application.Exit()
