@@ -496,6 +496,7 @@ Partial Public Class frmroutsim
             ProgressBar1.Value = progress
             progress = progress + 10
             MsgBox("Exported file has been loaded successfully")
+            txtconsole.Focus()
         End If
         ' This sits outside the If, so the bar is also hidden when the dialog is cancelled.
         ProgressBar1.Visible = False

@@ -73,7 +73,6 @@ Partial Public Class frmroutsim
                         Else
                             txtconsole.Text = modsim.cli_prompt
                             txtconsole.SelectionStart = txtconsole.TextLength
-                            SendKeys.Send("{BACKSPACE}")
                             SendKeys.Send("{END}")
                             Exit Sub
                         End If
@@ -117,7 +116,6 @@ Partial Public Class frmroutsim
             txtconsole.SelectionStart = 0
             txtconsole.SelectionLength = Len(txtconsole.Text)
             txtconsole.SelectedText = txtconsole.Text & cmd_status
-            SendKeys.Send("{BACKSPACE}")
             SendKeys.Send("{END}")
         End If
     End Sub

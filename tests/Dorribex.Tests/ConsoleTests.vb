@@ -254,6 +254,14 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
+    Public Sub OpenExportedFileLoadsTheLabAndGivesTheKeyboardBackToTheConsole()
+        frm.cmdexpfile.Select()
+        Assert.Equal({"Exported file has been loaded successfully"}, WithDialogs(Sub() frm.cmdexpfile.PerformClick(), PickFile(Path.Combine(AppDir, "labs", "lab2.jcf"))))
+        Assert.Same(frm.txtconsole, frm.ActiveControl)
+        Assert.Contains("ge-0/0/0     up      up     inet     10.0.0.1", Cmd("show interfaces terse"))
+    End Sub
+
+    <Fact>
     Public Sub NetworkDiagramSwitchesTheConsoleToThePickedDevice()
         Dim click As Action(Of Form) = Sub(d)
                                            Dim pic As PictureBox = CType(d, frmNetdgm).picnetdgm

@@ -39,6 +39,7 @@ Public Class OperationalTests
     Private Sub Open()
         frm = New frmroutsim
         frm.Show()
+        GiveInputFocus(frm)
         frm.tmrPingDisplay.Interval = 1
         TypeKeys(frm.txtconsole, vbCr)
     End Sub
@@ -108,7 +109,9 @@ Public Class OperationalTests
     <Fact>
     Public Sub TelnetToR2AndQuitBack()
         Open()
-        Assert.Contains("Connected to R2.", Cmd("telnet R2"))
+        Dim reply = Cmd("telnet R2")
+        Assert.Contains("Trying 10.0.0.2", reply)
+        Assert.Contains("Connected to R2.", reply)
         Assert.Equal("user@R2>", modsim.cli_prompt)
         Assert.Contains("R1        10.0.0.1", Cmd("show system users"))
         Assert.Contains("Connection closed.", Cmd("quit"))

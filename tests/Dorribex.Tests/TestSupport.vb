@@ -23,6 +23,18 @@ Public Module TestSupport
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Gives f's window the X input focus, as a window manager does when it activates a window:
+    ''' Mono's SendKeys sends its keys to the window that holds it (plain Xvfb gives it none).
+    ''' </summary>
+    Public Sub GiveInputFocus(ByVal f As Form)
+        Dim x11 As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        Dim setFocus As MethodInfo = x11.GetMethod("XSetInputFocus", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim display As Object = x11.GetField("DisplayHandle", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        setFocus.Invoke(Nothing, {display, f.Handle, [Enum].ToObject(setFocus.GetParameters()(2).ParameterType, 2), IntPtr.Zero})
+        Application.DoEvents()
+    End Sub
+
     Private ReadOnly wndproc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
 
     Private Sub Send(ByVal c As Control, ByVal msg As Integer, ByVal wparam As Integer)
