@@ -1234,6 +1234,7 @@ Public Class frmlabs
         gblnlabsuccess = False
 
         intlabattemptedcnt = 0
+        strtmpuserconsolecommands = ""
 
         strlabpath = ""
         ' With frm_load_labs set, FormClosing no longer deletes the common application data
@@ -1273,11 +1274,11 @@ Public Class frmlabs
             ' before it.
             If strlabpath = "" Then
 
+                Me.TopMost = False
                 MsgBox("Demo version doesn't support this lab")
 
                 View_LabManual()
 
-                Me.TopMost = False
                 gintlabind = 0
 
             Else
@@ -1323,6 +1324,7 @@ Public Class frmlabs
                 prompt = ">"
                 cli_prompt = user_host & prompt
                 mode = "om"
+                cmd_banner = ""
 
                 MsgBox("Lab has been loaded successfully to the simulator", MsgBoxStyle.Information)
 

@@ -221,6 +221,7 @@ Public Class frmnetsimmain
             Exit Sub
         Else
             StartPosition = FormStartPosition.Manual
+            WindowState = FormWindowState.Normal
             Left = reg_left : Top = reg_top : Width = reg_width : Height = reg_height
         End If
     End Sub

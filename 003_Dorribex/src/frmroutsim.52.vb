@@ -189,7 +189,8 @@ up:         tmp1 = Split(tmp, " ")
             ' prompt.
             txtconsole.SelectedText = txtconsole.Text & vbCrLf & cli_prompt
             txtconsole.Focus()
-            strconsoleres1 = ""
+            ' A resumed lab's answered commands (lastattempted_configfile) count as typed here.
+            strconsoleres1 = strtmpuserconsolecommands
         End If
     End Sub
     Private Function check_labattempted_completed() As Boolean

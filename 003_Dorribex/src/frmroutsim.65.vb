@@ -77,6 +77,7 @@ Partial Public Class frmroutsim
         gintlabcomplete = 0
         gblnlabsuccess = False
         intlabattemptedcnt = 0
+        strtmpuserconsolecommands = ""
         proctoset_defvalues_labprogresstext()
         frm_load_labs = True
         proctoset_txtcontents()

@@ -72,12 +72,14 @@ Public Class LabTests
     Public Sub LoadedLabCountsTypedStepsAndResumesAfterTheConsoleIsReopened()
         Dim labs As frmlabs = Nothing
         Dim console = OpenConsoleAndLabs(labs)
+        TypeKeys(console.txtconsole, vbCr & "configure" & vbCr)
         Dim seen = WithDialogs(Sub() ClickNode(labs, labs.trlabexercise.Nodes(0).Nodes(0), MouseButtons.Left), Press(Function(d) d.butloadlab))
         Assert.Equal({"Lab has been loaded successfully to the simulator"}, seen)
         Activate(console)
         Assert.Equal("0/2", StepCounter(console))
         TypeKeys(console.txtconsole, "show interfaces terse" & vbCr)
         Assert.Equal("1/2", StepCounter(console))
+        Assert.DoesNotContain("[edit]", console.txtconsole.Text)
         console.Close()
         Assert.Equal("1,True,False,lab1_temp_1.jcf", Rows("select labind, last_attempted, lab_completed, lab_conf_filename from Lab_DemoExercises where labind=1"))
 
@@ -88,6 +90,9 @@ Public Class LabTests
         Assert.Equal("1/2", StepCounter(console))
         Assert.EndsWith("\labs\lab1.tbl", modsim.strjfilepath)
         Assert.StartsWith("user@R1>show interfaces terse" & vbCrLf, modsim.strtmpuserconsolecommands)
+        TypeKeys(console.txtconsole, "ping 10.0.0.2" & vbCr)
+        Assert.Equal("2/2", StepCounter(console))
+        Assert.Equal("True,True", Rows("select e.lab_completed, a.labsuccess from Lab_DemoExercises e, Lab_DemoAnswers a where e.labind=1 and a.labind=1"))
     End Sub
 
     <Fact>
@@ -95,7 +100,13 @@ Public Class LabTests
         Dim labs As frmlabs = Nothing
         Dim console = OpenConsoleAndLabs(labs)
         ClickNode(labs, labs.trlabexercise.Nodes(1).Nodes(0), MouseButtons.Right)
-        Assert.Equal({"Demo version doesn't support this lab"}, WithDialogs(Sub() labs.mnuloadlab.PerformClick()))
+        Dim listOnTop As Boolean
+        Dim seen = WithDialogs(Sub() labs.mnuloadlab.PerformClick(), New Func(Of DialogResult)(Function()
+                                                                                                   listOnTop = labs.TopMost
+                                                                                                   Return DialogResult.OK
+                                                                                               End Function))
+        Assert.Equal({"Demo version doesn't support this lab"}, seen)
+        Assert.False(listOnTop)
         Assert.Equal(0, modsim.gintlabind)
     End Sub
 
@@ -134,6 +145,8 @@ Public Class LabTests
         Assert.EndsWith("user@R1>", console.txtconsole.Text)
         Assert.Equal("False,True,NA,False", Rows("select e.last_attempted, e.lab_reset, e.lab_conf_filename, c.userans from Lab_DemoExercises e, LabDemoConsole_Answers c where e.labind=1 and c.labind=1 and c.command='show interfaces terse'"))
         Assert.False(File.Exists(Path.Combine(AppDir, "user_conf", "lab1_temp_1.jcf")))
+        TypeKeys(console.txtconsole, "ping 10.0.0.2" & vbCr)
+        Assert.Equal("1/2", StepCounter(console))
 
         ClickNode(labs, lab1, MouseButtons.Right)
         labs.mnubookmarklab.PerformClick()

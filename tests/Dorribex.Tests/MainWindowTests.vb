@@ -39,7 +39,7 @@ Public Class MainWindowTests
                                            shown = True
                                            conopen = modsim.con.State = Data.ConnectionState.Open
                                            main.WindowState = FormWindowState.Normal
-                                           main.Location = New Drawing.Point(40, 30)
+                                           main.Bounds = New Drawing.Rectangle(40, 30, 900, 700)
                                            main.Close()
                                        End If
                                    End Sub
@@ -51,8 +51,12 @@ Public Class MainWindowTests
         End Try
         Assert.True(shown)
         Assert.True(conopen)
-        Dim again = ShowMain()
-        Assert.Equal(New Drawing.Point(40, 30), again.Location)
+        Dim again As New frmnetsimmain
+        Dim state As FormWindowState
+        ' The state as the start leaves it, read before the window is shown (plain Xvfb maximizes nothing).
+        AddHandler again.Load, Sub() state = again.WindowState
+        again.Show()
+        Assert.Equal({FormWindowState.Normal, New Drawing.Rectangle(40, 30, 900, 700)}, {state, again.Bounds})
         again.Dispose()
     End Sub
 
@@ -88,7 +92,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub GuiSimulatorMarkerHoldsTheMainWindowUntilItsNextStart()
+    Public Sub GuiSimulatorMarkerHoldsTheMainWindowUntilTheSimulatorCloses()
         Dim main = ShowMain()
         Dim marker = Path.Combine(AppDir, "labs", "junipernetsimgui.txt")
         main.butopennetsimgui.PerformClick()
@@ -104,8 +108,10 @@ Public Class MainWindowTests
                                End Sub)
         Assert.Equal({"Juniper GNC is opened", "Juniper GNC is already opened", "Juniper GNC is opened, close it to run network designer",
                       "Juniper GNC is opened , close it to open the manual", "Close any other open windows before closing the main window"}, seen)
-        gui.Dispose()
+        gui.Close()
+        Assert.False(File.Exists(marker))
         main.Dispose()
+        File.WriteAllText(marker, "")
         ShowMain().Dispose()
         Assert.False(File.Exists(marker))
     End Sub

@@ -62,9 +62,10 @@ Public Module TestSupport
 
     ''' <summary>
     ''' Runs action while answering the modal dialogs it opens, in order: a DialogResult answers a
-    ''' message box, a String fills an input box and accepts it, an Action(Of Form) handles any
-    ''' other modal form (it must close it). Dialogs past the given answers are accepted as they
-    ''' are. Returns the texts of the message and input boxes seen.
+    ''' message box (a Func(Of DialogResult) gives it, called while the box is open), a String fills
+    ''' an input box and accepts it, an Action(Of Form) handles any other modal form (it must close
+    ''' it). Dialogs past the given answers are accepted as they are. Returns the texts of the
+    ''' message and input boxes seen.
     ''' </summary>
     Public Function WithDialogs(ByVal action As Action, ByVal ParamArray answers() As Object) As List(Of String)
         Dim seen As New List(Of String)
@@ -78,6 +79,7 @@ Public Module TestSupport
                                        Dim answer As Object = If(pending.Count > 0, pending.Dequeue(), Nothing)
                                        If f.GetType().Name = "MessageBoxForm" Then
                                            seen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                           If TypeOf answer Is Func(Of DialogResult) Then answer = CType(answer, Func(Of DialogResult))()
                                            f.DialogResult = If(TypeOf answer Is DialogResult, CType(answer, DialogResult), DialogResult.OK)
                                        ElseIf f.GetType() Is GetType(Form) Then
                                            ' Interaction.InputBox: a plain form with a prompt, a text box and OK.
