@@ -15,6 +15,9 @@ Public Class frmexnetsim
             ' argument. (Path.Combine: under Mono the program's .config is not found by a "\" path.)
             Dim process1 As New ProcessStartInfo(IO.Path.Combine(My.Application.Info.DirectoryPath, "Juniper-Demo.exe"), "jncia")
             Me.Hide()
+            ' Mono takes the window off the screen only from the message loop, which the wait
+            ' below holds up.
+            Application.DoEvents()
             task.StartInfo = process1
             task.Start()
             ' This blocks the UI thread until the simulator exits, and this form stays hidden

@@ -96,22 +96,35 @@ Public Class ExamTests
         Assert.True(Application.OpenForms.OfType(Of frmexnetsim)().Single().Visible)
     End Sub
 
+    ''' <summary>Whether the X server shows the window, asked on a connection of its own.</summary>
+    Private Shared Function Mapped(ByVal handle As IntPtr) As Boolean
+        Dim x11 As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        Dim display As Object = x11.GetMethod("XOpenDisplay", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {IntPtr.Zero})
+        Dim args As Object() = {display, handle, Activator.CreateInstance(GetType(Form).Assembly.GetType("System.Windows.Forms.XWindowAttributes"))}
+        x11.GetMethod("XGetWindowAttributes", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
+        x11.GetMethod("XCloseDisplay", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {display})
+        Return CInt(args(2).GetType().GetField("map_state", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(args(2))) = 2
+    End Function
+
     <Fact>
-    Public Sub NetworkSimulatorStartsTheSimulatorBesideTheLauncherAndShowsTheLauncherAgain()
+    Public Sub NetworkSimulatorStartsTheSimulatorBesideTheHiddenLauncherAndShowsTheLauncherAgain()
         Dim launch As New frmexnetsim
         launch.Show()
+        Dim handle = launch.Handle
         Dim started As String = Nothing
-        ' The launcher waits for the simulator; this ends it once it runs.
+        Dim shownMeanwhile As Boolean = True
+        ' The launcher waits for the simulator, a child of this process; this ends it once it runs.
         Dim watcher = Threading.Tasks.Task.Run(Sub()
                                                    Dim deadline = Now.AddSeconds(60)
                                                    Do While started Is Nothing And Now < deadline
                                                        For Each proc In Directory.GetDirectories("/proc").Where(Function(d) Path.GetFileName(d).All(AddressOf Char.IsDigit))
                                                            Try
-                                                               Dim cmdline = File.ReadAllText(proc & "/cmdline").Replace(vbNullChar, " ")
-                                                               If cmdline.Contains("Juniper-Demo.exe") Then
+                                                               If File.ReadAllText(proc & "/stat").Split(")"c).Last().Split(" "c)(2) = CStr(Process.GetCurrentProcess().Id) Then
                                                                    Threading.Thread.Sleep(2000)
+                                                                   shownMeanwhile = Mapped(handle)
+                                                                   started = File.ReadAllText(proc & "/cmdline").Replace(vbNullChar, " ")
                                                                    Process.GetProcessById(CInt(Path.GetFileName(proc))).Kill()
-                                                                   started = cmdline
+                                                                   Exit For
                                                                End If
                                                            Catch ex As Exception
                                                            End Try
@@ -120,6 +133,7 @@ Public Class ExamTests
                                                End Sub)
         launch.butnext.PerformClick()
         Assert.Contains("Juniper-Demo.exe jncia", started)
+        Assert.False(shownMeanwhile)
         Assert.True(launch.Visible)
     End Sub
 
