@@ -229,24 +229,21 @@ Public Class frmsimlet
     ''' chktestsim.
     ''' </summary>
     Private Sub checkfor_testletansformultipletypeques_colorchange()
-        Dim cmdtestsimuans As New OleDbCommand("select * from Testlet_ScAns where Qid=" & gintqid & " and SubQid = " & simsubqid & " order by AnsId ", con)
+        Dim cmdtestsimuans As New OleDbCommand("select * from Simlet_Ans where Qid=" & gintqid & " and SubQid = " & simsubqid & " order by AnsId ", con)
         Dim drtestsimuans As OleDbDataReader = cmdtestsimuans.ExecuteReader
         Dim i As Integer
         While drtestsimuans.Read
-            Dim cmcheckansmarked As New OleDbCommand("select AnsSel from Testlet_ScAns where Qid=" & gintqid & " and SubQid=" & simsubqid & " and AnsId=? and AnsSel<>0", con)
+            Dim cmcheckansmarked As New OleDbCommand("select AnsSel from Simlet_Ans where Qid=" & gintqid & " and SubQid=" & simsubqid & " and AnsId=? and AnsSel<>0", con)
             cmcheckansmarked.Parameters.AddWithValue("?", drtestsimuans(0))
             Dim drcheckansmarked As OleDbDataReader = cmcheckansmarked.ExecuteReader
             If drcheckansmarked.HasRows Then
                 drcheckansmarked.Read()
-                Dim cmcorrectans As New OleDbCommand("select AnsId from Testlet_ScAns where Qid=" & gintqid & " and SubQid=" & simsubqid & " and CorrectAns=Yes order by AnsId", con)
-                Dim drcorrectans As OleDbDataReader = cmcorrectans.ExecuteReader
-                drcorrectans.Read()
-                If drcorrectans(0) <> drcheckansmarked(0) Then
+                ' Several options may be correct, so each pick follows its own option's CorrectAns.
+                If drtestsimuans("CorrectAns") <> True Then
                     chktestsim(i).BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(106, Byte), Integer), CType(CType(106, Byte), Integer))
                 Else
                     chktestsim(i).BackColor = Color.PaleGreen
                 End If
-                drcorrectans.Close()
             End If
             drcheckansmarked.Close()
             i = i + 1

@@ -313,6 +313,19 @@ Public Class ExamTests
     End Sub
 
     <Fact>
+    Public Sub SimletResultColoursEachMultipleAnswerPickByItsOwnCorrectness()
+        Dim simlet = Open(Of frmsimlet)(4)
+        Dim boxes = Options(Of CheckBox)(simlet)
+        boxes(0).Checked = True
+        boxes(2).Checked = True
+        simlet.butclose.PerformClick()
+        modexam.gblnResOpen = True
+        simlet = Open(Of frmsimlet)(4)
+        Dim red = Drawing.Color.FromArgb(255, 106, 106).ToArgb()
+        Assert.Equal({red, Drawing.Color.PaleGreen.ToArgb(), Drawing.Color.PaleGreen.ToArgb()}, Options(Of CheckBox)(simlet).Select(Function(b) b.BackColor.ToArgb()))
+    End Sub
+
+    <Fact>
     Public Sub ExhibitQuestionShowsItsPictureCentred()
         Dim exhibit = Open(Of frmexhibit)(5)
         Assert.Equal(New Drawing.Size(447, 325), exhibit.picexhibit.Size)

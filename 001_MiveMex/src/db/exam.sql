@@ -1,8 +1,7 @@
 -- Schema and data of exam.mdb, the exam windows' database, as SQLite (the build turns this script into
 -- the file beside MiveMex.exe). Text compares without case as in Jet; BIT is the yes/no type. "NA" is
 -- the code's marker for no value. Simulator_commands is read by ordinal: Command, DevName and CmdPmt
--- must be columns 1 to 3. Simlet_Ans (and Testlet_ScAns, which the review colouring of multiple-answer
--- sub-questions reads) must have AnsId and the option text as columns 0 and 1.
+-- must be columns 1 to 3. Simlet_Ans must have AnsId and the option text as columns 0 and 1.
 
 CREATE TABLE Questions (QId INT, Expln TEXT COLLATE NOCASE, ExhibitPath TEXT COLLATE NOCASE);
 CREATE TABLE QuestIds (Qid INT, Attempted BIT DEFAULT 0);
@@ -13,7 +12,6 @@ CREATE TABLE Simulator_commands ([Index] INT, Command TEXT COLLATE NOCASE, DevNa
 CREATE TABLE Simlet_Mqus (Qid INT, QName TEXT COLLATE NOCASE, Exp_Conf TEXT COLLATE NOCASE, noofqus INT);
 CREATE TABLE Simlet_SubQus (Qid INT, SubQid INT, SubQname TEXT COLLATE NOCASE, SQtype TEXT COLLATE NOCASE, score INT DEFAULT 0);
 CREATE TABLE Simlet_Ans (AnsId INT, AnsText TEXT COLLATE NOCASE, Qid INT, SubQid INT, CorrectAns BIT DEFAULT 0, AnsSel INT DEFAULT 0);
-CREATE TABLE Testlet_ScAns (AnsId INT, AnsText TEXT COLLATE NOCASE, Qid INT, SubQid INT, CorrectAns BIT DEFAULT 0, AnsSel INT DEFAULT 0);
 CREATE TABLE tblhtmlfilepath (Qid INT, htmlfilepath TEXT COLLATE NOCASE);
 
 -- 1 and 2: router simulations on the exported labs in exp_conf; 3 and 4: simlets on the saved
