@@ -288,7 +288,7 @@ Partial Class frmsimlet
         '
         'lblsimletques
         '
-        Me.lblsimletques.AutoSize = True
+        Me.lblsimletques.AutoSize = False
         Me.lblsimletques.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblsimletques.Location = New System.Drawing.Point(13, 40)
         Me.lblsimletques.Name = "lblsimletques"

@@ -80,6 +80,7 @@ Public Class frmsimlet
             lbltestsimsubques.MaximumSize = New Size(panelansoption.Width - 50, 0)
         End If
         lblsimletques.MaximumSize = New Size(panelsimletinstr.Width - 30, 0)
+        lblsimletques.Size = lblsimletques.GetPreferredSize(lblsimletques.MaximumSize)
         If simsubqtyp = "S" Then
             For i = 0 To UBound(rdotestsim)
                 If i = 0 Then
@@ -387,6 +388,7 @@ Public Class frmsimlet
         lblsimletques.Font = New Font("Microsoft Sans Serif", Gintfontsize, FontStyle.Regular)
         lblsimlet.Font = New Font("Microsoft Sans Serif", gintfontsize, FontStyle.Bold)
         lblsimletques.MaximumSize = New Size(panelsimletinstr.Width - 30, 0)
+        lblsimletques.Size = lblsimletques.GetPreferredSize(lblsimletques.MaximumSize)
     End Sub
 
     ''' <summary>

@@ -164,7 +164,7 @@ Partial Class frmsimulator
         '
         'lblsimuques
         '
-        Me.lblsimuques.AutoSize = True
+        Me.lblsimuques.AutoSize = False
         Me.lblsimuques.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblsimuques.Location = New System.Drawing.Point(8, 13)
         Me.lblsimuques.Name = "lblsimuques"
@@ -186,7 +186,7 @@ Partial Class frmsimulator
         '
         'lblsimuinstr
         '
-        Me.lblsimuinstr.AutoSize = True
+        Me.lblsimuinstr.AutoSize = False
         Me.lblsimuinstr.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblsimuinstr.Location = New System.Drawing.Point(8, 38)
         Me.lblsimuinstr.Name = "lblsimuinstr"

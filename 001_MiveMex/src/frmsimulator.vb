@@ -42,15 +42,17 @@ Public Class frmsimulator
         MyBase.WndProc(m)
     End Sub
     ''' <summary>
-    ''' Returns both panels to the top. It caps label width so the AutoSize labels wrap inside their
-    ''' panels; a height of 0 means no height limit.
+    ''' Returns both panels to the top. It caps label width and sizes the labels to their text
+    ''' wrapped at that width, so they wrap inside their panels; a height of 0 means no height limit.
     ''' </summary>
     Private Sub setformcontrolsfor_windowstatechange()
 
         panelsimuques.VerticalScroll.Value = 0
         panelsimdes.VerticalScroll.Value = 0
         lblsimuques.MaximumSize = New Size(panelsimuques.Width - 50, 0)
+        lblsimuques.Size = lblsimuques.GetPreferredSize(lblsimuques.MaximumSize)
         lblsimuinstr.MaximumSize = New Size(panelsimdes.Width - 20, 0)
+        lblsimuinstr.Size = lblsimuinstr.GetPreferredSize(lblsimuinstr.MaximumSize)
     End Sub
 
     Private Sub frmsimulator_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -162,6 +164,7 @@ Public Class frmsimulator
         lblsimuinstr.Text = "The task involves router simulations.The functionality of this simulation may not match the functionality of the actual routers, but you will be able to complete all the tasks with available commands. All necessary commands are available from privileged mode. At the top of the window is the problem statement.The problem statement gives you task to perform and information you need to solve the problem.A vertical scrolbar is to the right of the problem statement window. The problem statement window visble at all times."
         lblsimuinstr.Font = New Font("Microsoft Sans Serif", gintfontsize, FontStyle.Regular)
         lblsimuinstr.MaximumSize = New Size(panelsimdes.Width - 20, 0)
+        lblsimuinstr.Size = lblsimuinstr.GetPreferredSize(lblsimuinstr.MaximumSize)
     End Sub
     Private Sub populate_simuques()
         lblsimqid.Text = gintqid
@@ -190,6 +193,7 @@ Public Class frmsimulator
 
         lblsimuques.Font = New Font("Microsoft Sans Serif", gintfontsize, FontStyle.Regular)
         lblsimuques.MaximumSize = New Size(panelsimuques.Width - 50, 0)
+        lblsimuques.Size = lblsimuques.GetPreferredSize(lblsimuques.MaximumSize)
         readerconf.Close() 'explicitly close the datareader
     End Sub
 
@@ -525,7 +529,7 @@ Public Class frmsimulator
             Exit Sub
         End If
         fr.Close()
-        ' Only review modes keep the text, so show_simulatorcorans can show it above the heading.
+        ' Only review modes keep the text, so show_simuquesans can show it above the heading.
         If gblnrevbutclk = True Or gblnResOpen = True Then
             strrevtmp = texstr
         Else

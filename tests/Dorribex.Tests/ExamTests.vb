@@ -326,6 +326,15 @@ Public Class ExamTests
     End Sub
 
     <Fact>
+    Public Sub InstructionLabelsAreTallEnoughForAllTheirWrappedLines()
+        Dim sim = Open(Of frmsimulator)(1)
+        Dim simlet = Open(Of frmsimlet)(3)
+        For Each label In {sim.lblsimuinstr, simlet.lblsimletques}
+            Assert.InRange(label.Height, label.GetPreferredSize(New Drawing.Size(label.Width, 0)).Height, Integer.MaxValue)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ExhibitQuestionShowsItsPictureCentred()
         Dim exhibit = Open(Of frmexhibit)(5)
         Assert.Equal(New Drawing.Size(447, 325), exhibit.picexhibit.Size)
