@@ -409,7 +409,6 @@ Partial Public Class frmnetdes
     End Function
 
     Private Sub condfor_selected_device_routerswitchpc()
-        Dim iv As frmIPassign = New frmIPassign
         Dim pos, psx As Integer
         Dim bl As Boolean
         condfor_hostname()
@@ -433,7 +432,9 @@ Partial Public Class frmnetdes
             End If
 
             ' The dialog is modal, so the position is stored only after it closes.
+            Dim iv As frmIPassign = New frmIPassign
             iv.ShowDialog()
+            iv.Dispose()
             booldoinvoke = False
             picnetwork.Invalidate()
 

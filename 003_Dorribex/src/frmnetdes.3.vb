@@ -141,13 +141,16 @@ Partial Public Class frmnetdes
                 If (drag_device_cat = "J2320" Or drag_device_cat = "J2350" Or drag_device_cat = "J4350" Or drag_device_cat = "J6350" Or drag_device_cat = "M7i" Or drag_device_cat = "SRX210" Or drag_device_cat = "SRX220" Or drag_device_cat = "SRX240") Then
                     Dim scfrm As frmslotsel = New frmslotsel()
                     scfrm.ShowDialog()
+                    scfrm.Dispose()
                 ElseIf (drag_device_cat = "SRX550" Or drag_device_cat = "SRX650") Then
 
                     Dim scfrm1 As frmslotsel1 = New frmslotsel1
                     scfrm1.ShowDialog()
+                    scfrm1.Dispose()
                 ElseIf (drag_device_cat = "M10i") Then
                     Dim scfrm2 As frmfpcselect = New frmfpcselect
                     scfrm2.ShowDialog()
+                    scfrm2.Dispose()
                 End If
             End If
         End If
@@ -450,6 +453,7 @@ Partial Public Class frmnetdes
                 picnetwork.Invalidate()
                 picnetwork.Refresh()
                 intform.ShowDialog()
+                intform.Dispose()
                 ' concancel is cleared here so that a later pick does not start cancelled.
                 If concancel = True Then
                     booldoinvoke = False

@@ -527,6 +527,7 @@ Partial Public Class frmnetdes
                         picnetwork.Invalidate()
                         picnetwork.Refresh()
                         f.ShowDialog()
+                        f.Dispose()
 
                     End If
                     Exit For

@@ -324,6 +324,8 @@ Partial Public Class frmnetdes
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+        fnt.Dispose()
+        b.Dispose()
     End Sub
     Private Sub proctoenable_picboxscrollbar()
         Dim i As Integer
@@ -346,6 +348,7 @@ Partial Public Class frmnetdes
     Private Sub mnuconfdev_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuconfdev.Click
         Dim frmipa As New frmIPassign
         frmipa.ShowDialog()
+        frmipa.Dispose()
 
     End Sub
     Private Sub mnudevprop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnudevprop.Click
@@ -360,11 +363,13 @@ Partial Public Class frmnetdes
     Private Sub showdevprop()
         Dim fdevstats As New frmdevicestats
         fdevstats.ShowDialog()
+        fdevstats.Dispose()
     End Sub
 
     Private Sub mnuremcon_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuremcon.Click
         Dim f As New frmremcon
         f.ShowDialog()
+        f.Dispose()
         booldoinvoke = False
         picnetwork.Invalidate()
         picnetwork.Refresh()

@@ -192,6 +192,7 @@ a:
     Private Sub picdevmodel_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picdevmodel.DoubleClick
         Dim frmresize As New frmimageresize(strdevmodelimgpath, strdevmodeldescription)
         frmresize.ShowDialog()
+        frmresize.Dispose()
     End Sub
 
     Private Sub buthide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buthide.Click

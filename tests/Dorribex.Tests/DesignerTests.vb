@@ -302,6 +302,41 @@ Public Class DesignerTests
         main.Dispose()
     End Sub
 
+    ' A dialog left undisposed is finalized later, and Mono's finalizer then lays out the dialog
+    ' that owns its message box, from the finalizer thread: the process dies once a font of that
+    ' layout was finalized first. So every dialog a drop shows must be disposed once it closes.
+    <Fact>
+    Public Sub ADozenDropsLeaveNoDesignerDialogToTheFinalizer()
+        Dim main As New frmnetsimmain
+        main.Show()
+        main.butnetworkdes.PerformClick()
+        Dim f = Application.OpenForms.OfType(Of frmnetdes)().Single()
+        Dim shown As New List(Of Form)
+        Dim keep = Function(answer As Action(Of Form)) CType(Sub(d As Form)
+                                                                 shown.Add(d)
+                                                                 answer(d)
+                                                             End Sub, Action(Of Form))
+        ' Assign with empty fields: the dialog owns the message box it shows.
+        Dim assign = keep(Sub(d)
+                              WithDialogs(Sub() CType(d, frmIPassign).cmdipassign.PerformClick())
+                              CloseIPassign(d)
+                          End Sub)
+        Dim cards = {"2-port Synchronous Serial PIM", "1-port Synchronous Serial PIM", "2-port Sonet PIC"}
+        For i = 0 To 11
+            Dim m = i Mod 6, y = 60 + 100 * (i \ 6)
+            Dim answers As New List(Of Object) From {If(i = 6, "r1", Nothing)}
+            If m < 3 Then answers.Add(keep(Slot(cards(m))))
+            answers.Add(assign)
+            WithDialogs(Sub() Drop(f, {"J2350", "SRX550", "M10i", "EX2200-24T-4G", "PC", "PC"}(m), 60 + 80 * m, y), answers.ToArray())
+        Next
+        Finish(f, True)
+        Assert.Equal(11, Rows("select hostname from hostnames").Count)
+        Assert.Equal(16, shown.Count)
+        Assert.All(shown, Sub(d) Assert.True(d.IsDisposed))
+        f.cmdcancel.PerformClick()
+        main.Dispose()
+    End Sub
+
     <Fact>
     Public Sub IPv4PropertiesOkSavesATypedAddressOnceItIsValid()
         Rows("delete from dev_names")
