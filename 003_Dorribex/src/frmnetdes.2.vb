@@ -130,9 +130,13 @@ Partial Public Class frmnetdes
     ''' </summary>
     Private Sub frmnetdes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If blncancelclk = False And picedit = True And mnusave_file = False Then
-            If MsgBox("Do you want to save the network", vbYesNoCancel + vbQuestion, "Save the Network?") = vbYes Then
-                procto_quitwithsaving()
-            End If
+            Select Case MsgBox("Do you want to save the network", vbYesNoCancel + vbQuestion, "Save the Network?")
+                Case vbYes
+                    procto_quitwithsaving()
+                Case vbCancel
+                    e.Cancel = True
+                    Exit Sub
+            End Select
         End If
         If WindowState = FormWindowState.Maximized Then
             SaveSetting("Juniper", "frmnetdes", "Max", 2)

@@ -302,6 +302,21 @@ Public Class DesignerTests
         main.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub CancelInTheSavePromptKeepsTheDesignerOpen()
+        Dim main As New frmnetsimmain
+        main.Show()
+        main.butnetworkdes.PerformClick()
+        Dim f = Application.OpenForms.OfType(Of frmnetdes)().Single()
+        WithDialogs(Sub() Drop(f, "PC", 100, 100), Nothing, CloseIPassign)
+        Finish(f, True)
+        Assert.Equal({"Do you want to save the network"}, WithDialogs(Sub() f.cmdexit.PerformClick(), DialogResult.Cancel))
+        Assert.True(f.Visible)
+        Assert.True(modsim.gblnnetdes)
+        f.cmdcancel.PerformClick()
+        main.Dispose()
+    End Sub
+
     ' A dialog left undisposed is finalized later, and Mono's finalizer then lays out the dialog
     ' that owns its message box, from the finalizer thread: the process dies once a font of that
     ' layout was finalized first. So every dialog a drop shows must be disposed once it closes.
