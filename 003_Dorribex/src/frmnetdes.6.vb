@@ -73,6 +73,13 @@ Partial Public Class frmnetdes
                     ' the shifted Line1 slots.
                     cmd = New OleDbCommand("UPDATE IP_Info SET lineno = lineno - 1 where lineno > 0 and lineno > " & a, con)
                     cmd.ExecuteNonQuery()
+                    ' The line's two ends go the same way, as Remove Connection does for them.
+                    cmd = New OleDbCommand("delete * from linestart_endx where lineno = ?", con)
+                    cmd.Parameters.AddWithValue("@lineno", a)
+                    cmd.ExecuteNonQuery()
+                    cmd = New OleDbCommand("UPDATE linestart_endx SET lineno = lineno - 1 where lineno > ?", con)
+                    cmd.Parameters.AddWithValue("@lineno", a)
+                    cmd.ExecuteNonQuery()
                 End If
             End If
 

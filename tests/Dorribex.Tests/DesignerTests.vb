@@ -212,6 +212,21 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub RemovingADeviceClearsTheEndsOfItsLines()
+        Dim f = Linked()
+        WithDialogs(Sub()
+                        Drop(f, "Ethernet", 110, 110)
+                        Press(f, MouseButtons.Left, 310, 110)
+                    End Sub, Pick("ge-0/0/0"), Pick("ge-0/0/0"))
+        WithDialogs(Sub()
+                        Press(f, MouseButtons.Right, 305, 105)
+                        f.mnuremdev.PerformClick()
+                    End Sub, DialogResult.Yes)
+        Assert.Empty(Rows("select * from linestart_endx"))
+        Finish(f)
+    End Sub
+
+    <Fact>
     Public Sub ClickedDeviceShowsItsModelAndEnlargedPicture()
         Dim f = Routers()
         Press(f, MouseButtons.Left, 305, 105)
