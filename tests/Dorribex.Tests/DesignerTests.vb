@@ -212,6 +212,21 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub RemovingADeviceClearsTheEndsOfItsLines()
+        Dim f = Linked()
+        WithDialogs(Sub()
+                        Drop(f, "Ethernet", 110, 110)
+                        Press(f, MouseButtons.Left, 310, 110)
+                    End Sub, Pick("ge-0/0/0"), Pick("ge-0/0/0"))
+        WithDialogs(Sub()
+                        Press(f, MouseButtons.Right, 305, 105)
+                        f.mnuremdev.PerformClick()
+                    End Sub, DialogResult.Yes)
+        Assert.Empty(Rows("select * from linestart_endx"))
+        Finish(f)
+    End Sub
+
+    <Fact>
     Public Sub ClickedDeviceShowsItsModelAndEnlargedPicture()
         Dim f = Routers()
         Press(f, MouseButtons.Left, 305, 105)
@@ -299,6 +314,56 @@ Public Class DesignerTests
         Finish(f, True)
         Assert.Empty(WithDialogs(Sub() f.cmdcancel.PerformClick()))
         Assert.False(modsim.gblnnetdes)
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub CancelInTheSavePromptKeepsTheDesignerOpen()
+        Dim main As New frmnetsimmain
+        main.Show()
+        main.butnetworkdes.PerformClick()
+        Dim f = Application.OpenForms.OfType(Of frmnetdes)().Single()
+        WithDialogs(Sub() Drop(f, "PC", 100, 100), Nothing, CloseIPassign)
+        Finish(f, True)
+        Assert.Equal({"Do you want to save the network"}, WithDialogs(Sub() f.cmdexit.PerformClick(), DialogResult.Cancel))
+        Assert.True(f.Visible)
+        Assert.True(modsim.gblnnetdes)
+        f.cmdcancel.PerformClick()
+        main.Dispose()
+    End Sub
+
+    ' A dialog left undisposed is finalized later, and Mono's finalizer then lays out the dialog
+    ' that owns its message box, from the finalizer thread: the process dies once a font of that
+    ' layout was finalized first. So every dialog a drop shows must be disposed once it closes.
+    <Fact>
+    Public Sub ADozenDropsLeaveNoDesignerDialogToTheFinalizer()
+        Dim main As New frmnetsimmain
+        main.Show()
+        main.butnetworkdes.PerformClick()
+        Dim f = Application.OpenForms.OfType(Of frmnetdes)().Single()
+        Dim shown As New List(Of Form)
+        Dim keep = Function(answer As Action(Of Form)) CType(Sub(d As Form)
+                                                                 shown.Add(d)
+                                                                 answer(d)
+                                                             End Sub, Action(Of Form))
+        ' Assign with empty fields: the dialog owns the message box it shows.
+        Dim assign = keep(Sub(d)
+                              WithDialogs(Sub() CType(d, frmIPassign).cmdipassign.PerformClick())
+                              CloseIPassign(d)
+                          End Sub)
+        Dim cards = {"2-port Synchronous Serial PIM", "1-port Synchronous Serial PIM", "2-port Sonet PIC"}
+        For i = 0 To 11
+            Dim m = i Mod 6, y = 60 + 100 * (i \ 6)
+            Dim answers As New List(Of Object) From {If(i = 6, "r1", Nothing)}
+            If m < 3 Then answers.Add(keep(Slot(cards(m))))
+            answers.Add(assign)
+            WithDialogs(Sub() Drop(f, {"J2350", "SRX550", "M10i", "EX2200-24T-4G", "PC", "PC"}(m), 60 + 80 * m, y), answers.ToArray())
+        Next
+        Finish(f, True)
+        Assert.Equal(11, Rows("select hostname from hostnames").Count)
+        Assert.Equal(16, shown.Count)
+        Assert.All(shown, Sub(d) Assert.True(d.IsDisposed))
+        f.cmdcancel.PerformClick()
         main.Dispose()
     End Sub
 
