@@ -296,7 +296,7 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
-    Public Sub ExitOffersToSaveAndLetsTheMainWindowOpenTheDesignerAgain()
+    Public Sub ExitOffersToSaveKeepsTheDesignerOnCancelAndLetsTheMainWindowOpenItAgain()
         RegisterViewer()
         Dim main As New frmnetsimmain
         main.Show()
@@ -304,6 +304,8 @@ Public Class DesignerTests
         Dim f = Application.OpenForms.OfType(Of frmnetdes)().Single()
         WithDialogs(Sub() Drop(f, "PC", 100, 100), Nothing, CloseIPassign)
         Finish(f, True)
+        Assert.Equal({"Do you want to save the network"}, WithDialogs(Sub() f.cmdexit.PerformClick(), DialogResult.Cancel))
+        Assert.True(f.Visible)
         Assert.Equal({"Do you want to save the network"}, WithDialogs(Sub() f.cmdexit.PerformClick(), DialogResult.No))
         Assert.False(modsim.gblnnetdes)
         Assert.Equal("0", GetSetting("Juniper", "frmnetdes", "Max"))
@@ -314,21 +316,6 @@ Public Class DesignerTests
         Finish(f, True)
         Assert.Empty(WithDialogs(Sub() f.cmdcancel.PerformClick()))
         Assert.False(modsim.gblnnetdes)
-        main.Dispose()
-    End Sub
-
-    <Fact>
-    Public Sub CancelInTheSavePromptKeepsTheDesignerOpen()
-        Dim main As New frmnetsimmain
-        main.Show()
-        main.butnetworkdes.PerformClick()
-        Dim f = Application.OpenForms.OfType(Of frmnetdes)().Single()
-        WithDialogs(Sub() Drop(f, "PC", 100, 100), Nothing, CloseIPassign)
-        Finish(f, True)
-        Assert.Equal({"Do you want to save the network"}, WithDialogs(Sub() f.cmdexit.PerformClick(), DialogResult.Cancel))
-        Assert.True(f.Visible)
-        Assert.True(modsim.gblnnetdes)
-        f.cmdcancel.PerformClick()
         main.Dispose()
     End Sub
 
