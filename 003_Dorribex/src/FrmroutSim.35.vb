@@ -341,6 +341,7 @@ Exit_point_2:
                 cmd_help = cmd_help & Space(40 - Len(ptr_cmd.Item("command"))) & ptr_cmd.Item("command_desc")
             End If
         Loop
+        ptr_cmd.Close()
         Return cmd_help
     End Function
     ''' <summary>
