@@ -157,6 +157,7 @@ Partial Public Class frmroutsim
                     cmd_help = check_nextlevelhelpcommand_forseclevel1(cmd_typed, nextlvl1, hrchy1)
                 ElseIf cn1("nextlevel") = False And UBound(cmd_typed_split) > 2 Then
                 End If
+                cn1.Close()
 
             End If
         ElseIf cnt1 = 1 Then
@@ -221,6 +222,7 @@ Partial Public Class frmroutsim
                     cmdindex(2) = cn4("cmd_index")
                     nextlvl2 = cn4("leaf_stmt")
                     check_help_commandinthirdlevel(cmd_typed, nextlvl2)
+                    Exit While
                 End If
             End If
         End While
