@@ -115,6 +115,7 @@ Partial Public Class frmIPassign
         If (lstintname.Items.Count > 0) Then
             If (lstintname.SelectedIndex > -1) Then
                 list_sel_index = lstintname.SelectedIndex
+                lblintname.Text = lstintname.Text
             Else
                 list_sel_index = 0
             End If

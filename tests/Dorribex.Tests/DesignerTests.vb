@@ -168,6 +168,25 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub AnInterfaceChosenWithTheArrowKeysGetsTheAddress()
+        Dim f = Routers()
+        WithDialogs(Sub()
+                        Press(f, MouseButtons.Right, 105, 105)
+                        f.mnuconfdev.PerformClick()
+                    End Sub, CType(Sub(d As Form)
+                                       Dim a = CType(d, frmIPassign)
+                                       PressKey(a.lstintname, Keys.Down)
+                                       PressKey(a.lstintname, Keys.Down)
+                                       a.txtipaddress.Text = "20.0.0.1"
+                                       a.txtmaskaddress.Text = "255.255.255.0"
+                                       a.cmdipassign.PerformClick()
+                                       a.cmdclose.PerformClick()
+                                   End Sub, Action(Of Form)))
+        Assert.Equal({"R1|ge-0/0/1|20.0.0.1"}, Rows("select hostname, mediatype, ipadd from IP_Info where ipadd <> 'UA'"))
+        Finish(f)
+    End Sub
+
+    <Fact>
     Public Sub ALinkJoinsTheChosenPortsAndShowsInTheProperties()
         Dim f = Linked()
         Assert.Equal({"R1|se-1/0/0|R2|se-1/0/0|1", "R2|se-1/0/0|R1|se-1/0/0|1"},
