@@ -11,6 +11,15 @@ Public Class frmNetdgm
     Dim blnselcloseclk As Boolean = False
     Dim strnetlabel As String
     Dim strnetdes As String
+    Shared curhand As Cursor
+    Private Function hand_cursor() As Cursor
+        If curhand Is Nothing Then
+            Using memStream As New System.IO.MemoryStream(My.Resources.Hand)
+                curhand = New Cursor(memStream)
+            End Using
+        End If
+        Return curhand
+    End Function
     Private Sub cboDevicelist_DropDownClosed(sender As Object, e As EventArgs)
 
     End Sub
@@ -261,8 +270,8 @@ Public Class frmNetdgm
         Dim xstr As String = strjfilepath
 
         If System.IO.File.Exists(xstr) Then
-            Dim fs As New System.IO.FileStream(xstr, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim sr As New System.IO.StreamReader(fs)
+            Using fs As New System.IO.FileStream(xstr, IO.FileMode.Open, IO.FileAccess.Read)
+            Using sr As New System.IO.StreamReader(fs)
 
             While (sr.Peek <> -1)
                 Dim reader As String
@@ -291,6 +300,7 @@ Public Class frmNetdgm
                 arr(l) = rdr.GetFieldType((l)).ToString()
             Next
             f_lst = Microsoft.VisualBasic.Left(f_lst, Len(f_lst) - 1)
+            rdr.Close()
             j = 0
             Dim fldvals As New System.Collections.Generic.List(Of Object)
             ' The old rows are removed only after the column list has been read, so the import
@@ -334,6 +344,8 @@ Public Class frmNetdgm
             End While
 
             sr.Close()
+            End Using
+            End Using
         End If
 
     End Sub
@@ -492,8 +504,7 @@ Public Class frmNetdgm
                 xdevw = rdr("CtlWidth")
 
                 If clickx >= xdevx And clickx <= xdevx + xdevw And clicky >= xdevy And clicky <= xdevy + xdevh Then
-                    Dim memStream As New System.IO.MemoryStream(My.Resources.Hand)
-                    picnetdgm.Cursor = New Cursor(memStream)
+                    picnetdgm.Cursor = hand_cursor()
                     Exit While
                 End If
                 ' Reset on every row that misses, so the cursor ends as the default unless a
@@ -517,8 +528,7 @@ Public Class frmNetdgm
             xdevx = rdr(2)
             xdevy = rdr(3)
             If clickx >= xdevx And clickx <= xdevx + 50 And clicky >= xdevy And clicky <= xdevy + 50 Then
-                Dim memStream As New System.IO.MemoryStream(My.Resources.Hand)
-                picnetdgm.Cursor = New Cursor(memStream)
+                picnetdgm.Cursor = hand_cursor()
                 Exit While
             End If
             picnetdgm.Cursor = Cursors.Default
