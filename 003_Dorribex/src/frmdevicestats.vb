@@ -22,6 +22,7 @@ Public Class frmdevicestats
         ' query.
         myCmd2.Parameters.AddWithValue("@hostname", modjunosnetdes.devicenet & "")
         Dim myReader As OleDbDataReader = myCmd2.ExecuteReader()
+        Try
         Do While myReader.Read()
             ' Each row adds exactly one item to all four lists, keeping them aligned by index.
             lstInterfaces.Items.Add(myReader(0))
@@ -30,7 +31,7 @@ Public Class frmdevicestats
             Else
                 lstIpAddress.Items.Add(myReader(1))
             End If
-            If (myReader(2) = "" Or myReader(1) = "UA") Then
+            If (myReader(2) = "" Or myReader(2) = "UA") Then
                 lstMaskAddress.Items.Add("unassigned")
             Else
                 lstMaskAddress.Items.Add(myReader(2))
@@ -40,6 +41,7 @@ Public Class frmdevicestats
             If (myReader(4) = True) Then
                 If (myReader(5) = "") Then
                     msg = "Please Click on the interface to view Subinterface details"
+                    msg1 = ""
                 Else
                     msg = myReader(5)
                     msg1 = myReader(6)
@@ -56,7 +58,10 @@ Public Class frmdevicestats
             
         Loop
 
-        myReader.Close()
+        Finally
+            myReader.Close()
+            myCmd2.Dispose()
+        End Try
        
     End Sub
 End Class
