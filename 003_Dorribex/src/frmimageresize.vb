@@ -8,6 +8,7 @@ Public Class frmimageresize
     Private strtemptext As String
     Private strtemptext1 As String
     Private imgOriginal As Image
+    Private imgZoomed As Image
     Private mousePB As Boolean
     ''' <summary>
     ''' The first argument is an image file name relative to the application folder; the second is
@@ -28,11 +29,18 @@ Public Class frmimageresize
     ''' size is a scale factor, not a pixel size: New Size(2, 2) turns a 300x200 image into 600x400.
     ''' </summary>
     Private Function PictureBoxZoom(ByVal img As Image, ByVal size As Size) As Image
-        Dim bm As New Bitmap(img, Convert.ToInt32(img.Width * size.Width), Convert.ToInt32(img.Height * size.Height))
-        Dim gr As Graphics = Graphics.FromImage(bm)
-        gr.InterpolationMode = InterpolationMode.HighQualityBicubic
+        Dim bm As New Bitmap(Convert.ToInt32(img.Width * size.Width), Convert.ToInt32(img.Height * size.Height))
+        Using gr As Graphics = Graphics.FromImage(bm)
+            gr.InterpolationMode = InterpolationMode.HighQualityBicubic
+            gr.DrawImage(img, 0, 0, bm.Width, bm.Height)
+        End Using
         Return bm
     End Function
+    Private Sub ShowZoomed(ByVal zoomed As Image)
+        picBox.Image = zoomed
+        If imgZoomed IsNot Nothing Then imgZoomed.Dispose()
+        imgZoomed = zoomed
+    End Sub
     Private Sub frmimageresize_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Keys.Add and Keys.Subtract are the keypad plus and minus, and only Ctrl with no other
         ' modifier counts. Zoom only works while the pointer is over the picture or its panel.
@@ -40,11 +48,11 @@ Public Class frmimageresize
             picBox.BackgroundImageLayout = ImageLayout.Stretch
             ' Scaling always starts from imgOriginal, so repeated Ctrl+Plus stays at 2x and
             ' Ctrl+Minus returns to 1x.
-            picBox.Image = PictureBoxZoom(imgOriginal, New Size(2, 2))
+            ShowZoomed(PictureBoxZoom(imgOriginal, New Size(2, 2)))
         ElseIf mousePB = True And e.KeyCode = Keys.Subtract And e.Modifiers = Keys.Control Then
             picBox.SizeMode = PictureBoxSizeMode.AutoSize
             picBox.BackgroundImageLayout = ImageLayout.None
-            picBox.Image = PictureBoxZoom(imgOriginal, New Size(1, 1))
+            ShowZoomed(PictureBoxZoom(imgOriginal, New Size(1, 1)))
         End If
     End Sub
 
@@ -74,5 +82,16 @@ Public Class frmimageresize
 
     Private Sub Panel1_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel1.MouseEnter
         mousePB = True
+    End Sub
+
+    Private Sub Panel1_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel1.MouseLeave
+        ' Moving onto the label, the picture or a scroll bar inside the panel also leaves it.
+        If Not Panel1.Parent.RectangleToScreen(Panel1.Bounds).Contains(MousePosition) Then mousePB = False
+    End Sub
+
+    Private Sub frmimageresize_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        ' The picture box has let go of its image by now, so the zoomed copy is kept in a field.
+        If imgZoomed IsNot Nothing Then imgZoomed.Dispose()
+        If imgOriginal IsNot Nothing Then imgOriginal.Dispose()
     End Sub
 End Class
