@@ -21,13 +21,6 @@ Partial Public Class frmipv4properties
 
         Dim strint As String = "Ethernet0"
 
-        ' The Ethernet0 row for this host is removed before the pool is read. The later lookup on
-        ' hostname therefore finds a row only if the host has one for another interface type.
-        Dim cmdpcprop As OleDbCommand = New OleDbCommand("delete * from pcipv4prop where hostname=? and interfacetype=?", con)
-        addparameter(cmdpcprop, system_device)
-        addparameter(cmdpcprop, strint)
-        cmdpcprop.ExecuteNonQuery()
-
         'get device number
         Dim intdevnum As Integer = function_toretdevicenumber(system_device)
 
@@ -39,6 +32,7 @@ Partial Public Class frmipv4properties
         If (dr.HasRows) Then
             dr.Read()
             Dim tmpadd As String = dr.Item(0)
+            dr.Close()
             ' 'UA' and 'NA' both mean no address. Any other value stops here, before the pool is
             ' touched.
             If (Not tmpadd = "UA") And (Not tmpadd = "NA") Then
@@ -46,6 +40,7 @@ Partial Public Class frmipv4properties
                 Exit Sub
             End If
         End If
+        dr.Close()
 
         ' Only the first matching pool is used. Column ordinals follow the table's column order,
         ' so reordering the table breaks these reads.
@@ -73,6 +68,7 @@ Partial Public Class frmipv4properties
             strivendip = dr.Item(2)
 
             intserverdevnum = dr.Item(11)
+            dr.Close()
             strtempservername = fetch_servername(intserverdevnum)
             intserverdevnum = fetchdeviceindex(strtempservername)
 
@@ -93,6 +89,7 @@ Partial Public Class frmipv4properties
             End If
 
         Else
+            dr.Close()
             MsgBox("There is no address in the pool,first configure dhcp pool or there is no proper connection between client and server to assign the address")
             Exit Sub
         End If
@@ -108,9 +105,8 @@ Partial Public Class frmipv4properties
         intend = CInt(retvalue2)
         intappended = intstart
 
-        ' If every address in the range is taken, the loop ends with the end address still in
-        ' strtempip. If the start octet is above the end octet, the loop never runs and strtempip
-        ' stays Nothing, which addparameter writes as an empty string.
+        ' If every address in the range is taken, or the start octet is above the end octet,
+        ' intappended ends above intend and nothing is written.
         Do While (intappended <= intend)
 
             strtempip = v1(0) & "." & v1(1) & "." & v1(2) & "." & intappended
@@ -121,6 +117,11 @@ Partial Public Class frmipv4properties
 
             intappended = intappended + 1
         Loop
+
+        If intappended > intend Then
+            MsgBox("There is no free address in the pool")
+            Exit Sub
+        End If
 
         ' Fixed prefix plus the suffix from CreateMacAddr. Unlike insertupdatepcipv4table, no
         ' stored MAC is looked up first.
@@ -151,10 +152,18 @@ Partial Public Class frmipv4properties
         addparameter(cmd, system_device)
         cmd.ExecuteNonQuery()
 
+        ' The Ethernet0 row for this host is removed once an address has been chosen, and is
+        ' written again below.
+        Dim cmdpcprop As OleDbCommand = New OleDbCommand("delete * from pcipv4prop where hostname=? and interfacetype=?", con)
+        addparameter(cmdpcprop, system_device)
+        addparameter(cmdpcprop, strint)
+        cmdpcprop.ExecuteNonQuery()
+
         'insert into pc table
         Dim blnautomaticip As Boolean = True
-        cmd = New OleDbCommand("select * from pcipv4prop where hostname=?", con)
+        cmd = New OleDbCommand("select * from pcipv4prop where hostname=? and interfacetype=?", con)
         addparameter(cmd, system_device)
+        addparameter(cmd, strint)
         dr = cmd.ExecuteReader
         If dr.HasRows Then
             cmd = New OleDbCommand("update pcipv4prop set ipadd=?,maskadd=?,defgateway=?,ipautomatic=?,macaddr=? where hostname=? and interfacetype=?", con)
@@ -177,6 +186,7 @@ Partial Public Class frmipv4properties
             addparameter(cmd, strmacaddr)
             cmd.ExecuteNonQuery()
         End If
+        dr.Close()
 
         commit_check()
 
@@ -252,6 +262,7 @@ Partial Public Class frmipv4properties
                 strtemppooladdhigh = dr.Item(4)
 
             End If
+            dr.Close()
             'check if the ip address already dynamically assigned to some other client
             If strtemppooladdhigh = stripadd Then
                 blnipinuse = True
@@ -273,6 +284,7 @@ Partial Public Class frmipv4properties
                 End If
             End If
         End If
+        dr.Close()
         Return blnipinuse
     End Function
 
@@ -305,6 +317,7 @@ Partial Public Class frmipv4properties
                 strtemppooladdhigh = dr.Item(4)
 
             End If
+            dr.Close()
             'check if the ip address already dynamically assigned to some other client
 
             If strtemppooladdhigh = stripadd Then
@@ -327,6 +340,7 @@ Partial Public Class frmipv4properties
                 End If
             End If
         End If
+        dr.Close()
         Return blnipinuse
 
     End Function
@@ -688,9 +702,12 @@ Partial Public Class frmipv4properties
 
         strint = "Ethernet0"
         strip = txtstartipadd1.Text & "." & txtstartipadd2.Text & "." & txtstartipadd3.Text & "." & txtstartipadd4.Text
-        ' The mask is always saved as prefix length 24. The mask text boxes are read only by
-        ' validateipmaskdefgateway.
-        strmask = "24"
+        ' The mask is saved as a prefix length, and as 24 when any mask box is empty.
+        If txtsubnetmask1.Text = "" Or txtsubnetmask2.Text = "" Or txtsubnetmask3.Text = "" Or txtsubnetmask4.Text = "" Then
+            strmask = "24"
+        Else
+            strmask = maskprefixlength(txtsubnetmask1.Text & "." & txtsubnetmask2.Text & "." & txtsubnetmask3.Text & "." & txtsubnetmask4.Text)
+        End If
 
         ' A gateway with any empty box is stored as "UA", the marker the other tables use for
         ' unassigned.
@@ -727,6 +744,7 @@ Partial Public Class frmipv4properties
             addparameter(cmdpc, ipautodetect)
             cmdpc.ExecuteNonQuery()
         End If
+        drpc.Close()
 
         'edit in main junos table (edit the ip address)
         cmdpc = New OleDbCommand("UPDATE interface_details_temp SET  interface_ip  = ?, " & _
@@ -747,6 +765,18 @@ Partial Public Class frmipv4properties
 
         commit_check()
     End Sub
+
+    Private Function maskprefixlength(ByVal strmaskaddr As String) As String
+        Dim intbits As Integer = 0
+        For Each stroctet As String In Split(strmaskaddr, ".")
+            Dim intoctet As Integer = CInt(stroctet)
+            Do While intoctet > 0
+                intbits = intbits + (intoctet And 1)
+                intoctet = intoctet >> 1
+            Loop
+        Next
+        Return CStr(intbits)
+    End Function
 
     ''' <summary>
     ''' Returns 0 when the name is not in dev_names. Callers pass that 0 on as a device number.

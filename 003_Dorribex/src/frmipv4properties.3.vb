@@ -116,8 +116,8 @@ Partial Public Class frmipv4properties
     End Sub
 
     ''' <summary>
-    ''' Accepts either the dotted form or the prefix length "24". Any other prefix length or
-    ''' single-element value leaves the mask boxes unchanged.
+    ''' Accepts either the dotted form or a prefix length. Any other single-element value leaves
+    ''' the mask boxes unchanged.
     ''' </summary>
     Private Sub dispipmask(ByVal pcmaskadd As String)
         Dim arraysplt() As String
@@ -128,13 +128,14 @@ Partial Public Class frmipv4properties
             Me.txtsubnetmask3.Text = arraysplt(2)
             Me.txtsubnetmask4.Text = arraysplt(3)
         Else
-            ' A /24 prefix means 24 leading one bits: three full octets of 255 and a last octet of
-            ' 0, shown as 255.255.255.0.
-            If pcmaskadd = "24" Then
-                Me.txtsubnetmask1.Text = "255"
-                Me.txtsubnetmask2.Text = "255"
-                Me.txtsubnetmask3.Text = "255"
-                Me.txtsubnetmask4.Text = "0"
+            ' A prefix length n means n leading one bits, shown octet by octet: a /24 prefix is
+            ' 255.255.255.0.
+            If IsNumeric(pcmaskadd) Then
+                Dim maskbits As Long = (4294967295L << (32 - CInt(pcmaskadd))) And 4294967295L
+                Me.txtsubnetmask1.Text = (maskbits >> 24) And 255
+                Me.txtsubnetmask2.Text = (maskbits >> 16) And 255
+                Me.txtsubnetmask3.Text = (maskbits >> 8) And 255
+                Me.txtsubnetmask4.Text = maskbits And 255
             End If
         End If
     End Sub

@@ -402,6 +402,17 @@ Public Class DesignerTests
         Assert.Equal({"30.0.0.2|24"}, Rows("select interface_ip, interface_mask from interface_details_pmt"))
         Assert.Equal("new", File.ReadAllText(Path.Combine(AppDir, "jconfig_pmt.jcf")).Trim())
         Finish(f)
+        f = New frmipv4properties
+        f.Show()
+        f.txtsubnetmask3.Text = "0"
+        Assert.Empty(WithDialogs(Sub() f.butok.PerformClick()))
+        Assert.Equal({"Ethernet0|30.0.0.2|16"}, Rows("select interfacetype, ipadd, maskadd from pcipv4prop where hostname = 'PC1'"))
+        Assert.Equal({"30.0.0.2|16"}, Rows("select interface_ip, interface_mask from interface_details_pmt"))
+        Finish(f)
+        f = New frmipv4properties
+        f.Show()
+        Assert.Equal({"255", "255", "0", "0"}, {f.txtsubnetmask1.Text, f.txtsubnetmask2.Text, f.txtsubnetmask3.Text, f.txtsubnetmask4.Text})
+        Finish(f)
         For Each jcf In {"pmt", "tmp", "roolback"}
             File.Delete(Path.Combine(AppDir, "jconfig_" & jcf & ".jcf"))
         Next
