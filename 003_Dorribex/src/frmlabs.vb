@@ -1760,7 +1760,7 @@ Public Class frmlabs
         If objdrconffname.HasRows Then
 
             objdrconffname.Read()
-            strfname = objdrconffname(7)
+            strfname = IIf(IsDBNull(objdrconffname(7)) = True, "NA", objdrconffname(7))
 
         End If
 
