@@ -444,6 +444,7 @@ Partial Public Class frmnetdes
                 flag2 = False
                 If i = 0 Then
                     MsgBox("There are no free interfaces" & " " & "for this device", MsgBoxStyle.Critical)
+                    intform.Dispose()
                     booldoinvoke = False
                     picnetwork.Invalidate()
                     picnetwork.Refresh()
@@ -479,6 +480,7 @@ Partial Public Class frmnetdes
                 Exit For
             End If
         Next
+        intform.Dispose()
         booldoinvoke = False
         picnetwork.Invalidate()
         picnetwork.Refresh()
