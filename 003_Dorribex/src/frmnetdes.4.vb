@@ -61,8 +61,8 @@ Partial Public Class frmnetdes
                     tmplinestrhostname = rd_line(0)
                     tmplineIntname = rd_line(5)
                     tmpx1 = rd_line(6)
-                    rd_line.Close()
                 End If
+                rd_line.Close()
                 ' This finds the slot whose hostname equals column 5 of the IP_Info row; with no
                 ' match, j finishes at dv + 1.
                 For j = 0 To dv
@@ -89,8 +89,8 @@ Partial Public Class frmnetdes
                     tmplinestrhostname = rd_line(0)
                     tmplineIntname = rd_line(5)
                     tmpx1 = rd_line(6)
-                    rd_line.Close()
                 End If
+                rd_line.Close()
 
                 X1 = useddev(0, j)
                 Y1 = useddev(1, j)
@@ -113,8 +113,8 @@ Partial Public Class frmnetdes
                     tmplinestrhostname = rd_line(0)
                     tmplineIntname = rd_line(5)
                     tmpx1 = rd_line(6)
-                    rd_line.Close()
                 End If
+                rd_line.Close()
 
                 For j = 0 To dv
                     If (useddev(3, j) <> "") Then
@@ -135,8 +135,8 @@ Partial Public Class frmnetdes
                     tmplinestrhostname = rd_line(0)
                     tmplineIntname = rd_line(5)
                     tmpx1 = rd_line(6)
-                    rd_line.Close()
                 End If
+                rd_line.Close()
 
                 X1 = useddev(0, j)
                 Y1 = useddev(1, j)
@@ -350,9 +350,10 @@ Partial Public Class frmnetdes
                         If (msg = vbCancel) Then
                             conmove = False
                             Me.picnetwork.Controls.Remove(ShapeCon)
-                            ShapeCon.Shapes.Remove(Line1(ln))
+                            ShapeCon.Shapes.Remove(Line1(ln - 1))
                             ln = ln - 1
                             ReDim Preserve Line1(ln)
+                            Line1(ln) = Nothing
                         End If
                         booldoinvoke = False
                         picnetwork.Invalidate()
