@@ -349,7 +349,6 @@ Partial Public Class frmnetdes
                         ' Line1(ln) keeps elements 0 to ln.
                         If (msg = vbCancel) Then
                             conmove = False
-                            Me.picnetwork.Controls.Remove(ShapeCon)
                             ShapeCon.Shapes.Remove(Line1(ln - 1))
                             ln = ln - 1
                             ReDim Preserve Line1(ln)

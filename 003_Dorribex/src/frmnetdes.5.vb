@@ -439,6 +439,7 @@ Partial Public Class frmnetdes
                         Line1(i).Y1 = Line1(i + 1).Y1
                         Line1(i).Y2 = Line1(i + 1).Y2
                         Line1(i).BorderColor = Line1(i + 1).BorderColor
+                        Line1(i).BorderWidth = Line1(i + 1).BorderWidth
                     End If
                 End If
             Next

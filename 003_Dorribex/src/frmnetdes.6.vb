@@ -42,6 +42,7 @@ Partial Public Class frmnetdes
                             Line1(in_loop).Y1 = Line1(in_loop + 1).Y1
                             Line1(in_loop).Y2 = Line1(in_loop + 1).Y2
                             Line1(in_loop).BorderColor = Line1(in_loop + 1).BorderColor
+                            Line1(in_loop).BorderWidth = Line1(in_loop + 1).BorderWidth
                         End If
                     Next
                     booldoinvoke = False
@@ -325,11 +326,12 @@ Partial Public Class frmnetdes
 
     Private Sub create_linecontrol()
         Try
-            ' A new container is created per line, so ShapeCon ends up pointing at the one made
-            ' last.
-            ShapeCon = New ShapeContainer
-            ShapeCon.Name = "shapecon1"
-            ShapeCon.Parent = Me.picnetwork
+            ' One container is created on first use and shared by every line.
+            If ShapeCon Is Nothing OrElse ShapeCon.IsDisposed Then
+                ShapeCon = New ShapeContainer
+                ShapeCon.Name = "shapecon1"
+                ShapeCon.Parent = Me.picnetwork
+            End If
 
 
             'Load new Line and set its Visible property to True
@@ -397,7 +399,8 @@ Partial Public Class frmnetdes
         If ChrP > 0 Then
             txtnetdes.Text = Mid(strds, 1, ChrP - 1)
             txtnetlabel.Text = Mid(strds, ChrP + 1)
-
+        Else
+            txtnetdes.Text = strds
         End If
     End Sub
     Private Sub cmdopenconffile_Click(sender As System.Object, e As System.EventArgs) Handles cmdopenconffile.Click

@@ -287,6 +287,20 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub OpenBringsBackADescriptionSavedWithoutATitle()
+        Dim dgm = Path.Combine(AppDir, "user_conf", "designtest.dgm")
+        File.Delete(dgm)
+        Dim f = Linked()
+        Raise(f.txtnetdes, "OnClick", EventArgs.Empty)
+        f.txtnetdes.Text = "Two routers"
+        WithDialogs(Sub() f.mnunew.PerformClick(), DialogResult.Yes, FileAnswer("designtest"))
+        WithDialogs(Sub() f.cmdopenconffile.PerformClick(), FileAnswer(dgm))
+        Assert.Equal("Two routers", f.txtnetdes.Text)
+        Finish(f)
+        File.Delete(dgm)
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesTheLabFilesTheConsoleLoads()
         Dim lab = Path.Combine(AppDir, "exp_conf", "designtest.")
         For Each ext In {"jcf", "tbl", "jpg"}
