@@ -315,11 +315,11 @@ Partial Public Class frmnetdes
 
     End Sub
     Private Sub save_poedetails_tofile(ByVal if1 As Integer)
-        ' This clears poe_details_pmt, while procto_insert_poedetails writes only to
-        ' poe_intdetails_pmt.
+        ' This clears poe_details_pmt: dev_names was just renumbered from the design, so rows left
+        ' by an earlier lab would name other devices. poe_intdetails_pmt was rebuilt by
+        ' save_intpoedetails_tofile.
         Dim cn2New As New OleDbCommand("delete * from poe_details_pmt", con)
         cn2New.ExecuteNonQuery()
-        procto_insert_poedetails()
         cn2New = New OleDbCommand("SELECT * FROM poe_details_pmt", con)
         Dim datareader7New As OleDbDataReader
         datareader7New = cn2New.ExecuteReader
