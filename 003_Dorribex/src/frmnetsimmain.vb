@@ -908,7 +908,7 @@ Public Class frmnetsimmain
                 newvercurr = Trim(currentengineversionarr(0)) & Trim(currentengineversionarr(1)) & Trim(currentengineversionarr(2))
 
 
-                If newverlatest > newvercurr Then
+                If New Version(CInt(Trim(latestengineversionarr(0))), CInt(Trim(latestengineversionarr(1))), CInt(Trim(latestengineversionarr(2)))) > New Version(CInt(Trim(currentengineversionarr(0))), CInt(Trim(currentengineversionarr(1))), CInt(Trim(currentengineversionarr(2)))) Then
                     CheckExamEngineUpdates = True
                 Else
                     CheckExamEngineUpdates = False
@@ -928,10 +928,13 @@ Public Class frmnetsimmain
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls12 Or System.Net.SecurityProtocolType.Ssl3
 
         Dim wr As HttpWebRequest = WebRequest.Create(filename)
+        Dim ws As HttpWebResponse = Nothing
+        Dim data As Stream = Nothing
+        Dim files As FileStream = Nothing
 
         Try
-            Dim ws As HttpWebResponse = wr.GetResponse()
-            Dim data As Stream = ws.GetResponseStream()
+            ws = wr.GetResponse()
+            data = ws.GetResponseStream()
 
             Dim bytebuffer As Byte() = New Byte(1000000) {}
 
@@ -949,7 +952,7 @@ Public Class frmnetsimmain
                 dataread -= returned
 
             End While
-            Dim files As New FileStream(newFile, FileMode.OpenOrCreate, FileAccess.Write)
+            files = New FileStream(newFile, FileMode.OpenOrCreate, FileAccess.Write)
 
             files.Write(bytebuffer, 0, i)
 
@@ -963,6 +966,10 @@ Public Class frmnetsimmain
 
         Catch ex As Exception
             Return False
+        Finally
+            If files IsNot Nothing Then files.Close()
+            If data IsNot Nothing Then data.Close()
+            If ws IsNot Nothing Then ws.Close()
         End Try
 
     End Function
@@ -1063,6 +1070,9 @@ Public Class frmnetsimmain
         If File.Exists(app_progdatapath() & "\backup.xml") Then
 
             dsrestore.ReadXml(app_progdatapath() & "\backup.xml")
+            For Each strtblname As String In New String() {"Lab_Exercises", "Lab_Answers", "LabConsole_Answers", "Lab_GUIExercises", "Lab_GUIAnswers", "LabGUI_CorAnswers", "Lab_DemoExercises", "Lab_DemoAnswers", "LabDemoConsole_Answers", "Lab_DemoGUIExercises", "Lab_DemoGUIAnswers", "LabDemoGUI_CorAnswers"}
+                If Not dsrestore.Tables.Contains(strtblname) Then dsrestore.Tables.Add(strtblname)
+            Next
 
 
             dt = dsrestore.Tables.Item("Lab_Exercises")
