@@ -40,6 +40,7 @@ Public Class frmnetworkess
 
             Dim Filestrm As New System.IO.FileStream(strlabfilename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim Strmrdr As New System.IO.StreamReader(Filestrm)
+            Try
             Dim arrline() As String
             Dim nodlab As TreeNode
             Dim intindex As Integer = 0
@@ -79,7 +80,9 @@ Public Class frmnetworkess
 
                 End Select
             Loop
-            Strmrdr.Close()
+            Finally
+                Strmrdr.Close()
+            End Try
         End If
 
     End Sub
@@ -160,7 +163,7 @@ Public Class frmnetworkess
             Dim Filestrm As New System.IO.FileStream(strtext1, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim Strmrdr As New System.IO.StreamReader(Filestrm)
 
-
+            Try
             Do Until Strmrdr.Peek = -1
                 strtext = Strmrdr.ReadLine()
                 strtext = Trim(strtext)
@@ -202,7 +205,9 @@ Public Class frmnetworkess
                 End If
 
             Loop
-            Strmrdr.Close()
+            Finally
+                Strmrdr.Close()
+            End Try
         End If
         functo_retlabpath = strlabpath
     End Function
