@@ -56,7 +56,7 @@ Public Class frmremcon
                     ' has closed.
                     selinterface = struserint
                     cmdremove.Enabled = False
-                    lstRemInt.Items.Remove(lstRemInt.SelectedIndex)
+                    lstRemInt.Items.RemoveAt(lstRemInt.SelectedIndex)
                     Me.Close()
 
                 End If
