@@ -157,7 +157,9 @@ Partial Public Class frmroutsim
         cmd.Parameters.AddWithValue("?", commands(4))
         Dim dr As OleDbDataReader
         dr = cmd.ExecuteReader
-        If dr.HasRows = True Then
+        Dim subnetfound As Boolean = dr.HasRows
+        dr.Close()
+        If subnetfound = True Then
             Return True
         Else
             Return False
@@ -172,12 +174,16 @@ Partial Public Class frmroutsim
 
         Dim substr() As String
         Dim chksub As Boolean = True
-        ' The prefix length after "/" is dropped; only the network part of commands(4) takes part
-        ' in the comparison.
+        ' The prefix length after "/" gives the mask applied to the range address before it is
+        ' compared with the network part of commands(4).
         substr = Split(strdhcpsunet, "/")
         strdhcpsunet = substr(0)
-        substr = Split(strrangeadd, ".")
-        strrangeadd = substr(0) & "." & substr(1) & "." & substr(2) & ".0"
+        If UBound(substr) >= 1 Then
+            strrangeadd = subnetanding(strrangeadd, con_bits_toipadd_format(substr(1)))
+        Else
+            substr = Split(strrangeadd, ".")
+            strrangeadd = substr(0) & "." & substr(1) & "." & substr(2) & ".0"
+        End If
         If strrangeadd <> strdhcpsunet Then
             chksub = False
         End If
@@ -243,6 +249,7 @@ Partial Public Class frmroutsim
             stntwrkadd = reader(0)
             If stntwrkadd <> "UA" And stntwrkadd <> "NA" Then
                 cmd_status = "Address has already been assigned to this device"
+                reader.Close()
                 Exit Sub
             End If
         End If
@@ -274,7 +281,7 @@ Partial Public Class frmroutsim
                 If next_intip <> "UA" Then
                     ' The pool lookup key is the computed network plus "/" plus the mask length.
                     ' It must match dhcp_subnet exactly as it was typed in the pool command.
-                    resof_dest = destntion_prefix_calculation(strmasklength)
+                    resof_dest = con_bits_toipadd_format(strmasklength)
                     strsubnet = subnetanding(next_intip, resof_dest)
                     strsubnet = strsubnet & "/" & strmasklength
                     ' When no pool is defined for this exact subnet, any pool on the server device
@@ -354,6 +361,7 @@ Partial Public Class frmroutsim
                 inboundtarffic = fetch_inboundtraffic(next_intf, neexdev)
                 highestipst = reader(1)
                 lowestipst = reader(2)
+                reader.Close()
 
                 ' InStr matches substrings, so any interface name containing "ge", "fe" or
                 ' "Ethernet0" passes.
@@ -421,6 +429,8 @@ Partial Public Class frmroutsim
 
                 End If
 
+            Else
+                reader.Close()
             End If
 
         Else
@@ -446,6 +456,10 @@ Partial Public Class frmroutsim
             End If
             counter = counter + 1
         Loop
+        If counter > lowlast Then
+            cmd_status = "There is no free address in the pool to assign"
+            Exit Sub
+        End If
 
         ' The MAC address is a fixed prefix plus the CreateMacAddr result, regenerated on every
         ' assignment.
@@ -481,10 +495,13 @@ Partial Public Class frmroutsim
         Dim cmd As OleDbCommand
         Dim reader As OleDbDataReader
         Dim ipauto As Boolean = True
-        cmd = New OleDbCommand("select * from pcipv4prop where hostname=?", con)
+        cmd = New OleDbCommand("select * from pcipv4prop where hostname=? and interfacetype=?", con)
         cmd.Parameters.AddWithValue("?", system_device)
+        cmd.Parameters.AddWithValue("?", in_type)
         reader = cmd.ExecuteReader()
-        If reader.HasRows = True Then
+        Dim rowfound As Boolean = reader.HasRows
+        reader.Close()
+        If rowfound = True Then
             ' ipauto is concatenated as the text True, which Access SQL reads as a Boolean
             ' literal.
             cmd = New OleDbCommand("update pcipv4prop set ipadd=?,maskadd=?,defgateway=?,ipautomatic=" & ipauto & ",macaddr=? where hostname=? and interfacetype=?", con)
@@ -595,7 +612,7 @@ Partial Public Class frmroutsim
         Dim strsplit() As String
         strsplit = Split(strdhcpsubnet, "/")
         strdhcpsubnet = strsplit(0)
-        strmaskaddr = destntion_prefix_calculation(strmaskaddr)
+        strmaskaddr = con_bits_toipadd_format(strmaskaddr)
         strdevipadd = subnetanding(strdevipadd, strmaskaddr)
         addmatch = (StrComp(strdevipadd, strdhcpsubnet, CompareMethod.Text))
         If addmatch = False Then
@@ -622,6 +639,7 @@ Partial Public Class frmroutsim
         reader = cmd.ExecuteReader
         If reader.HasRows = True Then
             retstrbol = True
+            reader.Close()
         Else
             reader.Close()
             cmd = New OleDbCommand("select * from DHCP_Details_temp", con)
@@ -631,6 +649,7 @@ Partial Public Class frmroutsim
                 tempdevname = reader(3)
                 tempipadd = reader(4)
             End If
+            reader.Close()
             If tempipadd = stripadd Then
                 retstrbol = True
             Else
@@ -643,6 +662,7 @@ Partial Public Class frmroutsim
                     reader = cmd.ExecuteReader
                     If reader.HasRows = True Then
                         retstrbol = True
+                        reader.Close()
                     Else
                         reader.Close()
                     End If
@@ -711,12 +731,11 @@ Partial Public Class frmroutsim
         cmd = New OleDbCommand("select up_holdtime,down_holdtime from interface_holdtime_temp where int_name=? and dev_num=" & devnum, con)
         cmd.Parameters.AddWithValue("?", strinface)
         reader = cmd.ExecuteReader
-        If reader.HasRows = True Then
-            reader.Read()
+        Do While reader.Read()
             ' DBNull becomes 0, so a missing up time suppresses the config block below.
             upholdtime = IIf((IsDBNull(reader(0))), 0, reader(0))
             downholdtime = IIf((IsDBNull(reader(1))), 0, reader(1))
-        End If
+        Loop
         reader.Close()
 
         ' A zero up time, or no row at all, writes an empty line, which still replaces the file
