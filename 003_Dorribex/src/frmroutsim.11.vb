@@ -244,6 +244,7 @@ Partial Public Class frmroutsim
             ' otherwise the command is ignored.
             If commands(4) <> "" Then
                 cmd_status = "Configure local autonomous system (AS) number of the router"
+                data_reader.Close()
                 Return
             End If
 
@@ -446,6 +447,7 @@ Partial Public Class frmroutsim
 
                 data_reader.Read()
                 cmd_status = "This Address has already been assigned,please Choose another address"
+                data_reader.Close()
             Else
                 data_reader.Close()
                 config_modified = True
@@ -543,13 +545,16 @@ Partial Public Class frmroutsim
             If i <> 0 Then
 
                 cmd_obj = New OleDb.OleDbCommand("select max(int_index) from IPV6_Info_temp", con)
+                data_reader.Close()
+                data_reader = cmd_obj.ExecuteReader
+                data_reader.Read()
                 i = data_reader.Item(0)
                 i = i + 1
             Else
                 i = i + 1
             End If
-            ip_add = ip_add & ":0000:FEFF:FE00:000" & i
-            tmpipfulladdress = "0000:FEFF:FE00:000" & i
+            ip_add = ip_add & ":0000:FEFF:FE00:" & i.ToString("X4")
+            tmpipfulladdress = "0000:FEFF:FE00:" & i.ToString("X4")
             data_reader.Close()
             boolflagvalue = True
         ElseIf UBound(tmpsplitadd) > 0 And UBound(tmpsplitadd) = 7 Then
@@ -561,6 +566,7 @@ Partial Public Class frmroutsim
             If data_reader.HasRows Then
                 data_reader.Read()
                 cmd_status = "This Address has already been assigned,please Choose another address"
+                data_reader.Close()
                 Return
 
             End If
