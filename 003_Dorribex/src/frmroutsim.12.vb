@@ -30,6 +30,7 @@ Partial Public Class frmroutsim
         Else
             update_ACL_table(stremployee, intdevnum)
         End If
+        d_read.Close()
 
     End Sub
 
@@ -51,7 +52,7 @@ Partial Public Class frmroutsim
                     Dim stradd, strsmask As String
                     strsaddr = Split(commands(9), "/")
                     stradd = strsaddr(0)
-                    strsmask = strsaddr(1)
+                    strsmask = If(strsaddr.Length > 1, strsaddr(1), "")
                     d_cmd = New OleDbCommand("update ACL_temp set SAddr=?,SMask=? where filter_name=? and ref=" & intdevnum & " and term_name=?", con)
                     d_cmd.Parameters.AddWithValue("@SAddr", If(stradd, ""))
                     d_cmd.Parameters.AddWithValue("@SMask", If(strsmask, ""))
@@ -64,7 +65,7 @@ Partial Public Class frmroutsim
                     Dim strdadd, strdmask As String
                     strdaddr = Split(commands(9), "/")
                     strdadd = strdaddr(0)
-                    strdmask = strdaddr(1)
+                    strdmask = If(strdaddr.Length > 1, strdaddr(1), "")
                     d_cmd = New OleDbCommand("update ACL_temp set DAddr=?,DMask=? where filter_name=? and ref=" & intdevnum & " and term_name=?", con)
                     d_cmd.Parameters.AddWithValue("@DAddr", If(strdadd, ""))
                     d_cmd.Parameters.AddWithValue("@DMask", If(strdmask, ""))
@@ -121,15 +122,15 @@ Partial Public Class frmroutsim
             Do While d_read.Read()
                 strtemp = IIf(IsDBNull(d_read(0)), "", d_read(0))
                 strterm = IIf(IsDBNull(d_read(1)), "", d_read(1))
-                ' The scan stops at the first row whose filter name differs, so a term counts as
-                ' present only if it appears before any row of another filter.
+                ' The scan checks every row of this device, so a term counts as present wherever
+                ' its filter's rows appear.
                 If filtname = strtemp Then
                     If tername = strterm Then
                         blnfind = True
                         Exit Do
                     End If
                 Else
-                    Exit Do
+                    Continue Do
                 End If
             Loop
 
@@ -157,10 +158,11 @@ Partial Public Class frmroutsim
         Dim strwholefilterfort As String = ""
         Dim strdesc As String = ""
         Dim strterm_adressfam As String = ""
+        Dim strprevfilt As String = ""
         strwhole = ""
         intfileno = FreeFile()
         intdevicenumber = function_toretdevicenumber(system_device)
-        d_cmd = New OleDbCommand("select * from ACL_temp where ref=" & intdevicenumber, con)
+        d_cmd = New OleDbCommand("select * from ACL_temp where ref=" & intdevicenumber & " order by filter_name", con)
         d_read = d_cmd.ExecuteReader()
         Do While d_read.Read()
             strfilt = d_read(0)
@@ -173,10 +175,15 @@ Partial Public Class frmroutsim
             strprotocoltype = IIf(IsDBNull(d_read(7)), "", d_read(7))
             strportrange = IIf(IsDBNull(d_read(8)), "", d_read(8))
             ' Indentation steps by 5 spaces per nesting level: firewall 5, family 10, filter 15.
-            strwhole = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & strfilt & " {"
+            If strwhole = "" Then
+                strwhole = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & strfilt & " {"
+            ElseIf strfilt <> strprevfilt Then
+                strwholefilterfort = strwholefilterfort & vbCrLf & Space(15) & "}" & vbCrLf & Space(15) & "filter " & strfilt & " {"
+            End If
+            strprevfilt = strfilt
             strwholefilterfort = strwholefilterfort & vbCrLf & functoret_termdetails(strterm, stradd, strmask, strdaddr, strdmask, straccept, strprotocoltype, strportrange)
-            strwhole = strwhole & strwholefilterfort
         Loop
+        strwhole = strwhole & strwholefilterfort
 
         d_read.Close()
         ' With no rows, strwhole is still empty here, so the file gets only these three closing
@@ -215,7 +222,7 @@ Partial Public Class frmroutsim
             boltemp4 = cmdtempread(4)
 
             If boltemp4 = True Then
-                strtemp5 = "port no-translation"
+                strtemp5 = "port no-translation;"
             Else
                 strtemp5 = ""
             End If
@@ -247,6 +254,7 @@ Partial Public Class frmroutsim
         Dim boltemp4 As Boolean
 
         Dim strtemp5 As String = ""
+        Dim strsetsdone As String = ""
         strtemp = ""
         intdevicenumber = function_toretdevicenumber(system_device)
 
@@ -271,6 +279,10 @@ Partial Public Class frmroutsim
         cmdtempcmd = New OleDbCommand("select * from sourcenat_temp where ref=" & intdevicenumber, con)
         cmdtempread = cmdtempcmd.ExecuteReader()
         Do While cmdtempread.Read()
+            ' A rule set has a row per rule; its block, which lists all of its rules, is written
+            ' once, from its first row.
+            If InStr(strsetsdone, "|" & cmdtempread(0) & "|") > 0 Then Continue Do
+            strsetsdone = strsetsdone & "|" & cmdtempread(0) & "|"
             strtemp5 = ""
             strtemprule = cmdtempread(0)
             strfrom = cmdtempread(1)
@@ -300,8 +312,8 @@ Partial Public Class frmroutsim
                 End If
             End If
 
-            ' Each sourcenat_temp row yields one rule-set block named from column 0, with that
-            ' set's rules filled in by function_toretruledetails.
+            ' Each rule set yields one rule-set block named from column 0, with that set's rules
+            ' filled in by function_toretruledetails.
             strtempdet = strtempdet & vbCrLf & Space(10) & "rule-set " & cmdtempread(0) & "{" & vbCrLf & Space(15) & strtemp5 & vbCrLf & function_toretruledetails(strtemprule, intdevicenumber) & vbCrLf & Space(10) & "}"
 
         Loop
