@@ -242,6 +242,7 @@ Partial Public Class frmroutsim
         rs = sqlcmd.ExecuteReader()
         rs.Read()
         cnt_fe8080 = rs(0)
+        rs.Close()
         ' Both branches add 1, so the suffix is always the existing count plus one.
         If cnt_fe8080 <> 0 Then
             cnt_fe8080 = cnt_fe8080 + 1
@@ -250,7 +251,7 @@ Partial Public Class frmroutsim
         End If
         ' Worked example: 2 existing addresses give a count of 3 and the address
         ' "FE80:0000:0000:0000:0000:FEFF:FE00:0003".
-        tmp_fe_00_hex = "FE80:0000:0000:0000:0000:FEFF:FE00:000" & CStr(cnt_fe8080)
+        tmp_fe_00_hex = "FE80:0000:0000:0000:0000:FEFF:FE00:" & cnt_fe8080.ToString("X4")
         sqlcmd = New OleDbCommand("update IPV6_Info_temp set ipv6_enable=1 , link_localaddr='" & tmp_fe_00_hex & "' where int_name=? and ref=" & devnumberr & "", con)
         sqlcmd.Parameters.AddWithValue("@int_name", interf_name & "")
         'executing the query
@@ -703,9 +704,9 @@ Partial Public Class frmroutsim
         ElseIf commands(1) <> "" And commands(2) = "l3-interface" Then
             If check_vlanname_exists(commands(1)) = False Then
 
-                sql_cmd = New OleDbCommand("insert into vlan_details_temp(vlan_name,l3_interface,dev_ref)values(?,?," & devicenumber & ")", con)
+                sql_cmd = New OleDbCommand("insert into vlan_details_temp(vlan_name,l3interface,dev_ref)values(?,?," & devicenumber & ")", con)
                 sql_cmd.Parameters.AddWithValue("@vlan_name", commands(1))
-                sql_cmd.Parameters.AddWithValue("@l3_interface", commands(3))
+                sql_cmd.Parameters.AddWithValue("@l3interface", commands(3))
                 'executing the insert query
                 sql_cmd.ExecuteNonQuery()
 

@@ -221,4 +221,13 @@ Public Class OperationalTests
         Assert.Equal("protocols {" & vbLf & "    mpls {" & vbLf & "        interface ge-0/0/0;" & vbLf & "    }" & vbLf & "}" & vbLf,
                      Dispatch("protocols mpls interface ge-0/0/0"))
     End Sub
+
+    <Fact>
+    Public Sub VlanL3InterfaceIsStoredForANewAndAKnownVlan()
+        Open()
+        Dispatch("vlans v10 l3-interface vlan.10")
+        Dispatch("vlans v20 vlan-id 20")
+        Dispatch("vlans v20 l3-interface vlan.20")
+        Assert.Equal("v10,vlan.10;v20,vlan.20", QueryRows(modsim.con, "select vlan_name, l3interface from vlan_details_temp order by vlan_name"))
+    End Sub
 End Class
