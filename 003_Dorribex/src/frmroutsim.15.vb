@@ -105,6 +105,7 @@ Partial Public Class frmroutsim
         command.Parameters.AddWithValue("@vlan_id", reader.Item(0))
         command.Parameters.AddWithValue("@vlan_name", reader.Item(1))
         command.ExecuteNonQuery()
+        reader.Close()
     End Sub
     '---------------------------------------------------------------
     '**** To find the Interface IPsmm of a particular Host
@@ -290,6 +291,7 @@ Partial Public Class frmroutsim
                 If config_rename_check(routvbles, strmode, cmd_typed_split(1)) = False Then
                     statementpathcheck = False
                     ' Returning here leaves the function's value at its default of False.
+                    dr.Close()
                     Exit Function
                 End If
             Else
@@ -322,6 +324,7 @@ Partial Public Class frmroutsim
                     If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                         If config_rename_check(routvbles, strmode, cmd_typed_split(1)) = False Then
                             statementpathcheck = False
+                            dr.Close()
                             Exit Function
                         End If
                     Else
@@ -346,6 +349,8 @@ Partial Public Class frmroutsim
                     If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                         If config_rename_check(routvbles, strmode, "") = False Then
                             statementpathcheck = False
+                            dr2.Close()
+                            dr.Close()
                             Exit Function
                         End If
                     Else
@@ -413,6 +418,7 @@ Partial Public Class frmroutsim
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, strmode, cmd_typed_split(2)) = False Then
                     statementpathcheck = False
+                    reader2.Close()
                     Exit Sub
                 End If
             Else
@@ -450,6 +456,7 @@ Partial Public Class frmroutsim
                     If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                         If config_rename_check(routvbles, strmode, cmd_typed_split(2)) = False Then
                             statementpathcheck = False
+                            reader2.Close()
                             Exit Sub
                         End If
                     Else
@@ -461,6 +468,7 @@ Partial Public Class frmroutsim
                 strsmehier = reader2.Item("nextcmd_same_hierarchy")
                 checkfor_endcommandin_thirdlevel(blnnextLvl, strsmehier)
             End If
+            reader2.Close()
         End If
     End Sub
 End Class
