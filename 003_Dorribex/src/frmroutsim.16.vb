@@ -36,6 +36,7 @@ Partial Public Class frmroutsim
         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
             If config_rename_check(routvbles, statementBuilder, cmd_typed_split(2)) = False Then
                 statementpathcheck = False
+                ambsqldreaderommands2.Close()
                 Exit Sub
             End If
         Else
@@ -77,6 +78,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, statementBuilder2, cmd_typed_split(2)) = False Then
                         statementpathcheck = False
+                        ambsqldreaderommands2.Close()
                         Exit Sub
                     Else
 
@@ -90,6 +92,7 @@ Partial Public Class frmroutsim
             Dim tbhishadow As Boolean = ambsqldreaderommands2("nextcmd_same_hierarchy")
             checkfor_endcommandin_thirdlevel(blnleafstmthold, tbhishadow)
         End If
+        ambsqldreaderommands2.Close()
     End Sub
     Private Sub checkfor_endcommandin_thirdlevel(ByVal leafstmt As Boolean, ByVal nxtcmdher As Boolean)
         Dim strendcmd As String = "end_cmd"
@@ -124,6 +127,7 @@ Partial Public Class frmroutsim
                 ' value.
                 If config_rename_check(routvbles, statementBuilder3, "") = False Then
                     statementpathcheck = False
+                    ambsqldreaderommands3.Close()
                     Exit Sub
                 Else
 
@@ -136,6 +140,7 @@ Partial Public Class frmroutsim
         ElseIf nxtcmdher = False And cmd_typed_split(0) <> "set" Then
             cmd_status = ""
         End If
+        ambsqldreaderommands3.Close()
     End Sub
     ''' <summary>
     ''' Token 2 matched no keyword, so it is tried against placeholder rows, whose command starts
@@ -172,6 +177,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, tbchckdrt, cmd_typed_split(2)) = False Then
                         statementpathcheck = False
+                        ambsqldreader_forangelbrac.Close()
                         Exit Sub
                     Else
 
@@ -198,6 +204,8 @@ Partial Public Class frmroutsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, tbchckdrt3, "") = False Then
                                 statementpathcheck = False
+                                ambsqldreaderommands3forendcommand.Close()
+                                ambsqldreader_forangelbrac.Close()
                                 Exit Sub
                             Else
 
@@ -288,6 +296,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, tbhbrwsname, cmd_typed_split(3)) = False Then
                         statementpathcheck = False
+                        ambsqldreaderomands3.Close()
                         Exit Sub
                     Else
 
@@ -324,6 +333,7 @@ Partial Public Class frmroutsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, tbhbrwsname1, cmd_typed_split(3)) = False Then
                                 statementpathcheck = False
+                                ambsqldreaderomands3.Close()
                                 Exit Sub
                             Else
 
@@ -340,6 +350,7 @@ Partial Public Class frmroutsim
                     Dim nextcmd_same_hierarchyf4 As Boolean = ambsqldreaderomands3("nextcmd_same_hierarchy")
                     checkfor_endcommandin_fourthlevel(leaf_stmtf4, nextcmd_same_hierarchyf4)
                 End If
+                ambsqldreaderomands3.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
@@ -376,6 +387,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, tbhbrwsname2, cmd_typed_split(3)) = False Then
                         statementpathcheck = False
+                        ambsqldreader_forangelbrac2.Close()
                         Exit Sub
                     Else
 
@@ -391,11 +403,14 @@ Partial Public Class frmroutsim
                     Dim leaf_stmtf4 As Boolean = ambsqldreader_forangelbrac2("leaf_stmt")
                     Dim nextcmd_same_hierarchyf4 As Boolean = ambsqldreader_forangelbrac2("nextcmd_same_hierarchy")
                     checkfor_endcommandin_fourthlevel(leaf_stmtf4, nextcmd_same_hierarchyf4)
+                    ambsqldreader_forangelbrac2.Close()
                     Exit Sub
                 ElseIf ambsqldreader_forangelbrac2("nextlevel") = False And UBound(cmd_typed_split, 1) >= 4 Then
+                    ambsqldreader_forangelbrac2.Close()
                     Exit Sub
                 ElseIf ambsqldreader_forangelbrac2("nextlevel") = False And UBound(cmd_typed_split, 1) = 3 Then
                     cmd_status = ""
+                    ambsqldreader_forangelbrac2.Close()
                     Exit Sub
                 ElseIf ambsqldreader_forangelbrac2("nextlevel") = True And UBound(cmd_typed_split, 1) > 3 Then
                     cmd_status = ""
@@ -407,6 +422,7 @@ Partial Public Class frmroutsim
                 End If
             End If
         End While
+        ambsqldreader_forangelbrac2.Close()
     End Sub
     ''' <summary>
     ''' Unlike the third-level check, this sub does not set "Incomplete Command" itself. Both
@@ -432,6 +448,7 @@ Partial Public Class frmroutsim
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, tbhwol, cmd_typed_split(3)) = False Then
                     statementpathcheck = False
+                    ambsqldreaderommands4.Close()
                     Exit Sub
                 Else
 
@@ -444,5 +461,6 @@ Partial Public Class frmroutsim
         ElseIf nxtcmdher = False And cmd_typed_split(0) <> "set" Then
             cmd_status = ""
         End If
+        ambsqldreaderommands4.Close()
     End Sub
 End Class
