@@ -129,6 +129,7 @@ Partial Public Class frmroutsim
 
         End If
 l1:
+        If rdr IsNot Nothing Then rdr.Close()
     End Sub
 
 
@@ -172,6 +173,7 @@ l1:
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, pathcheck, cmd_typed_split(4)) = False Then
                         statementpathcheck = False
+                        rdr.Close()
                         GoTo l1
                     End If
                 Else
@@ -327,6 +329,7 @@ l1:
 
         End If
 l1:
+        If rdr IsNot Nothing Then rdr.Close()
     End Sub
 
 
@@ -371,6 +374,7 @@ l1:
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, pathcheck, cmd_typed_split(5)) = False Then
                         statementpathcheck = False
+                        rdr.Close()
                         GoTo l1
                     End If
                 Else
@@ -454,6 +458,7 @@ l1:
         End If
 
 l1:
+        rdr.Close()
 
     End Sub
 
@@ -495,6 +500,7 @@ l1:
             End If
         End If
 l1:
+        rdr.Close()
 
     End Sub
 End Class
