@@ -86,6 +86,7 @@ Partial Public Class frmroutsim
                             rncheck = config_rename_check(routvbles, sttmt, cmd_typed_split(6))
                             If rncheck = False Then
                                 statementpathcheck = False
+                                objrecords2.Close()
                                 Exit Sub
                             End If
 
@@ -136,6 +137,7 @@ Partial Public Class frmroutsim
                                             rncheck = config_rename_check(routvbles, sttmt, cmd_typed_split(6))
                                             If rncheck = False Then
                                                 statementpathcheck = False
+                                                objrecords2.Close()
                                                 Exit Sub
                                             Else
 
@@ -162,6 +164,7 @@ Partial Public Class frmroutsim
                             End If
 
                         End If
+                        objrecords2.Close()
                     End If
                 End If
             End If
@@ -218,6 +221,7 @@ Partial Public Class frmroutsim
                     rncheck = config_rename_check(routvbles, sttmt, cmd_typed_split(6))
                     If rncheck = False Then
                         statementpathcheck = False
+                        objrecordslevel6.Close()
                         Exit Sub
                     Else
 
@@ -301,6 +305,7 @@ Partial Public Class frmroutsim
         cmdendlevel6 = New OleDbCommand(sqlqueryendcommand6, con)
         objrecordsendlevel6 = cmdendlevel6.ExecuteReader
         If objrecordsendlevel6.HasRows Then
+            objrecordsendlevel6.Close()
             cmd_status = ""
             Dim intndx2 As Integer
 
@@ -334,6 +339,7 @@ Partial Public Class frmroutsim
             End If
 
         Else
+            objrecordsendlevel6.Close()
             ' Without an end_cmd row, an edit on a leaf is refused. A node whose next command is
             ' not in the same hierarchy is accepted for verbs other than set. Otherwise cmd_status
             ' keeps the caller's "Incomplete Command".
@@ -418,6 +424,7 @@ Partial Public Class frmroutsim
                             rncheck = config_rename_check(routvbles, sttmt, cmd_typed_split(7))
                             If rncheck = False Then
                                 statementpathcheck = False
+                                objrecords7.Close()
                                 Exit Sub
                             Else
 
@@ -469,6 +476,7 @@ Partial Public Class frmroutsim
                                             rncheck = config_rename_check(routvbles, sttmt, cmd_typed_split(7))
                                             If rncheck = False Then
                                                 statementpathcheck = False
+                                                objrecords7.Close()
                                                 Exit Sub
                                             Else
 
@@ -494,6 +502,7 @@ Partial Public Class frmroutsim
                             End If
 
                         End If
+                        objrecords7.Close()
 
 
                     End If
@@ -553,6 +562,7 @@ Partial Public Class frmroutsim
                     rncheck = config_rename_check(routvbles, sttmt, cmd_typed_split(7))
                     If rncheck = False Then
                         statementpathcheck = False
+                        objrecordslevel7.Close()
                         Exit Sub
                     Else
 
@@ -571,15 +581,18 @@ Partial Public Class frmroutsim
                     nxtcmdsamehier = objrecordslevel7!nextcmd_same_hierarchy
                     checkfor_endcommandin_eighthlevel(leaf_stmt, nxtcmdsamehier)
 
+                    objrecordslevel7.Close()
                     Exit Sub
                 Else
                     If (objrecordslevel7!nextlevel = False And UBound(cmd_typed_split) >= 8) Then
+                        objrecordslevel7.Close()
                         Exit Sub
 
                     Else
 
                         If (objrecordslevel7!nextlevel = False And UBound(cmd_typed_split) = 7) Then
                             cmd_status = ""
+                            objrecordslevel7.Close()
                             Exit Sub
 
 
@@ -602,6 +615,7 @@ Partial Public Class frmroutsim
                 End If
             End If
         End While
+        objrecordslevel7.Close()
 
     End Sub
 
