@@ -27,6 +27,7 @@ Partial Public Class frmroutsim
         Dim eighthlvl_cmd1cmd As New OleDbCommand(sqleighth, con)
         Dim eighthread As OleDbDataReader = eighthlvl_cmd1cmd.ExecuteReader
         If eighthread.HasRows = True Then
+            eighthread.Close()
             cmd_status = ""
             ' Values left from an earlier lookup are cleared so find_rout_vbles fills the array
             ' only from this query.
@@ -51,6 +52,7 @@ Partial Public Class frmroutsim
                 config_modify(routvbles, previousCommand, "")
             End If
         Else
+            eighthread.Close()
             ' edit may only move into a hierarchy, so stopping on a leaf is an error. Otherwise
             ' the status set by the caller stays, unless the row has no next command in the same
             ' hierarchy and the verb is not set; then it is cleared.
@@ -128,6 +130,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, previousConfig, cmd_typed_split(8)) = False Then
                         statementpathcheck = False
+                        eighlvl_rd.Close()
                         Exit Sub
                     End If
                 Else
@@ -161,6 +164,7 @@ Partial Public Class frmroutsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, previousConfig, cmd_typed_split(8)) = False Then
                                 statementpathcheck = False
+                                eighlvl_rd.Close()
                                 Exit Sub
                             End If
                         Else
@@ -173,6 +177,7 @@ Partial Public Class frmroutsim
                     Dim nxt As Boolean = eighlvl_rd("nextcmd_same_hierarchy")
                     checkfor_endcommandin_ninethlevel(leaf_stmt, nxt)
                 End If
+                eighlvl_rd.Close()
 
             End If
         Else
@@ -222,6 +227,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, previousCommand, cmd_typed_split(8)) = False Then
                         statementpathcheck = False
+                        eighthrd_reader.Close()
                         Exit Sub
                     End If
                 Else
@@ -256,6 +262,7 @@ Partial Public Class frmroutsim
                     cmdindex(8) = eighthrd_reader("cmd_index")
                     Dim leaf_stmt As Boolean = eighthrd_reader("leaf_stmt")
                     check_commandinninethlevel(leaf_stmt)
+                    Exit Do
                 End If
             End If
         Loop
@@ -319,6 +326,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, configs, cmd_typed_split(9)) = False Then
                         statementpathcheck = False
+                        ninthlvl_rd.Close()
                         Exit Sub
                     End If
                 Else
@@ -352,6 +360,7 @@ Partial Public Class frmroutsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, configs, cmd_typed_split(9)) = False Then
                                 statementpathcheck = False
+                                ninthlvl_rd.Close()
                                 Exit Sub
                             End If
                         Else
@@ -364,6 +373,7 @@ Partial Public Class frmroutsim
                     Dim nxt As Boolean = ninthlvl_rd("nextcmd_same_hierarchy")
                     checkfor_endcommandin_tenthlevel(leaf_stmt, nxt)
                 End If
+                ninthlvl_rd.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
