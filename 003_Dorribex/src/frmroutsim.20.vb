@@ -85,6 +85,7 @@ Partial Public Class frmroutsim
                     ' checking at once, leaving cmd_status as it was.
                     If config_rename_check(routvbles, routpath_string, cmd_typed_split(9)) = False Then
                         statementpathcheck = False
+                        Dtrhdb10.Close()
                         Exit Sub
                     End If
                 Else
@@ -242,6 +243,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, routpath_string, cmd_typed_split(10)) = False Then
                         statementpathcheck = False
+                        DtrComm10.Close()
                         Exit Sub
                     End If
                 Else
@@ -270,34 +272,36 @@ Partial Public Class frmroutsim
                         cmd_status = "Synatx error,cannot move to that hiererchy"
                     Else
                         cmd_status = ""
-                        ChkForHieriarchy(cmd_smae_hier(8), blnLeafStmt(8), 8)
+                        ChkForHieriarchy(cmd_smae_hier(9), blnLeafStmt(9), 9)
                         For map_index = 0 To UBound(routvbles)
                             routvbles(map_index) = ""
                         Next
                         find_rout_vbles(command_pattern_cmd_queryrandom)
                         routpath_string = cmd_typed_split(1) + " " + cmd_typed_split(2) + " " + cmd_typed_split(3) + " " + cmd_typed_split(4) + " " + cmd_typed_split(5) + " " + cmd_typed_split(6) + " " + cmd_typed_split(7) + " " + cmd_typed_split(8)
 
-                        If cmd_smae_hier(6) = True Or blnLeafStmt(7) = False Then
-                            routpath_string = routpath_string + " " + cmd_typed_split(8)
+                        If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
+                            routpath_string = routpath_string + " " + cmd_typed_split(9)
                         End If
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
-                            If config_rename_check(routvbles, routpath_string, cmd_typed_split(9)) = False Then
+                            If config_rename_check(routvbles, routpath_string, cmd_typed_split(10)) = False Then
                                 statementpathcheck = False
                             Else
 
 
                             End If
                         Else
-                            config_modify(routvbles, routpath_string, cmd_typed_split(9))
+                            config_modify(routvbles, routpath_string, cmd_typed_split(10))
                         End If
                     End If
                 ElseIf DtrComm10("nextlevel") = True And UBound(cmd_typed_split) = 10 Then
                     ' when the command ends at the nineth level but is not a complete command, since
                     'it needs to be setup further in the hierrarchy
                     cmd_status = "Incomplete Command"
+                    cmdindex(10) = DtrComm10("cmd_index")
                     leaf_stmt = DtrComm10("leaf_stmt")
                     checkfor_endcommandin_eleventhlevel(leaf_stmt, DtrComm10("nextcmd_same_hierarchy"))
                 End If
+                DtrComm10.Close()
             End If
         Else
             ' Reached only when the verb is edit and the word-9 entry is a leaf statement.
@@ -374,27 +378,28 @@ Partial Public Class frmroutsim
                 commands(10) = DtrComm11("command")
                 cmd_smae_hier(10) = DtrComm11("nextcmd_same_hierarchy")
                 blnLeafStmt(10) = DtrComm11("leaf_stmt")
-                ChkForHieriarchy(cmd_smae_hier(9), blnLeafStmt(9), 9)
+                DtrComm11.Close()
+                ChkForHieriarchy(cmd_smae_hier(10), blnLeafStmt(10), 10)
                 For map_index = 0 To UBound(routvbles)
                     routvbles(map_index) = ""
                 Next
                 find_rout_vbles(commandin11)
-                routpath_string = cmd_typed_split(1) + " " + cmd_typed_split(2) + " " + cmd_typed_split(3) + " " + cmd_typed_split(4) + " " + cmd_typed_split(5) + " " + cmd_typed_split(6) + " " + cmd_typed_split(7) + cmd_typed_split(8) + " " + cmd_typed_split(9)
+                routpath_string = cmd_typed_split(1) + " " + cmd_typed_split(2) + " " + cmd_typed_split(3) + " " + cmd_typed_split(4) + " " + cmd_typed_split(5) + " " + cmd_typed_split(6) + " " + cmd_typed_split(7) + " " + cmd_typed_split(8) + " " + cmd_typed_split(9)
 
-                If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
-                    routpath_string = routpath_string + " " + cmd_typed_split(9)
+                If cmd_smae_hier(8) = True Or blnLeafStmt(9) = False Then
+                    routpath_string = routpath_string + " " + cmd_typed_split(10)
                 End If
                 ' it will check if the command is of rename or annotate. since in case of rename the old path should not be mentioned which annotate requires, therefoe there needs to be
                 'sparate functions which will modify the file
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
-                    If config_rename_check(routvbles, routpath_string, cmd_typed_split(10)) = False Then
+                    If config_rename_check(routvbles, routpath_string, cmd_typed_split(11)) = False Then
                         statementpathcheck = False
                     Else
 
                     End If
                 Else
                     'it will call a function to modify the output file named configoutput.txt which basically will act like the configuration file of the device 
-                    config_modify(routvbles, routpath_string, cmd_typed_split(10))
+                    config_modify(routvbles, routpath_string, cmd_typed_split(11))
 
                 End If
 
@@ -467,6 +472,7 @@ Partial Public Class frmroutsim
             ' "Incomplete Command" stays.
             cmd_status = ""
         End If
+        DtrComm11.Close()
         '*******************************************************************************
     End Sub
     ''' <summary>
@@ -523,6 +529,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, routpath_string, cmd_typed_split(10)) = False Then
                         statementpathcheck = False
+                        Dtrhdb10.Close()
                         Exit Sub
                     End If
                 Else
@@ -543,6 +550,7 @@ Partial Public Class frmroutsim
                             Exit Do
                         End If
                     End If
+                    Exit Do
 
                 ElseIf Dtrhdb10.Item("nextlevel") = False And UBound(cmd_typed_split) >= 11 Then
                     cmd_status = "Command Not Found"
