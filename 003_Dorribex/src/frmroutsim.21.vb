@@ -34,7 +34,7 @@ Partial Public Class frmroutsim
                 blnLeafStmt(10) = router_command_read1.Item("leaf_stmt")
                 ChkForHieriarchy(cmd_smae_hier(10), blnLeafStmt(10), 10)
                 ' Cleared first so no variable from an earlier level survives, since
-                ' find_rout_vbles fills only indices 0 to 3.
+                ' only indices 0 to 3 are filled.
                 Dim intman As Integer = UBound(routvbles)
                 Dim intcn As Integer
 
@@ -42,9 +42,8 @@ Partial Public Class frmroutsim
                     routvbles(intcn) = ""
                 Next
 
-                ' find_rout_vbles reruns this query and reads only its first row. The variables
-                ' come from that row, whichever row matched above.
-                Call find_rout_vbles(strsql1)
+                ' The variables come from the row that matched above.
+                Call read_rout_vbles(router_command_read1)
 
                 Dim command As String
 
@@ -61,6 +60,7 @@ Partial Public Class frmroutsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, command, cmd_typed_split(10)) = False Then
                         statementpathcheck = False
+                        router_command_read1.Close()
                         Exit Sub
                     End If
                 Else
@@ -145,6 +145,7 @@ Partial Public Class frmroutsim
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, command) = False Then
                     statementpathcheck = False
+                    router_command_read5.Close()
                     Exit Sub
                 Else
 
@@ -164,6 +165,7 @@ Partial Public Class frmroutsim
             cmd_status = ""
         End If
 
+        router_command_read5.Close()
     End Sub
     ''' <summary>
     ''' Same rule as the tenth-level check one level up, using commands9 and cmdindex(1) to
@@ -205,6 +207,7 @@ Partial Public Class frmroutsim
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, command) = False Then
                     statementpathcheck = False
+                    router_command_read5.Close()
                     Exit Sub
                 Else
 
@@ -221,6 +224,8 @@ Partial Public Class frmroutsim
         ElseIf nxtcmdher = False And cmd_typed_split(0) <> "set" Then
             cmd_status = ""
         End If
+
+        router_command_read5.Close()
     End Sub
 
     ''' <summary>
@@ -260,7 +265,19 @@ Partial Public Class frmroutsim
             routvbles(3) = ""
         End If
 
+        router_command_read7.Close()
+    End Sub
 
+    Private Sub read_rout_vbles(ByVal rdr As OleDbDataReader)
+        Dim i As Integer
+
+        For i = 0 To 3
+            If IsDBNull(rdr.Item("routvar" & (i + 1))) Then
+                routvbles(i) = ""
+            Else
+                routvbles(i) = rdr.Item("routvar" & (i + 1))
+            End If
+        Next
     End Sub
 
     ''' <summary>
