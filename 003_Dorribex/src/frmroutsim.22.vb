@@ -41,6 +41,8 @@ Partial Public Class frmroutsim
 
         For vble_ind = 0 To UBound(router_vbles)
             If router_vbles(vble_ind) <> "" Then
+                strPrevHierarchy = ""
+                intCmpVals = 0
                 txt_ind = FreeFile()
                 FileOpen(txt_ind, App_path() & "\jconfig_tmp.jcf", OpenMode.Input)
                 chkval_ind = FreeFile()
@@ -161,6 +163,7 @@ Partial Public Class frmroutsim
                 Loop
                 FileClose(txt_ind)
                 FileClose(chkval_ind)
+                FileCopy(App_path() & "\jconfig_tmp1.jcf", App_path() & "\jconfig_tmp.jcf")
             End If
         Next
         ' The edited copy replaces jconfig_tmp.jcf, so the stored configuration is whatever the
@@ -281,12 +284,11 @@ Partial Public Class frmroutsim
 
                 If InStr(cmd_typd, cmd_banr_shortened) <> 0 Then
                     If Len(cmd_typd) >= Len(cmd_banner) Then
-                        ' Len(cmd_banner) counts both brackets, so this cuts one character more
-                        ' than the bracket-free banner plus its following space. For example,
+                        ' Len(cmd_banner) counts both brackets, so one less than it is the length
+                        ' of the bracket-free banner plus its following space. For example,
                         ' "edit interfaces ge-0/0/0 unit 0" with banner "[edit interfaces]" (17
-                        ' characters) leaves "e-0/0/0 unit 0", which is why the next loop matches
-                        ' tmp_arr(0) with InStr rather than equality.
-                        cmd_banr_shortened = Strings.Right(cmd_typd, Len(cmd_typd) - Len(cmd_banner))
+                        ' characters) leaves "ge-0/0/0 unit 0".
+                        cmd_banr_shortened = Strings.Right(cmd_typd, Len(cmd_typd) - (Len(cmd_banner) - 1))
                         tmp_arr = Split(cmd_banr_shortened, " ")
                         For i = 1 To UBound(cmds_show)
                             If InStr(cmds_show(i), tmp_arr(0)) <> 0 Then
@@ -316,7 +318,6 @@ Partial Public Class frmroutsim
                         In_set = In_set + 1
                     Else
                         cmd_status = cmd_status & ControlChars.NewLine & Space((cmds_level - 1) * 4) & cmds_show(i)
-                        cmds_level = cmds_level + 1
                     End If
                 Next
                 ' The loop leaves i one past its end value: UBound when the last element still has
@@ -328,6 +329,7 @@ Partial Public Class frmroutsim
                         In_set = In_set + 1
                     Else
                         cmd_status = cmd_status & ControlChars.NewLine & Space((cmds_level - 1) * 4) & cmds_show(UBound(cmds_show))
+                        cmds_level = cmds_level - 1
                     End If
                 End If
                 cmds_level = cmds_level - 1
