@@ -108,12 +108,12 @@ Partial Public Class frmroutsim
         Return strmode
     End Function
     Private Function GenerateRandomString(ByRef iLength As Integer) As String
-        Dim nChoice As Random
+        Static nChoice As Random
         Dim chars() As Char
 
-        ' Each call creates a new clock-seeded Random, so calls made within the same clock tick
-        ' return the same string.
-        nChoice = New Random
+        ' The Random is created once and kept between calls, so consecutive calls return
+        ' different strings.
+        If nChoice Is Nothing Then nChoice = New Random
         chars = "abcdefghijklmnopqrstuvwxyz0123456789".ToCharArray
         Dim strrandomstring As String = ""
 
@@ -137,6 +137,7 @@ Partial Public Class frmroutsim
             ' If several rows share the address, the first row read decides the peer.
             intpeerdevid = CInt(objdr("dev_num"))
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -174,6 +175,7 @@ Partial Public Class frmroutsim
             strsrcauthmethod = CStr(objdr("dh_group"))
             strsrcproalgo = CStr(objdr("authentication_algorithm"))
             strsrcenca = CStr(objdr("encryption_algorithm"))
+            objdr.Close()
             If strsrcproalgo <> "" And strsrcproalgo <> "UA" Then
             Else
                 Return False
@@ -191,6 +193,7 @@ Partial Public Class frmroutsim
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -206,6 +209,7 @@ Partial Public Class frmroutsim
             strdesauthmethod = CStr(objdr("dh_group"))
             strdesproalgo = CStr(objdr("authentication_algorithm"))
             strdesenca = CStr(objdr("encryption_algorithm"))
+            objdr.Close()
             If strdesproalgo <> "" And strdesproalgo <> "UA" Then
             Else
                 Return False
@@ -223,6 +227,7 @@ Partial Public Class frmroutsim
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -254,6 +259,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             strsrcmode = CStr(objdr("mode"))
             strsrcPSK = CStr(objdr("pre_shared_key"))
+            objdr.Close()
             If strsrcmode <> "" And strsrcmode <> "UA" Then
             Else
                 Return False
@@ -263,6 +269,7 @@ Partial Public Class frmroutsim
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -274,6 +281,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             strdesmode = CStr(objdr("mode"))
             strdesPSK = CStr(objdr("pre_shared_key"))
+            objdr.Close()
             If strdesmode <> "" And strdesmode <> "UA" Then
             Else
                 Return False
@@ -283,6 +291,7 @@ Partial Public Class frmroutsim
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -307,6 +316,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             strproposaladd = CStr(objdr(0))
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -318,6 +328,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             strpolicyadd = CStr(objdr(2))
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -343,6 +354,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             strikegateadd = CStr(objdr(1))
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -354,6 +366,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             stripolicy = CStr(objdr(0))
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -457,6 +470,7 @@ Partial Public Class frmroutsim
             objdr.Read()
             int_peerdevid = CInt(objdr("dev_num"))
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -484,9 +498,11 @@ Partial Public Class frmroutsim
             strsrcmode = CStr(objdr(1))
             If strsrcmode <> "" And strsrcmode <> "UA" Then
             Else
+                objdr.Close()
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -499,9 +515,11 @@ Partial Public Class frmroutsim
             strdesmode = CStr(objdr(1))
             If strdesmode <> "" And strdesmode <> "UA" Then
             Else
+                objdr.Close()
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -533,6 +551,7 @@ Partial Public Class frmroutsim
             strsrcproposalname = CStr(objdr(1))
             strsrcenua = CStr(objdr(2))
             strsrcauthuat = CStr(objdr(3))
+            objdr.Close()
             If strsrcproposalname <> "" And strsrcproposalname <> "UA" Then
             Else
                 Return False
@@ -558,6 +577,7 @@ Partial Public Class frmroutsim
             strdesproposalname = CStr(objdr(1))
             strdesenua = CStr(objdr(2))
             strdesauthuat = CStr(objdr(3))
+            objdr.Close()
             If strdesproposalname <> "" And strdesproposalname <> "UA" Then
             Else
                 Return False
@@ -601,9 +621,11 @@ Partial Public Class frmroutsim
             strgatenameofsrc = CStr(objdr(2))
             If strsrcmon <> "" And strsrcmon <> "UA" Then
             Else
+                objdr.Close()
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
@@ -643,13 +665,16 @@ Partial Public Class frmroutsim
             strgatenameofdes = CStr(objdr(2))
             If strdesmon <> "" And strdesmon <> "UA" Then
             Else
+                objdr.Close()
                 Return False
             End If
         Else
+            objdr.Close()
             Return False
         End If
         objdr.Close()
         'verify the des gate name with the gateway available in ikegateway table
+        strptr = ""
         objcmd = New OleDbCommand("select * from ike_gateway_pmt where ref=?", con)
         objcmd.Parameters.AddWithValue("?", desdevid)
         objdr = objcmd.ExecuteReader
