@@ -229,6 +229,7 @@ Partial Public Class frmroutsim
                 End While
                 readerintfname.Close()
             End If
+            reader.Close()
         End If
         functoret_dhcpclientdet = strdhcpclientdet
     End Function
@@ -293,6 +294,7 @@ Partial Public Class frmroutsim
             reader.Close()
         Else
             straddmpls = "MPLS not configured"
+            reader.Close()
         End If
         functoret_mplsintdet = straddmpls
     End Function
@@ -359,6 +361,7 @@ Partial Public Class frmroutsim
         Else
             fetch_loopbackaddressofthe_negdevice = ""
         End If
+        reader.Close()
     End Function
     ''' <summary>
     ''' Returns 0 when the name has no row, and callers then query with device number 0.
