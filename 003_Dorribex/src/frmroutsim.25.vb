@@ -53,16 +53,16 @@ Partial Public Class frmroutsim
             End If
         ElseIf long_as_value <> Nothing And int_auto_rou_id_value <> "UA" Then 'condition added on November 09 2009 
             If static_results <> "" Then
-                retstr = "     routing-options{" & vbCrLf & Space(10) & "autonomous-system " & long_as_value & vbCrLf & Space(10) & "router-id" & int_auto_rou_id_value & vbCrLf & static_results & vbCrLf & Space(5) & "}"
+                retstr = "     routing-options{" & vbCrLf & Space(10) & "autonomous-system " & long_as_value & vbCrLf & Space(10) & "router-id " & int_auto_rou_id_value & vbCrLf & static_results & vbCrLf & Space(5) & "}"
             Else
-                retstr = "     routing-options{" & vbCrLf & Space(10) & "autonomous-system " & long_as_value & vbCrLf & Space(10) & "router-id" & int_auto_rou_id_value & vbCrLf & Space(5) & "}"
+                retstr = "     routing-options{" & vbCrLf & Space(10) & "autonomous-system " & long_as_value & vbCrLf & Space(10) & "router-id " & int_auto_rou_id_value & vbCrLf & Space(5) & "}"
             End If
 
         ElseIf long_as_value = Nothing And int_auto_rou_id_value <> "UA" Then 'condition added on November 09 2009 
             If static_results <> "" Then
-                retstr = "     routing-options{" & vbCrLf & Space(10) & "router-id" & int_auto_rou_id_value & vbCrLf & static_results & vbCrLf & Space(5) & "}"
+                retstr = "     routing-options{" & vbCrLf & Space(10) & "router-id " & int_auto_rou_id_value & vbCrLf & static_results & vbCrLf & Space(5) & "}"
             Else
-                retstr = "     routing-options{" & vbCrLf & Space(10) & "router-id" & int_auto_rou_id_value & vbCrLf & Space(5) & "}"
+                retstr = "     routing-options{" & vbCrLf & Space(10) & "router-id " & int_auto_rou_id_value & vbCrLf & Space(5) & "}"
             End If
         Else
             If static_results <> "" Then
@@ -81,11 +81,14 @@ Partial Public Class frmroutsim
         cmd = New OleDbCommand("select * from static_routes_pmt where dev_num=" & intdevnum, con)
         rs = cmd.ExecuteReader()
         If rs.HasRows Then
-            rs.Read()
-            str_dest = rs(0)
-            str_op_mask = rs(1)
-            str_next_hop = rs(2)
-            retStr = Space(10) & "static{" & vbCrLf & Space(15) & "route " & str_dest & "/" & str_op_mask & " " & "next-hop " & str_next_hop & vbCrLf & Space(10) & "}"
+            retStr = Space(10) & "static{"
+            While rs.Read
+                str_dest = rs(0)
+                str_op_mask = rs(1)
+                str_next_hop = rs(2)
+                retStr = retStr & vbCrLf & Space(15) & "route " & str_dest & "/" & str_op_mask & " " & "next-hop " & str_next_hop
+            End While
+            retStr = retStr & vbCrLf & Space(10) & "}"
             fetch_staticroutedet = retStr
         Else
             retStr = ""
@@ -132,11 +135,13 @@ Partial Public Class frmroutsim
         rs1 = cmd.ExecuteReader()
         While rs1.Read
             functo_dispbgpnegdet = functo_dispbgpnegdet & vbCrLf & Space(15) & "group " & rs1(0) & "{" & vbCrLf & Space(20) & "type " & rs1(1)
-            cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdev_num, con)
+            cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdev_num & " and group_name=?", con)
+            cmd.Parameters.AddWithValue("?", rs1(0))
+            lngbgppeeras = 0
             rs2 = cmd.ExecuteReader
             While rs2.Read
                 ' The first peer read writes peer-as at group level. After that, each peer is
-                ' compared with the previous peer's AS, not the group's. For example, peers with
+                ' compared with the group's AS. For example, peers with
                 ' AS 100, 100 and 200 give "peer-as 100", two bare neighbor lines, and then
                 ' "neighbor ... { peer-as 200 }".
                 If lngbgppeeras = 0 Then
@@ -150,9 +155,9 @@ Partial Public Class frmroutsim
                     End If
 
                 End If
-                ' This keeps the last AS for the next comparison. It is never reset between
-                ' groups, so only the first peer of the first group gets a group-level peer-as.
-                lngbgppeeras = rs2(1)
+                ' This keeps the group's AS, taken from its first peer, for the comparisons that
+                ' follow. It is reset at the start of each group.
+                If lngbgppeeras = 0 Then lngbgppeeras = rs2(1)
 
             End While
             rs2.Close()
@@ -210,14 +215,15 @@ Partial Public Class frmroutsim
         Dim str_action As String
         Dim str_state_tracking As String = ""
         Dim str_mixin As String = ""
+        Dim str_prev_function As String = ""
         Dim var1, var2, var3, var4, var5, var6, var7 As String
 
         int_sysdevno = function_toretdevicenumber(system_device)
         cmd = New OleDbCommand("select * from ACL_temp where ref=" & int_sysdevno, con)
         rs = cmd.ExecuteReader()
         While rs.Read
-            ' The header is rebuilt from each row's filter name, while str_mixin keeps adding
-            ' terms. After the loop, every term sits under the last row's filter name.
+            ' A new filter block is opened whenever a row's filter name differs from the
+            ' previous row's, and each row's term is added to the open filter.
             str_function = rs(0)
 
             ' Null columns become empty strings before being passed to functoret_termdetails.
@@ -230,8 +236,13 @@ Partial Public Class frmroutsim
             var7 = IIf(IsDBNull(rs(7)), "", rs(7))
             str_state_tracking = IIf(IsDBNull(rs(8)), "", rs(8))
             ' '' firewall gets printed at this place
-            sstr_acl = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & str_function & " {"
-            str_mixin = str_mixin & vbCrLf & functoret_termdetails(var1, var2, var3, var4, var5, var6, var7, str_state_tracking)
+            If sstr_acl = "" Then
+                sstr_acl = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & str_function & " {"
+            ElseIf str_function <> str_prev_function Then
+                sstr_acl = sstr_acl & vbCrLf & Space(15) & "}" & vbCrLf & Space(15) & "filter " & str_function & " {"
+            End If
+            str_prev_function = str_function
+            str_mixin = vbCrLf & functoret_termdetails(var1, var2, var3, var4, var5, var6, var7, str_state_tracking)
             sstr_acl = sstr_acl + str_mixin
         End While
         ' Closing braces are added only when at least one ACL row was read. With no rows, an empty
@@ -289,6 +300,9 @@ Partial Public Class frmroutsim
         While rs.Read
             strGroup_name = rs(1)
             strexport = rs(2)
+            If strgroup <> "" Then
+                strgroup = strgroup & vbCrLf & Space(15) & "}" & vbCrLf
+            End If
             strgroup = strgroup & Space(15) & "group " & strGroup_name & "{" & vbCrLf & Space(20) & "export " & strexport
 
         End While
@@ -304,12 +318,13 @@ Partial Public Class frmroutsim
         End While
         rs.Close()
 
-        ' Neighbors go after the groups, and one closing brace closes the group opened in the loop
-        ' above. With no groups and no neighbors, the result is empty.
+        ' Neighbors go after the groups, and one closing brace closes the last group opened in the
+        ' loop above; earlier groups are closed in that loop. With no groups and no neighbors, the
+        ' result is empty.
         If strgroup <> "" And strneigh <> "" Then
             strgroup = strgroup & vbCrLf & strneigh & vbCrLf & Space(15) & "}"
         ElseIf strgroup = "" And strneigh <> "" Then
-            strgroup = strneigh & vbCrLf & Space(15) & "}"
+            strgroup = strneigh
         ElseIf strgroup <> "" And strneigh = "" Then
             strgroup = strgroup & vbCrLf & Space(15) & "}"
         End If

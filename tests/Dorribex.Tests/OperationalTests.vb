@@ -77,6 +77,14 @@ Public Class OperationalTests
         Assert.Contains("model: M10i", Cmd("show ver"))
         Assert.Contains("syntax error, expecting <identifier>.", Cmd("show vlans"))
         Assert.Contains("Incomplete Command", Cmd("show"))
+        Sql("insert into BGP_details_pmt values (100, '1.1.1.1', 1)",
+            "insert into static_routes_pmt (dest_ip, dest_mask, nexthop_ip, dev_num) values ('30.0.0.0', '24', '10.0.0.2', 1), ('40.0.0.0', '24', '10.0.0.2', 1)",
+            "insert into BGP_negdetails_pmt (group_name, type_name, dev_num) values ('g1', 'internal', 1), ('g2', 'external', 1)",
+            "insert into BGP_negdetails_pmt (group_name, peer_address, peer_as, dev_num) values ('g1', '10.0.0.2', 100, 1), ('g2', '20.0.0.2', 200, 1)")
+        Dim conf = Cmd("show configuration")
+        Assert.Contains("router-id 1.1.1.1" & vbLf & "          static{" & vbLf & "               route 30.0.0.0/24 next-hop 10.0.0.2" & vbLf &
+                        "               route 40.0.0.0/24 next-hop 10.0.0.2", conf)
+        Assert.Contains("neighbor 10.0.0.2" & vbLf & "               }" & vbLf & "               group g2{", conf)
     End Sub
 
     <Fact>
