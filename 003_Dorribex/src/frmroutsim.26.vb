@@ -214,6 +214,7 @@ Partial Public Class frmroutsim
             poemanage = rd.Item(1)
 
         End If
+        rd.Close()
 
         guard_band_int = guard_band
         poe_manage = poemanage
