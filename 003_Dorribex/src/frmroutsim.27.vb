@@ -218,7 +218,7 @@ Partial Public Class frmroutsim
             i_local_add = functo_retlocaladdr(int_dev_num, i_peer_add)
             i_local_interface = functo_retlocalint(int_dev_num, i_peer_add)
 
-            str_final = str_final & "Peer: " & rdr(3) & " AS " & rdr(2) & " Local: " & i_local_add & " AS " & local_as & vbCrLf & "  Type:" & i_type_name & " State: Established " & "Flags: <sync> " _
+            str_final = str_final & "Peer: " & rdr(3) & " AS " & i_peer_as & " Local: " & i_local_add & " AS " & local_as & vbCrLf & "  Type:" & i_type_name & " State: Established " & "Flags: <sync> " _
                 & vbCrLf & "  Last State: Idle          Last Event: Start " _
                 & vbCrLf & "  Last Error: None" _
                 & vbCrLf & "  Options: <Preference PeerAS Refresh>" _
@@ -229,7 +229,7 @@ Partial Public Class frmroutsim
                 & vbCrLf & "  BFD: disabled, down" _
                 & vbCrLf & vbCrLf & "  Local Interface: " & i_local_interface & ".0" _
                 & vbCrLf & "  output omitted for brevity" _
-                & vbCrLf & "  Peer supports  4 byte AS extension (peer-as " & rdr(2) & ")" _
+                & vbCrLf & "  Peer supports  4 byte AS extension (peer-as " & i_peer_as & ")" _
                 & vbCrLf & "  RIB State: BGP restart is complete" _
                 & vbCrLf & "  Send state: in sync" _
                 & vbCrLf & "  Active prefixes: 0 " _
