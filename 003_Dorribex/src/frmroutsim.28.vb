@@ -127,6 +127,7 @@ Partial Public Class frmroutsim
         If rd.HasRows Then
             rd.Read()
             Dim count As Integer = rd(0)
+            rd.Close()
             If count > 1 Then
                 proctosel_desport_forvstp(vlannum)
             Else
@@ -151,8 +152,8 @@ Partial Public Class frmroutsim
         Dim rootname As String = ""
         Dim root_devnum As Integer
 
-        ' Both lists start with one empty slot and are never reset inside the loops, so entries
-        ' gathered for one neighbour stay in place for every later one.
+        ' Both lists start with one empty slot and are reset for each far switch, so entries
+        ' gathered for one far switch do not carry over to the next.
         Dim arrpricrpinfo As Long() = New Long(0) {}
         Dim devvlnams As String() = New String(0) {}
         Dim rt_pri As Long
@@ -230,6 +231,8 @@ Partial Public Class frmroutsim
                         ' Its link back to nextname(i) marks that switch's facing port as
                         ' designated.
                         If isdev_processin = False Then
+                            arrpricrpinfo = New Long(0) {}
+                            devvlnams = New String(0) {}
                             nextdevnum = functofnddevid(rd(1))
                             cmd = New OleDbCommand("select interface_name,next_dev," _
                                                    & "next_interface_name from interface_details_pmt where dev_num=" _
@@ -251,6 +254,7 @@ Partial Public Class frmroutsim
                                             ReDim Preserve arrpricrpinfo(UBound(arrpricrpinfo, 1) + 1)
                                             devvlnams(UBound(devvlnams, 1)) = functofndmacadd(rd1(1))
                                             ReDim Preserve devvlnams(UBound(devvlnams, 1) + 1)
+                                            rd2.Close()
                                             Exit For
                                         End If
                                         rd2.Close()
@@ -306,17 +310,17 @@ Partial Public Class frmroutsim
                                             cmd = New OleDbCommand("insert into tempvstp(devname,ports,rootport,vlannum) values(?,?," _
                                                                    & True & "," & vlnum & ")", con)
                                             cmd.Parameters.AddWithValue("?", rd(1))
-                                            cmd.Parameters.AddWithValue("?", rd6(0))
+                                            cmd.Parameters.AddWithValue("?", rd8(0))
                                             cmd.ExecuteNonQuery()
                                         End If
                                         rd8.Close()
                                     End If
-                                    rd6.Close()
                                 End If
+                                rd6.Close()
                             Else
                                 ' The name comes from the first vstp_details_pmt row with this
-                                ' priority, whatever its VLAN.
-                                fin_dev = functofinddevnameforvstp(rt_pri)
+                                ' priority in this VLAN.
+                                fin_dev = functofinddevnameforvstp(rt_pri, vlnum)
 
                                 If fin_dev = nextname(i) Then
                                     cmd = New OleDbCommand("select interface_name,next_interface_name from " _
@@ -341,6 +345,7 @@ Partial Public Class frmroutsim
                     End If
 
                 End While
+                rd.Close()
 
             Next
 
@@ -368,13 +373,14 @@ Partial Public Class frmroutsim
     End Function
 
     ''' <summary>
-    ''' This returns Nothing when no switch has this priority.
+    ''' This returns Nothing when no switch in the VLAN has this priority.
     ''' </summary>
-    Private Function functofinddevnameforvstp(priority As Long) As String
+    Private Function functofinddevnameforvstp(priority As Long, vlannum As Integer) As String
         Dim devname As String
         Dim cmd As OleDbCommand
         Dim rd As OleDbDataReader
-        cmd = New OleDbCommand("select dev_name from vstp_details_pmt where bridge_priority=" & priority, con)
+        cmd = New OleDbCommand("select dev_name from vstp_details_pmt where bridge_priority=" & priority & " and vlan_id=?", con)
+        cmd.Parameters.AddWithValue("?", vlannum)
         rd = cmd.ExecuteReader
         If rd.HasRows Then
             rd.Read()
@@ -484,9 +490,10 @@ Partial Public Class frmroutsim
         Dim sfcmd As String
 
         ' The minimum is taken over vstp_details_pmt for this VLAN. The row read is the first
-        ' vstp_details_temp row at that priority, with no VLAN filter.
-        sfcmd = "select dev_num,dev_name,bridge_priority from vstp_details_temp where bridge_priority=(select min(bridge_priority) from vstp_details_pmt where vlan_id=" & vlnum & ")"
+        ' vstp_details_temp row at that priority in this VLAN.
+        sfcmd = "select dev_num,dev_name,bridge_priority from vstp_details_temp where vlan_id=? and bridge_priority=(select min(bridge_priority) from vstp_details_pmt where vlan_id=" & vlnum & ")"
         Dim cmd As OleDbCommand = New OleDbCommand(sfcmd, con)
+        cmd.Parameters.AddWithValue("?", vlnum)
         Dim rd As OleDbDataReader = cmd.ExecuteReader()
         If rd.HasRows Then
             rd.Read()
@@ -507,14 +514,15 @@ Partial Public Class frmroutsim
         rd.Close()
 
         If count <> 0 Then
-            ' On a tie, the MACs of every switch in the VLAN are collected, not only those at the
-            ' lowest priority, and the lowest MAC wins.
+            ' On a tie, the MACs of the switches in the VLAN at the lowest priority are collected,
+            ' and the lowest MAC wins.
             If count > 1 Then
 
                 Dim roots(0) As String
                 Dim rowcount As Integer = 0
                 cmd = New OleDbCommand("select dev_name from vstp_details_pmt where vlan_id=" _
-                                       & vlnum, con)
+                                       & vlnum & " and bridge_priority=?", con)
+                cmd.Parameters.AddWithValue("?", priority)
                 rd = cmd.ExecuteReader
                 While rd.Read
                     roots(UBound(roots, 1)) = rd(0)
