@@ -40,12 +40,13 @@ Partial Public Class frmroutsim
         cmdgetports.Parameters.AddWithValue("?", system_device & "")
         cmdgetports.Parameters.AddWithValue("?", commands(4) & "")
         objreader = cmdgetports.ExecuteReader
+        Try
         While objreader.Read
             ' Columns are read by position from select *: 2 is the port name, 3 the root-port flag
             ' and 4 the designated flag. Reordering the table's columns changes what these lines
             ' read.
             tmpstpintname = objreader(2)
-            tmpdesigportid = objreader(2) & ".0"
+            tmpdesigportid = findportpriority(tmpstpintname)
             tmprp = objreader(3)
             tmpdes = objreader(4)
             ' Role and state are not reset per row, so a row with neither flag set shows the
@@ -79,7 +80,9 @@ Partial Public Class frmroutsim
 
 
         End While
+        Finally
         objreader.Close()
+        End Try
         ' Interfaces whose next_dev is 'UA' are left out. The device number is an Integer, so it
         ' is concatenated into the query rather than passed as a parameter.
         Dim cmdgetrestinf As OleDbCommand = New OleDbCommand("select interface_name from interface_details_pmt where dev_num=" & strdevnum & " and next_dev<>'UA'", con)
@@ -91,7 +94,7 @@ Partial Public Class frmroutsim
         End While
         objreader.Close()
         ' With no rows read, UBound is 0 and this loop does not run.
-        For linctr As Integer = 0 To UBound(strarry) - 1
+        For linctr As Integer = 1 To UBound(strarry)
             ' This lookup does not filter on VLAN, so an interface with a tempvstp row for any
             ' VLAN is left out of the blocked rows.
             Dim cmdgetvstpprnam As OleDbCommand = New OleDbCommand("select ports from tempvstp where devname=? and ports=?", con)
@@ -252,7 +255,7 @@ Partial Public Class frmroutsim
             strarry(UBound(strarry)) = objreader(0)
         End While
         objreader.Close()
-        For linctr As Integer = 0 To UBound(strarry) - 1
+        For linctr As Integer = 1 To UBound(strarry)
             Dim cmdgetstpprnam As OleDbCommand = New OleDbCommand("select ports from tempstp where devname=? and ports=?", con)
             cmdgetstpprnam.Parameters.AddWithValue("?", system_device & "")
             cmdgetstpprnam.Parameters.AddWithValue("?", strarry(linctr) & "")
@@ -336,7 +339,7 @@ Partial Public Class frmroutsim
             strarry(UBound(strarry)) = objreader(0)
         End While
         objreader.Close()
-        For linctr As Integer = 0 To UBound(strarry) - 1
+        For linctr As Integer = 1 To UBound(strarry)
             Dim cmdgetstpprnam As OleDbCommand = New OleDbCommand("select ports from tempstp where devname=? and ports=?", con)
             cmdgetstpprnam.Parameters.AddWithValue("?", system_device & "")
             cmdgetstpprnam.Parameters.AddWithValue("?", strarry(linctr) & "")

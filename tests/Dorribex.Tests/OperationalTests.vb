@@ -188,6 +188,20 @@ Public Class OperationalTests
         Assert.Contains("64 bytes from 40.0.0.2", Cmd("ping 40.0.0.2"))
     End Sub
 
+    ''' <summary>SW1 ge-0/0/0 - SW2 ge-0/0/0, both in VLAN 10, SW1 with the lower bridge priority.</summary>
+    <Fact>
+    Public Sub SpanningTreeOfAVlanListsThePorts()
+        Sql("delete from dev_names_def", "delete from interface_details_def", "insert into dev_names_def values (1, 'SW1'), (2, 'SW2')",
+            "insert into Device_def values (2, 'EX2200-24T-4G', 'SW1'), (2, 'EX2200-24T-4G', 'SW2')",
+            "insert into interface_details_def values ('ge-0/0/0', 'UA', 1, 'UA', 'SW2', 'ge-0/0/0', 'UA', 'UA', 'UA', 'd', 1), ('ge-0/0/0', 'UA', 1, 'UA', 'SW1', 'ge-0/0/0', 'UA', 'UA', 'UA', 'd', 2)")
+        Open()
+        Sql("insert into vlan_details_temp (vlan_id, vlan_name, dev_ref) values (10, 'v10', 1)", "insert into stp_details_pmt (dev_num, dev_name) values (1, 'SW1'), (2, 'SW2')")
+        For Each t In {"vstp_details_pmt", "vstp_details_temp"}
+            Sql("insert into " & t & " (dev_num, dev_name, vlan_id, vlan_name, bridge_priority) values (1, 'SW1', 10, 'v10', 4096), (2, 'SW2', 10, 'v10', 8192)")
+        Next
+        Assert.Contains("ge-0/0/0     128      128", Cmd("show spanning-tree interface vlan-id 10"))
+    End Sub
+
     <Fact>
     Public Sub Ipv6PingAndTracerouteFollowTheNextHops()
         Open()
