@@ -300,16 +300,18 @@ Partial Public Class frmroutsim
       command_check = search_cmd_reader("command")
       identifiercmd = cmd_typed_split(11)
       If identfier_syntax_validate(command_check, identifiercmd) = True Then
-        ' At this level, a placeholder with a deeper level and cmd_typed_words >= 12 only sets
-        ' cmd_status. No thirteenth-level check starts from here, and verbose keeps its value.
+        ' At this level, a placeholder with a deeper level and cmd_typed_words >= 12 stores the
+        ' index and continues with the thirteenth-level check.
         If search_cmd_reader("nextlevel") = True And cmd_typed_words >= 12 Then
+          cmdindex(11) = search_cmd_reader(0)
           cmd_status = "Command Not Found"
+          verbose = check_commandin_thirteenthlevel()
         End If
         If search_cmd_reader("nextlevel") = False And cmd_typed_words >= 11 Then
         ElseIf search_cmd_reader("nextlevel") = True And cmd_typed_words = 11 Then
           ' As at the ninth level, column 0 is taken as the index.
           cmdindex(11) = search_cmd_reader(0)
-          verbose = check_nextcommandin_twelvethlevel()
+          verbose = check_nextcommandin_thirteenthlevel()
         End If
         Exit While
       End If
