@@ -93,13 +93,14 @@ Partial Public Class frmroutsim
                             'get the details of the next device through which the current device is connected 
                             cmd = New OleDbCommand("select interface_name,next_dev,next_interface_name from interface_details_pmt where dev_num=" & tmpdevnum & " and next_dev<>'UA' order by next_dev", con)
                             dr1 = cmd.ExecuteReader()
+                            ReDim bp_priority(0)
+                            ReDim tmpstr(0)
                             'if next device is rootswitch get its priority and mac-address
                             While dr1.Read()
                                 ' Only neighbours that also link straight to the root switch are
                                 ' candidates. The current device j is one of them whenever the
-                                ' next device links back to it. Entries gathered for earlier
-                                ' devices stay in bp_priority and tmpstr, because neither array is
-                                ' cleared here.
+                                ' next device links back to it. Both bp_priority and tmpstr start
+                                ' empty for each next device.
                                 For i = 0 To UBound(tmpdevname) - 1
                                     If dr1(1) = tmpdevname(i) Then
 
@@ -137,12 +138,12 @@ Partial Public Class frmroutsim
                             If prinmacadd = 0 Or prinmacadd = 32768 Then
                                 'when priority is same finding the lower mac address
                                 prinmacadd = 32768
-                                smacaddr = tmpstr(0)
+                                smacaddr = Nothing
                                 For i = 0 To UBound(tmpstr) - 1
                                     ' MAC addresses compare as strings, so the lowest string is
                                     ' only the lowest address when all stored addresses share
                                     ' length, separators and letter case.
-                                    If tmpstr(i) < smacaddr Then
+                                    If (bp_priority(i) = 0 Or bp_priority(i) = 32768) AndAlso (smacaddr Is Nothing OrElse tmpstr(i) < smacaddr) Then
                                         smacaddr = tmpstr(i)
                                     End If
                                 Next i
@@ -173,10 +174,16 @@ Partial Public Class frmroutsim
                             Else
                                 Dim tmpdevname1 As String
 
-                                tmpdevname1 = functofinddevname(prinmacadd)
-                                ' The lookup by priority returns the first switch with that value,
-                                ' so two switches sharing a non-default priority resolve to
-                                ' whichever row comes first.
+                                ' Device j is taken only when it has this priority and the lowest
+                                ' MAC among the candidates sharing that priority.
+                                tmpdevname1 = ""
+                                If findswitchpriority(tmpdevname(j)) = prinmacadd Then
+                                    tmpdevname1 = tmpdevname(j)
+                                    smacaddr = functofndmacadd(tmpdevname(j))
+                                    For i = 0 To UBound(tmpstr) - 1
+                                        If bp_priority(i) = prinmacadd And tmpstr(i) < smacaddr Then tmpdevname1 = ""
+                                    Next i
+                                End If
                                 If tmpdevname1 = tmpdevname(j) Then
                                     cmd = New OleDbCommand("select interface_name,next_interface_name from interface_details_pmt where next_dev=? and dev_num=" & tmpdevnum, con)
                                     cmd.Parameters.AddWithValue("?", tmpdevname(j))
@@ -250,8 +257,8 @@ Partial Public Class frmroutsim
         Dim s2_arr() As String = Split(s2, "#")
         Dim sdev, srcdev, ddev, desdev As String
         Dim sdev_prt, srcdev_prt, ddev_prt, desdev_prt As String
-        Dim s_pri As Long
-        Dim d_pri As Long
+        Dim s_pri As Long = 32768
+        Dim d_pri As Long = 32768
 
         sdev = s1_arr(0)
         sdev_prt = s1_arr(1)
@@ -263,8 +270,7 @@ Partial Public Class frmroutsim
         cmd = New OleDbCommand("select bridge_priority from stp_details_pmt where dev_name=?", con)
         cmd.Parameters.AddWithValue("?", sdev)
         dr = cmd.ExecuteReader
-        ' A device with no stp_details_pmt row keeps priority 0 and so wins any comparison against
-        ' a configured device.
+        ' A device with no stp_details_pmt row keeps the default priority 32768.
         If dr.HasRows Then
             dr.Read()
             s_pri = dr(0)
@@ -333,7 +339,7 @@ Partial Public Class frmroutsim
     ''' <summary>
     ''' Returns "device#mac". A switch flagged root_switch takes precedence, and only the first
     ''' flagged row is used. Otherwise the lowest bridge priority wins. A tie on that priority is
-    ''' broken by the lowest mac_addr in all of switch_macaddr.
+    ''' broken by the lowest mac_addr among the switches sharing that priority.
     ''' </summary>
     Private Function functofind_rootswitch() As String
         Dim smacaddr, tmpdvname As String
@@ -390,8 +396,10 @@ Partial Public Class frmroutsim
             'when the count is more than one hence finding the root switch automatically with the lowest mac-address
             If cntval <> 0 Then
                 If cntval > 1 Then
-                    tsql = "select dev_name,mac_addr from switch_macaddr where mac_addr=(select min(mac_addr) from switch_macaddr)"
+                    tsql = "select dev_name,mac_addr from switch_macaddr where dev_name in (select dev_name from stp_details_pmt where bridge_priority=?) and mac_addr=(select min(mac_addr) from switch_macaddr where dev_name in (select dev_name from stp_details_pmt where bridge_priority=?))"
                     cmd = New OleDbCommand(tsql, con)
+                    cmd.Parameters.AddWithValue("?", priority)
+                    cmd.Parameters.AddWithValue("?", priority)
                     dr = cmd.ExecuteReader
                     If dr.HasRows Then
                         dr.Read()
@@ -403,8 +411,7 @@ Partial Public Class frmroutsim
                     cmd = New OleDbCommand("select mac_addr from switch_macaddr where dev_name=?", con)
                     cmd.Parameters.AddWithValue("?", rstr_dev)
                     dr = cmd.ExecuteReader
-                    dr.Read()
-                    rstr_mac = dr(0)
+                    If dr.Read() Then rstr_mac = dr(0)
                 End If
                 dr.Close()
             End If
@@ -573,6 +580,7 @@ Partial Public Class frmroutsim
             Else
                 vlan_name = "Default"
             End If
+            dr1.Close()
             ' The ".0" suffix counts toward the 18-column width, so interface names longer than 16
             ' characters or VLAN names longer than 18 make Space fail.
             functoret_ethernetswitchdet = functoret_ethernetswitchdet & curstr & Space(18 - Len(curstr)) & curstatus & Space(7 - Len(curstatus)) & vlan_name & Space(18 - Len(vlan_name)) & "unblocked" & vbCrLf
