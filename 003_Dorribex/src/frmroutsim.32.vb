@@ -512,11 +512,11 @@ Partial Public Class frmroutsim
                     neighbourip_parts = Split(strth, ".")
                     nextip_parts = Split(reader3.Item("interface_ip"), ".")
                     If UBound(neighbourip_parts) = 3 And UBound(nextip_parts) = 3 Then
-                        strcurr = neighbourip_parts(0)
-                        strnext = nextip_parts(0)
+                        strcurr = neighbourip_parts(0).PadLeft(3, "0"c)
+                        strnext = nextip_parts(0).PadLeft(3, "0"c)
                         For i As Integer = 1 To 3
-                            strcurr = strcurr & neighbourip_parts(i)
-                            strnext = strnext & nextip_parts(i)
+                            strcurr = strcurr & "." & neighbourip_parts(i).PadLeft(3, "0"c)
+                            strnext = strnext & "." & nextip_parts(i).PadLeft(3, "0"c)
                         Next
 
                         If strcurr < strnext Then
