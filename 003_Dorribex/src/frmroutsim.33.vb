@@ -98,14 +98,18 @@ Partial Public Class frmroutsim
         Next
         ' After the loop indent_lines equals UBound(cmds_show), or 2 when the loop did not run, so
         ' the last entry goes one level deeper than the one before it.
-        current_config = current_config & " {" & vbCrLf & Space((indent_lines - 1) * 4) & cmds_show(UBound(cmds_show))
+        If UBound(cmds_show) > 1 Then
+            current_config = current_config & " {" & vbCrLf & Space((indent_lines - 1) * 4) & cmds_show(UBound(cmds_show))
+        End If
         current_config = current_config & ";"
         ' Closes the ctrl_open_br braces opened in the loop. The final "}" below closes the one
         ' opened for the last entry.
         For indent_lines = 0 To ctrl_open_br - 1
             current_config = current_config & vbCrLf & Space((ctrl_open_br - indent_lines) * 4) & "}"
         Next
-        current_config = current_config & vbCrLf & "}"
+        If UBound(cmds_show) > 1 Then
+            current_config = current_config & vbCrLf & "}"
+        End If
         FileOpen(cfg_stmt, App_path() & "\config_stmt.txt", OpenMode.Output)
         PrintLine(cfg_stmt, current_config)
         FileClose(cfg_stmt)
@@ -239,7 +243,7 @@ Partial Public Class frmroutsim
                         ' in_br is the path of block names from the device block down. A block
                         ' counts as on the path when its path is contained in search_string, so
                         ' only blocks leading to the target are recorded and entered.
-                        If InStr(search_string, in_br) Then
+                        If InStr(search_string & " ", in_br & " ") Then
                             match_str_found = True
                         End If
 
@@ -393,7 +397,7 @@ Partial Public Class frmroutsim
 
 
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         strPolicy = strPolicy + "SPACE"
         Dim temp As String()
         ' Items are separated by the literal text "SPACE". The appended separator leaves an empty
@@ -452,7 +456,7 @@ Partial Public Class frmroutsim
 
 
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         strPolicy = strPolicy + "SPACE"
         Dim temp As String()
         temp = Split(strPolicy, "SPACE")
@@ -512,7 +516,7 @@ Partial Public Class frmroutsim
         open_file1.Read()
         dev_num = open_file1.Item("dev_num")
         open_file1.Close()
-        sql_qry = New System.Data.OleDb.OleDbCommand("DELETE * from from_matchconditions_temp where policy_name = ? and term_name = ? and protocol = ? and dev_num = " & dev_num, con)
+        sql_qry = New System.Data.OleDb.OleDbCommand("DELETE * from from_matchconditions_temp where policy_name = ? and term_name = ? and " & IIf(commands(6) = "prefix-list", "prefix_list", "protocol") & " = ? and dev_num = " & dev_num, con)
         sql_qry.Parameters.AddWithValue("@policy_name", strPolicy)
         sql_qry.Parameters.AddWithValue("@term_name", strTerm)
         sql_qry.Parameters.AddWithValue("@protocol", str_match_temp(1))
