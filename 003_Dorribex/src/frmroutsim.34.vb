@@ -174,7 +174,8 @@ Partial Public Class frmroutsim
             cmd = New OleDbCommand("select area_num from area_temp where dev_num = " & intDevNum, con)
             rdr = cmd.ExecuteReader
             While rdr.Read()
-                cmd = New OleDbCommand("UPDATE area_temp SET con_to_backbone = false where dev_num = " & rdr(0), con)
+                cmd = New OleDbCommand("UPDATE area_temp SET con_to_backbone = false where area_num = " & rdr(0) & " and dev_num = ?", con)
+                cmd.Parameters.AddWithValue("?", intDevNum)
                 cmd.ExecuteNonQuery()
             End While
             rdr.Close()
@@ -246,6 +247,7 @@ Partial Public Class frmroutsim
             rdr.Close()
             Exit Sub
         End If
+        rdr.Close()
         cmd = New OleDbCommand("select max(ospf_index) from ospf_neighbors_temp", con)
         rdr = cmd.ExecuteReader()
         If rdr.HasRows = True Then
@@ -319,6 +321,7 @@ Partial Public Class frmroutsim
             If rdr(0) = "T" Or rdr(0) = "S" Then
                 flag = False
                 CreateVirtualLink = "Stub areas cannot act as transit areas"
+                rdr.Close()
                 Exit Function
             End If
         End While
@@ -386,14 +389,17 @@ Partial Public Class frmroutsim
                         cmd = New OleDbCommand("UPDATE area_temp SET con_to_backbone = true where area_num = " & rdr(0), con)
                         cmd.ExecuteNonQuery()
                     End While
+                    rdr.Close()
                     ' Shift later entries down one slot to close the gap, then drop the last slot;
-                    ' a one-element array is not shrunk.
+                    ' a one-element array is not shrunk, its only slot is emptied instead.
                     For intIndex1 = intIndex To UBound(gstrVLinkPair) - 1
                         gstrVLinkPair(intIndex1) = gstrVLinkPair(intIndex1 + 1)
                     Next
 
                     If UBound(gstrVLinkPair) > 0 Then
                         ReDim Preserve gstrVLinkPair(UBound(gstrVLinkPair) - 1)
+                    Else
+                        gstrVLinkPair(0) = ""
                     End If
 
                     Exit For
@@ -438,7 +444,7 @@ Partial Public Class frmroutsim
             rdr = cmd.ExecuteReader()
             Dim str1 As String
             While rdr.Read()
-                str1 = rdr("command_desc")
+                str1 = IIf(IsDBNull(rdr("command_desc")) = True, "", rdr("command_desc"))
                 ' Descriptions of 93 characters or more are split after character 80 and continued
                 ' on a line indented 13 spaces; a 100-character text becomes 80 plus 20. Shorter
                 ' ones stay on one line.
