@@ -83,10 +83,10 @@ Partial Public Class frmroutsim
                     cmd_help = cmd_help & vbCrLf & helpreader_cmd6.Item("command")
                 End If
                 ' Pads names to a 40-character column. For example, an 8-character name gets 32
-                ' spaces, so its description starts at column 41. The padding uses the stored
-                ' name, so "end_cmd" (7 characters) shown as "carriage return" (15 characters)
-                ' pushes its description to column 49. Names over 40 characters make Space throw.
-                cmd_help = cmd_help & Space(40 - Len(helpreader_cmd6.Item("command"))) & helpreader_cmd6.Item("command_desc")
+                ' spaces, so its description starts at column 41. The padding uses the shown
+                ' name, so "end_cmd" shown as "carriage return" is padded by the length of
+                ' "carriage return". Names over 40 characters make Space throw.
+                cmd_help = cmd_help & Space(40 - Len(If(helpreader_cmd6.Item("command") = "end_cmd", "carriage return", CStr(helpreader_cmd6.Item("command"))))) & helpreader_cmd6.Item("command_desc")
             End If
         End While
         helpreader_cmd6.Close()
