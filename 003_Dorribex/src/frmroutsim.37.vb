@@ -283,8 +283,8 @@ Partial Public Class frmroutsim
           leaf_stmt = drline2("leaf_stmt")
           check_help_commandintwelvethlevel(cmd_typed, leaf_stmt)
         ElseIf drline2("nextlevel") = False And UBound(cmd_typed_split) = 11 Then
-          crrg_ret = crrg_ret & vbNewLine & "carriage return"
-          crrg_ret = crrg_ret & help_sptline
+          cmd_help = cmd_help & vbNewLine & "carriage return"
+          cmd_help = cmd_help & help_sptline
         ElseIf drline2("nextlevel") = True And UBound(cmd_typed_split) = 11 Then
           leaf_stmt = drline2("leaf_stmt")
           nxtcmdhrchy = drline2("nextcmd_same_hierarchy")
@@ -348,8 +348,8 @@ Partial Public Class frmroutsim
           leaf_stmt = drline2("leaf_stmt")
           check_help_commandinthirteenthlevel(cmd_typed, leaf_stmt)
         ElseIf drline2("nextlevel") = False And UBound(cmd_typed_split) = 12 Then
-          crrg_ret = crrg_ret & vbNewLine & "carriage return"
-          crrg_ret = crrg_ret & help_sptline
+          cmd_help = cmd_help & vbNewLine & "carriage return"
+          cmd_help = cmd_help & help_sptline
         ElseIf drline2("nextlevel") = True And UBound(cmd_typed_split) = 12 Then
           leaf_stmt = drline2("leaf_stmt")
           nxtcmdhrchy = drline2("nextcmd_same_hierarchy")
