@@ -71,7 +71,17 @@ Partial Public Class frmroutsim
                     End While
                     rd.Close()
                 ElseIf UBound(cmd_typed_split) > 2 Then
-
+                    While rd.Read
+                        If StrComp(rd.Item("command").ToString(), cmd_typed_split(2), CompareMethod.Text) = 0 Then
+                            commands(1) = rd.Item("command")
+                            cmdindex(2) = rd.Item("cmd_index")
+                            If rd.Item("nextlevel") = True Then
+                                check_help_commandinthirdlevel_withoutspace(rd.Item("leaf_stmt"))
+                            End If
+                            Exit While
+                        End If
+                    End While
+                    rd.Close()
                 End If
 
             ElseIf i = 1 Then
