@@ -170,6 +170,7 @@ Partial Public Class frmroutsim
             ' serves all passes. If "Begin <name>" is never found, row 1 keeps its earlier
             ' value.
             FileOpen(jfile, App_path() & "\jconfig_pmt.jcf", OpenMode.Input) 'Open it for viewing
+            Try
             While EOF(jfile) = False
                 '*** read file line by line, keep searching for the system "Begin" statement
                 linedata = LineInput(jfile)
@@ -245,6 +246,7 @@ Partial Public Class frmroutsim
 
                         ElseIf InStr(linedata, "End") <> 0 Then
                             '*** this is the end
+                            If nextone_exit = 0 Then Exit While
                             nextone_exit = nextone_exit - 1
                         End If
 
@@ -252,7 +254,9 @@ Partial Public Class frmroutsim
                 End If
 
             End While
-            FileClose(jfile)
+            Finally
+                FileClose(jfile)
+            End Try
         Next fileIndex
     End Sub
 
