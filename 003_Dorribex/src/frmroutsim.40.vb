@@ -64,7 +64,7 @@ Partial Public Class frmroutsim
 
                             ' Pads the name out to column 40 so the descriptions line up. For
                             ' example, a 10-character name gets 30 spaces.
-                            cmd_help = cmd_help & Space(40 - Len(ord.Item("command"))) & ord.Item("command_desc")
+                            cmd_help = cmd_help & Space(40 - Len(If(ord.Item("command") = "end_cmd", "carriage return", CStr(ord.Item("command"))))) & ord.Item("command_desc")
                         End If
                     End While
                     ord.Close()
@@ -99,7 +99,7 @@ Partial Public Class frmroutsim
                                 cmd_help = cmd_help & vbCrLf & ord.Item("command")
                             End If
 
-                            cmd_help = cmd_help & Space(40 - Len(ord.Item("command"))) & ord.Item("command_desc")
+                            cmd_help = cmd_help & Space(40 - Len(If(ord.Item("command") = "end_cmd", "carriage return", CStr(ord.Item("command"))))) & ord.Item("command_desc")
                         End If
                     End If
                 End If
