@@ -80,10 +80,11 @@ Partial Public Class frmroutsim
                                 End If
                                 ' This pads each name to 40 characters so descriptions line up.
                                 ' For example, "route" (5 characters) gets 35 spaces. The pad is
-                                ' worked out from the stored name even when "carriage return" is
-                                ' printed. A stored command longer than 40 characters gives Space
-                                ' a negative count, which raises ArgumentException.
-                                cmd_help = cmd_help & Space(40 - Len(dr("command"))) & dr("command_desc")
+                                ' worked out from the text actually printed, so "carriage return"
+                                ' is measured in place of the stored name. A stored command longer
+                                ' than 40 characters gives Space a negative count, which raises
+                                ' ArgumentException.
+                                cmd_help = cmd_help & Space(40 - Len(If(dr("command") = "end_cmd", "carriage return", CStr(dr("command"))))) & dr("command_desc")
                             End If
                         End While
                         dr.Close()
@@ -123,7 +124,7 @@ Partial Public Class frmroutsim
                             Else
                                 cmd_help = cmd_help & vbNewLine & dr("command")
                             End If
-                            cmd_help = cmd_help & Space(40 - Len(dr("command"))) & dr("command_desc")
+                            cmd_help = cmd_help & Space(40 - Len(If(dr("command") = "end_cmd", "carriage return", CStr(dr("command"))))) & dr("command_desc")
                         End If
                     End If
 line:
