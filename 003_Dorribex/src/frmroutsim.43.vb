@@ -179,15 +179,16 @@ T:
         FileOpen(fhnd_t, App_path() & "\jconfig_tmp1.jcf", OpenMode.Input)
         fhnd_t1 = FreeFile()
         FileOpen(fhnd_t1, App_path() & "\jconfig_tmp.jcf", OpenMode.Output)
-        ' A quoted line directly followed by another quoted line is dropped, so a new comment
+        ' A comment line (one starting with a double quote) directly followed by another comment
+        ' line is dropped, so a new comment
         ' inserted above a statement that already had one replaces the old comment. The second
         ' line of such a pair is printed without being checked against the line after it.
         While Not EOF(fhnd_t)
             check_line = LineInput(fhnd_t)
-            If InStr(check_line, Chr(34)) <> 0 Then
+            If Microsoft.VisualBasic.Left(Trim(check_line), 1) = Chr(34) Then
                 temp_line = check_line
                 check_line = LineInput(fhnd_t)
-                If InStr(check_line, Chr(34)) <> 0 Then
+                If Microsoft.VisualBasic.Left(Trim(check_line), 1) = Chr(34) Then
                     PrintLine(fhnd_t1, check_line)
                 Else
                     PrintLine(fhnd_t1, temp_line)
@@ -221,6 +222,13 @@ T:
         Dim string_search_line As String
         Dim search_end_line_i As Integer
         search_begin_line = ""
+        Dim temp_path2() As String
+        temp_path2 = Split(search_string, " ")
+        If UBound(temp_path2) > 0 Then
+            search_begin_line = temp_path2(0) & " = " & temp_path2(1)
+        Else
+            search_begin_line = temp_path2(0)
+        End If
         Dim temp_hirarchy As String
         temp_hirarchy = system_device
         temp_hirarchy = "Begin" & " " & temp_hirarchy
@@ -239,7 +247,7 @@ T:
                 While Not EOF(fhnd)
                     check_line_begin = LineInput(fhnd)
                     search_word = Trim(check_line_begin)
-                    ' search_begin_line is empty, so a blank line also counts as a match besides
+                    ' search_begin_line holds the statement as "name = value", matched besides
                     ' the block header "Begin <search_string>".
                     If search_word = "Begin" & " " & search_string Or search_word = search_begin_line Then
                         cmd_status = ""
@@ -405,6 +413,8 @@ T:
                         PrintLine(fhnd_tmp, check_line)
                     End If
                 End While
+            Else
+                PrintLine(fhnd_tmp, check_line)
             End If
         End While
         FileClose(free_fhnd)
