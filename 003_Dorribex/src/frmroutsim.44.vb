@@ -88,7 +88,7 @@ Partial Public Class frmroutsim
                                     Do Until EOF(int_origdevfile)
 
                                         LineFrmFile_Range = LineInput(int_origdevfile)
-                                        TempStmt = Trim(TempStmt)
+                                        TempStmt = Trim(LineFrmFile_Range)
                                         If TempStmt = strStmtToSearch Then
                                             PrintLine(int_topologyfile, LineFrmFile_Range)
                                             Do Until EOF(int_origdevfile)
@@ -462,6 +462,11 @@ Partial Public Class frmroutsim
                 srcprotocol = functo_retsourceprotocol(src_ip)
                 j = 0
                 same_ip_used = False
+                ifl3interface = True
+                ip_add_has_vlan = False
+                next_ip_add = ""
+                strnexthopdevname = ""
+                inputvrfname = ""
                 ' i is not reset per source, so used_ip keeps addresses from every source already
                 ' tried.
                 ReDim Preserve used_ip(i)
@@ -581,7 +586,7 @@ Partial Public Class frmroutsim
 
 
                 ' With protocol "o", only ospf_cond_check decides.
-                If srcprotocol = "o" Then
+                If srcprotocol = "o" And next_ip_add <> "" Then
 
                     bln_ospf_check = False
 
