@@ -67,6 +67,7 @@ Partial Public Class frmroutsim
             ' The reply has the form "True#4" or "False#4", meaning whether the destination was
             ' reached and the new stack top; an empty reply leaves k and the flag unchanged.
             c = fetch_otheripdet1(ip_chkrslt, strSrcIFaceProt, uip_index, intc, k)
+            uip_index = UBound(used_ip)
             cresult = Split(c, "#")
             If c <> "" Then
                 destip_chkflg = CBool(cresult(0))
@@ -132,6 +133,7 @@ Partial Public Class frmroutsim
         Else
             ' With no interface row for the address, it is looked up as a VLAN address and mapped
             ' through its VLAN name and device reference to an interface.
+            reader_fetch.Close()
             fetch_frmdevirecord = New OleDbCommand("select * from vlan_details_pmt where address=?", con)
             fetch_frmdevirecord.Parameters.AddWithValue("?", If(src1_ip, ""))
             reader_fetch = fetch_frmdevirecord.ExecuteReader
@@ -252,6 +254,7 @@ Partial Public Class frmroutsim
                     If (reader_fetch.Item(1) = des_ip And ipgrp_avaliable = True) And ip_chk8 = True Then
                         destip_chkflg = True
                         fresult = destip_chkflg & "#" & k
+                        reader_fetch.Close()
                         Return fresult
                     End If
                 End While
@@ -266,7 +269,11 @@ Partial Public Class frmroutsim
             ' appended and moves the stack top down by one.
             k -= 1
             uip_index2 = UBound(path) - 1
-            ReDim Preserve path(uip_index2)
+            If uip_index2 < 0 Then
+                ReDim path(0)
+            Else
+                ReDim Preserve path(uip_index2)
+            End If
             fresult = destip_chkflg & "#" & k
             Return fresult
         End If
@@ -383,7 +390,11 @@ Partial Public Class frmroutsim
                 k -= 1
                 For i = 0 To UBound(path)
                     If path(i) = e5 Then
-                        ReDim Preserve path(i - 1)
+                        If i = 0 Then
+                            ReDim path(0)
+                        Else
+                            ReDim Preserve path(i - 1)
+                        End If
                         Exit For
                     End If
                 Next
