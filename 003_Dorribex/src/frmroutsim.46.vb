@@ -134,6 +134,7 @@ Partial Public Class frmroutsim
                 ' Returns on the first matching row; the remaining rows are not read.
                 If retreader(1) = des_ip And binterfaceup = True And bconditiontochek = True Then
                     fetch_otheripdet = True
+                    retreader.Close()
                     Exit Function
                 End If
             Loop
@@ -475,8 +476,8 @@ Partial Public Class frmroutsim
         Dim next_ip_arr() As String
         Dim dimensions_ctr As Integer
         ' This reads the same row as the mask above, so current_ipadd must have a row. A pair is
-        ' rejected only when both fields hold the same marker, "", "UA" or "NA".
-        If (Sel_Reader(1) <> "" Or Sel_Reader(2) <> "") And (Sel_Reader(1) <> "UA" Or Sel_Reader(2) <> "UA") And (Sel_Reader(1) <> "NA" Or Sel_Reader(2) <> "NA") Then
+        ' rejected when either field holds a marker, "", "UA" or "NA".
+        If (Sel_Reader(1) <> "" And Sel_Reader(2) <> "") And (Sel_Reader(1) <> "UA" And Sel_Reader(2) <> "UA") And (Sel_Reader(1) <> "NA" And Sel_Reader(2) <> "NA") Then
             next_interface_ip = Sel_Reader(1)
             next_interface_mask = Sel_Reader(2)
             next_ip_arr = Split(next_interface_ip, ".")
