@@ -123,6 +123,7 @@ Partial Public Class frmroutsim
                                 calculate_path()                               'final des ip is reached then end path finding
                                 ' GoTo loop1 moves on to the next source ip, while the Exit For at
                                 ' the direct-hit check ends the search over all sources.
+                                rdr.Close()
                                 GoTo loop1
                             End If
                         End While
@@ -274,6 +275,7 @@ Partial Public Class frmroutsim
                                     End If
                                     If rdr.Item(1) = des_ip And flag = True Then
                                         calculate_path()                               'final des ip is reached then end path finding
+                                        rdr.Close()
                                         GoTo loop1
                                     End If
                                 End While
@@ -358,7 +360,11 @@ Partial Public Class frmroutsim
                                     y = y - 1
                                     For int2 = 0 To UBound(path)
                                         If path(int2) = chk_path Then    'if pathfinder dint find a next device to follow
-                                            ReDim Preserve path(int2 - 1)
+                                            If int2 = 0 Then
+                                                ReDim path(0)
+                                            Else
+                                                ReDim Preserve path(int2 - 1)
+                                            End If
                                             Exit For
                                         End If
 
@@ -448,7 +454,7 @@ loop1:
         ' Time of day only, 24-hour, with no date.
         time = Now.ToString("HH:mm:ss")
         cmd = New OleDbCommand("select interface_details_pmt.interface_ip,interface_details_pmt.next_dev from interface_details_pmt inner join dev_names on interface_details_pmt.dev_num=dev_names.dev_num where dev_names.dev_name=?", con)
-        cmd.Parameters.AddWithValue("?", If(tel_from_use_dev, ""))
+        cmd.Parameters.AddWithValue("?", If(tel_from_sys_dev, ""))
         rdr = cmd.ExecuteReader
         ' Picks the origin interface whose next_dev is the target; with no match ipdev ends as the
         ' last row's interface ip, or stays empty if the origin device has no rows.
@@ -472,6 +478,7 @@ loop1:
             tel_dev_no = CInt(rdr.Item(0))
             teldev = rdr.Item(1)
         End If
+        rdr.Close()
         ' OLE DB binds ? parameters by position, so the AddWithValue calls must stay in the order
         ' of the column list.
         cmd = New OleDbCommand("insert into userlogin_info (user_name,time_info,tty_from,ref) values (?,?,?,?)", con)
