@@ -65,6 +65,7 @@ Partial Public Class frmroutsim
         config_handle2 = FreeFile()
         FileOpen(config_handle2, App_path() & "\jconfig_tmp.jcf", OpenMode.Output)
 
+        Try
         If banner = "[edit]" Then
 
             ' The working file and the default file are read in lockstep, one line from each per
@@ -224,9 +225,11 @@ Partial Public Class frmroutsim
 
         End If
 
-        FileClose(config_handle1)
-        FileClose(config_handle2)
-        FileClose(config_handle)
+        Finally
+            FileClose(config_handle1)
+            FileClose(config_handle2)
+            FileClose(config_handle)
+        End Try
 
         ' The result is copied back over jconfig_tmp1.jcf, which is the working file the next
         ' delete reads.
