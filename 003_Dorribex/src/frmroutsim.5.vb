@@ -40,7 +40,7 @@ Partial Public Class frmroutsim
                 ' The range test runs only after number_check returns True, so CDbl is never
                 ' reached for a value that number_check rejected.
                 If number_check(identifier_value) Then
-                    If CDbl(identifier_value) >= 0 And CDbl(identifier_value) <= 65546 Then
+                    If CDbl(identifier_value) >= 0 And CDbl(identifier_value) <= 65535 Then
                         identfier_syntax_validate = True
                     End If
                 End If
@@ -123,7 +123,7 @@ Partial Public Class frmroutsim
                     identfier_syntax_validate = True
                 End If
             Case Is = "<port_mode>"
-                If StrComp(identifier_value, "access", vbTextCompare) = 0 Or StrComp(identifier_value, "trunk", vbBinaryCompare) = 0 Then
+                If StrComp(identifier_value, "access", vbTextCompare) = 0 Or StrComp(identifier_value, "trunk", vbTextCompare) = 0 Then
                     identfier_syntax_validate = True
                 End If
             Case Is = "<link_mode>"
