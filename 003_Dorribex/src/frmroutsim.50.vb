@@ -522,8 +522,8 @@ Partial Public Class frmroutsim
 
     ''' <summary>
     ''' Finds a banner above the given one by searching banners already printed to txtconsole. The
-    ''' parameter shadows the form's cmd_banner field. The function returns only when it finds a
-    ''' match.
+    ''' parameter shadows the form's cmd_banner field. The function returns the first match, or
+    ''' "[edit]" when no banner is found.
     ''' </summary>
     Private Function exit_findbanner(ByVal cmd_banner As String) As String
         Dim rslt As String
@@ -588,7 +588,10 @@ Partial Public Class frmroutsim
                 End If
 
             Next
-            ' The loop has no other exit; it ends only through a Return above.
+            ' When even "[edit]" is not found on the console, the top level is returned.
+            If UBound(strar) - tol < 1 Then
+                Return str3
+            End If
             tol = tol + 1
         Loop
     End Function
@@ -702,6 +705,7 @@ Partial Public Class frmroutsim
                 If rsetpolicy.HasRows = False Then
                     export_check = False
                     rsetpolicy.Close()
+                    rsettemp.Close()
                     Exit Function
                 Else
                     Dim rsetpolicy_from As OleDb.OleDbDataReader
