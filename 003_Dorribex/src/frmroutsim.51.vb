@@ -211,6 +211,7 @@ Partial Public Class frmroutsim
                     ' policies.
                     result2 = True
                     rdr1.Close()
+                    rdr.Close()
                     Return (result2)
 
                 End If
@@ -244,9 +245,9 @@ Partial Public Class frmroutsim
         Dim snar() As String
         Dim j As Integer
 
-        ' Splits on every occurrence of the substring "to", not only the word, so exactly one
-        ' occurrence is accepted.
-        parts = Split(cmd_typed, "to")
+        ' Splits on the word "to" between spaces, so exactly one occurrence of the word is
+        ' accepted.
+        parts = Split(cmd_typed, " to ")
         If Not UBound(parts) >= 1 Then
             cmd_status = "syntax error, expecting to."
 
@@ -741,9 +742,9 @@ Partial Public Class frmroutsim
 
             If UBound(parts) > 1 Then
 
-                ' For "top edit ..." or "top x set ...", the leading "top" is dropped. Other forms
+                ' For "top edit ..." or "top set ...", the leading "top" is dropped. Other forms
                 ' reach statementpath_check with "top" still in place.
-                If parts(1) = "edit" Or parts(2) = "set" Then
+                If parts(1) = "edit" Or parts(1) = "set" Then
 
                     cmd_typed = parts(1)
                     For i = 2 To UBound(parts)

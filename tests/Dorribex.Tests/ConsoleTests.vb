@@ -202,6 +202,7 @@ Public Class ConsoleTests
     Public Sub RenameAndAnnotateCheckTheirStatement()
         Configure()
         Assert.Contains("Incomplete Command", Cmd("rename interfaces to system"))
+        Assert.Contains("Incomplete Command", Cmd("rename protocols to system"))
         Assert.Contains("syntax error, expecting to.", Cmd("rename interfaces"))
         Assert.Contains("Comment should be with in double quotes", Cmd("annotate system core"))
         Typed("annotate system ")
