@@ -257,6 +257,7 @@ up:         tmp1 = Split(tmp, " ")
         rdtmpans = cmdtmp.ExecuteReader
         While rdtmpans.Read
             j = 0
+            tmpind = 0
             tmpdev = rdtmpans(1).ToString
             For i = 0 To UBound(txtincsteps) - 1
                 strarr = Split(txtincsteps(i).Tag, "#")
