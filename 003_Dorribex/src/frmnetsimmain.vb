@@ -339,6 +339,7 @@ Public Class frmnetsimmain
                 reg_file3.Close()
 
             Else
+                reg_file3.Close()
                 blnjinstalled = False
             End If
 

@@ -53,6 +53,7 @@ Partial Public Class frmroutsim
                 keyAdobeAcroReader.Close()
                 keyAdobe.Close()
             Else
+                keyAdobe.Close()
                 done = False
             End If
         Else
