@@ -111,22 +111,21 @@ Partial Public Class frmroutsim
                         cmd_deleted = cmd_typed_split(UBound(cmd_typed_split))
                     End If
                 End If
-                ' Index 1 is in range because " to" contains a space. The split below is on the
-                ' letters "to", so its parts 0 and 1 surround the first "to" anywhere in the text,
-                ' including one inside a word.
-                If InStr(partial_cmdfull, " to") <> 0 Then
+                ' Index 1 is in range because " to " contains a space. The split below is on the
+                ' whole word "to", so its parts 0 and 1 surround the first "to" keyword in the text.
+                If InStr(partial_cmdfull & " ", " to ") <> 0 Then
                     cmd_edit_split = Split(partial_cmdfull, " ")
                     If cmd_edit_split(1) = "security" Then 'do not process this block of code
                         GoTo no_to_processing
                     End If
-                    cmd_typed_split = Split(partial_cmdfull, "to")
+                    cmd_typed_split = Split(partial_cmdfull & " ", " to ")
                     cmd_before_to = cmd_typed_split(0)
                     cmd_before_to = Trim(cmd_before_to)
                     partial_cmd_split = Split(cmd_before_to, " ")
                     partial_cmdfull = cmd_typed_split(1)
                     partial_cmdfull = Trim(partial_cmdfull)
                     detectspace = Split(partial_cmdfull, " ")
-                    If UBound(detectspace) >= 0 Then
+                    If partial_cmdfull <> "" Then
                         ' Prepends all words before "to" except the last two, keeping their order.
                         ' "rename a b c to d" gives "rename a d".
                         For q = UBound(partial_cmd_split) - 2 To 0 Step -1
@@ -157,9 +156,9 @@ no_to_processing:
                         mode = "cm"
                     ElseIf cmd_typed_split(0) = "run" Then
                         mode = "om"
-                        ' Every "run", in any case, is removed before the rest is completed in
+                        ' The leading "run" word is removed before the rest is completed in
                         ' operational mode.
-                        partial_cmdfull = Replace(partial_cmdfull, "run", "", 1, -1, CompareMethod.Text)
+                        partial_cmdfull = Mid(partial_cmdfull, InStr(partial_cmdfull, " ") + 1)
                         partial_cmdfull = LTrim(partial_cmdfull)
                         help_CmdComplete(partial_cmdfull, partial_cmd)
                         mode = "cm"
@@ -179,7 +178,7 @@ no_to_processing:
                         mode = "cm"
                     ElseIf cmd_typed_split(0) = "run" Then
                         mode = "om"
-                        partial_cmdfull = Replace(partial_cmdfull, "run", "", 1, -1, CompareMethod.Text)
+                        partial_cmdfull = Mid(partial_cmdfull, InStr(partial_cmdfull, " ") + 1)
                         partial_cmdfull = LTrim(partial_cmdfull)
                         help_CmdComplete(partial_cmdfull, partial_cmd)
                         mode = "cm"
@@ -287,6 +286,7 @@ no_to_processing:
         Dim cmd_edit_split() As String
         Dim cmd_before_to As String
         Dim cmd_after_to As String
+        Dim cmd_to_split() As String
         Dim tab_cmd_added As String = ""
         ' This local hides the form field of the same name, so this method never changes the array
         ' the "?" handler fills.
@@ -300,9 +300,10 @@ no_to_processing:
         partial_cmd = partial_cmd.Trim()
 
 
-        ' InStr only tests for the prompt; Right then drops Len(cli_prompt) characters from the
-        ' start, so the trimmed line must begin with the prompt.
+        ' The line is first cut from where the prompt starts; Right then drops Len(cli_prompt)
+        ' characters from the start.
         If InStr(partial_cmd, cli_prompt) <> 0 Then
+            partial_cmd = Mid(partial_cmd, InStr(partial_cmd, cli_prompt))
             partial_cmdfull = Strings.Right(partial_cmd, Len(partial_cmd) - Len(cli_prompt))
         Else
             partial_cmdfull = ""
@@ -354,16 +355,16 @@ no_to_processing:
                     partial_cmdfull = cmd_typed_split(0) & " " & partial_cmdfull
                 End If
             End If
-            If InStr(partial_cmdfull, " to") <> 0 Then
+            If InStr(partial_cmdfull & " ", " to ") <> 0 Then
                 cmd_edit_split = Split(partial_cmdfull, " ")
                 If cmd_edit_split(1) = "security" Then 'do not process this block of code
                     GoTo no_to_processing_tabkey
                 End If
-                cmd_typed_split = Split(partial_cmdfull, "to")
-                cmd_before_to = cmd_typed_split(0)
+                cmd_to_split = Split(partial_cmdfull & " ", " to ")
+                cmd_before_to = cmd_to_split(0)
                 cmd_before_to = Trim(cmd_before_to)
                 partial_cmd_split = Split(cmd_before_to, " ")
-                cmd_after_to = cmd_typed_split(1)
+                cmd_after_to = cmd_to_split(1)
                 cmd_after_to = Trim(cmd_after_to)
                 detectspace = Split(cmd_after_to, " ")
                 ' Only a single word after "to" is rewritten; otherwise partial_cmdfull keeps the
@@ -376,8 +377,8 @@ no_to_processing:
                 End If
             End If
 no_to_processing_tabkey:
-            ' After the "to" split this is the untrimmed text after "to"; otherwise it is the last
-            ' typed word. It stops completion only when it already equals the match.
+            ' This is the last typed word. It stops completion only when it already equals the
+            ' match.
             tab_cmd_added = cmd_typed_split(UBound(cmd_typed_split))
             ' Mode follows the prompt here and is not restored, unlike the temporary switch in the
             ' "?" handler.
