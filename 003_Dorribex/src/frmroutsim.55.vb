@@ -327,7 +327,7 @@ Partial Public Class frmroutsim
 
         If Len(lastline) >= Len(st_card) Then
             strconfirm = Strings.Right(lastline, Len(lastline) - Len("Delete everything under this level [yes/no]? "))
-            strconfirm = Strings.Right(lastline, Len(lastline) - Len("Delete everything under this level [yes/no]? (no) "))
+            If Len(lastline) >= Len("Delete everything under this level [yes/no]? (no) ") Then strconfirm = Strings.Right(lastline, Len(lastline) - Len("Delete everything under this level [yes/no]? (no) "))
             strconfirm = Strings.Right(strconfirm, 3)
         End If
 
