@@ -255,6 +255,7 @@ Partial Public Class frmroutsim
             strshowstaticentries = strshowstaticentries & strdestadd & Space(45 - Len(strdestadd)) & strdestnmask & Space(18 - Len(strdestnmask)) & strnexthop & Space(45 - Len(strnexthop)) & "static  " & tmpintname & vbCrLf
             count = count + 1
         End While
+        tmpreader.Close()
         ' An empty string, not a header with zero rows, signals that the device has no static
         ' routes.
         If count <> 0 Then
@@ -453,8 +454,10 @@ Partial Public Class frmroutsim
         tmpreader = tmpcomm.ExecuteReader
         If tmpreader.HasRows Then
             checkintnamefordevexists = True
+            tmpreader.Close()
             Exit Function
         End If
+        tmpreader.Close()
         checkintnamefordevexists = False
     End Function
 
@@ -550,8 +553,9 @@ Partial Public Class frmroutsim
         If tmpenabledint = checktotalint Then
             tmpconfstr = Space(10) & "mpls{" & vbCrLf & Space(15) & "interface all;" & vbCrLf & Space(10) & "}"
         ElseIf UBound(tmpintarr) > 0 Then
+            tmpconfstr = Space(10) & "mpls{" & vbCrLf
             For tmpenabledint = 0 To UBound(tmpintarr) - 1 Step 1
-                tmpconfstr = Space(10) & "mpls{" & vbCrLf & Space(15) & "interface " & tmpintarr(tmpenabledint) & vbCrLf
+                tmpconfstr = tmpconfstr & Space(15) & "interface " & tmpintarr(tmpenabledint) & vbCrLf
             Next
 
             tmpconfstr = tmpconfstr & vbCrLf & Space(10) & "}"
@@ -613,8 +617,9 @@ Partial Public Class frmroutsim
         If tmpenabledint = checktotalint Then
             tmpconfstr = Space(10) & "ldp{" & vbCrLf & Space(15) & "interface all;" & vbCrLf & Space(10) & "}"
         ElseIf UBound(tmpintarr) > 0 Then
+            tmpconfstr = Space(10) & "ldp{" & vbCrLf
             For tmpenabledint = 0 To UBound(tmpintarr) - 1 Step 1
-                tmpconfstr = Space(10) & "ldp{" & vbCrLf & Space(15) & "interface " & tmpintarr(tmpenabledint) & vbCrLf
+                tmpconfstr = tmpconfstr & Space(15) & "interface " & tmpintarr(tmpenabledint) & vbCrLf
             Next
 
             tmpconfstr = tmpconfstr & vbCrLf & Space(10) & "}"
@@ -632,6 +637,8 @@ Partial Public Class frmroutsim
         Dim reader As OleDbDataReader
         Dim tmpintname, tmpnextdevname, tmpnextintname, tmpnextint_ip As String
         Dim tmpnhopother_ips As String
+        Dim intmplsint As Integer
+        Dim intnonmplsint As Integer
         tmpnhopother_ips = ""
         ' Both arrays are reset to one empty slot on each call so entries from an earlier call do
         ' not carry over. stripaddarr gains one slot per address below and keeps a trailing empty
@@ -654,14 +661,15 @@ Partial Public Class frmroutsim
             If checkmplsenabledonthedevice(intcurrentdevice, tmpintname) = True Then
 
                 forwordingtabletext = forwordingtabletext & fetch_negipnetworkaddrdet(tmpnextdevname, tmpnextint_ip, tmpintname)
-
+                intmplsint = intmplsint + 1
             Else
-                forwordingtabletext = ""
+                intnonmplsint = intnonmplsint + 1
             End If
 
 
         End While
         reader.Close()
+        If intmplsint = 0 And intnonmplsint > 0 Then forwordingtabletext = ""
         ' Interface addresses and the other next-hop addresses are gathered only when the table
         ' text is not empty; otherwise the function returns "".
         If forwordingtabletext <> "" Then
