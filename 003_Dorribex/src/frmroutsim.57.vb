@@ -41,15 +41,18 @@ Partial Public Class frmroutsim
             Sqlstring = "select * from sourcenatpool_pmt where ref=" & intdevnumber
             sqlcmd = New OleDbCommand(Sqlstring, con)
             da = sqlcmd.ExecuteReader
-            While da.Read()
-                strpoolname = da(0)
-                fromint = da(1) & "-" & da(2)
-                strtotaladdress = calculatetotaddress(da(1), da(2))
-                ' Space raises an error for a negative count, so a pool name must fit in 15
-                ' characters and a range in 37.
-                strres = strres & vbCrLf & da(0) & Space(15 - Len(strpoolname)) & fromint & Space(37 - Len(fromint)) & "default" & Space(11) & "YES  " & strtotaladdress
-            End While
-            da.Close()
+            Try
+                While da.Read()
+                    strpoolname = da(0)
+                    fromint = da(1) & "-" & da(2)
+                    strtotaladdress = calculatetotaddress(da(1), da(2))
+                    ' Space raises an error for a negative count, so a pool name must fit in 15
+                    ' characters and a range in 37.
+                    strres = strres & vbCrLf & da(0) & Space(15 - Len(strpoolname)) & fromint & Space(37 - Len(fromint)) & "default" & Space(11) & "YES  " & strtotaladdress
+                End While
+            Finally
+                da.Close()
+            End Try
         End If
 
 
@@ -238,10 +241,10 @@ Partial Public Class frmroutsim
         stradd12 = arr1(0)
         arr = Split(stradd11, ".")
         arr1 = Split(stradd12, ".")
-        stradd11 = arr(3)
-        stradd12 = arr1(3)
+        stradd11 = ((CLng(arr(0)) * 256 + CLng(arr(1))) * 256 + CLng(arr(2))) * 256 + CLng(arr(3))
+        stradd12 = ((CLng(arr1(0)) * 256 + CLng(arr1(1))) * 256 + CLng(arr1(2))) * 256 + CLng(arr1(3))
 
-        totaddres = stradd12
+        totaddres = CStr(CLng(stradd12) - CLng(stradd11) + 1)
         Return totaddres
     End Function
     Private Function fetchotheripsofthe_nexthopdev() As String
@@ -401,7 +404,7 @@ Partial Public Class frmroutsim
                 tmpintip = dr2(1)
                 tmpintmask = dr2(3)
                 tmpintmask = destntion_prefix_calculation(tmpintmask)
-                If InStr(UCase(tmpintname), "LO0") > 0 Then
+                If InStr(UCase(tmpintname), "LO0") > 0 Or tmpintip = "UA" Then
                     tmpintip = tmpintip
                 Else
                     tmpintip = subnetanding(tmpintip, tmpintmask)
