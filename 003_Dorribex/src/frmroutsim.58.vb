@@ -256,7 +256,11 @@ Partial Public Class frmroutsim
             k = k - 1
 
             uip_index2 = UBound(path) - 1
-            ReDim Preserve path(uip_index2)
+            If (uip_index2 < 0) Then
+                ReDim path(0)
+            Else
+                ReDim Preserve path(uip_index2)
+            End If
             return_str = dec_flg & "#" & (k)
             fetch_otheripdet1_foripv6 = return_str
             Exit Function
@@ -367,7 +371,11 @@ Partial Public Class frmroutsim
             For l1 = 0 To UBound(path)
                 If n = path(l1) Then
 
-                    ReDim Preserve path(l1 - 1)
+                    If (l1 = 0) Then
+                        ReDim path(0)
+                    Else
+                        ReDim Preserve path(l1 - 1)
+                    End If
                     Exit For
                 End If
             Next
@@ -388,7 +396,7 @@ Partial Public Class frmroutsim
         Dim reader As OleDbDataReader = command.ExecuteReader()
         While reader.Read()
             Dim nxtdev_ip, nxtdev_int As String
-            Dim flg As Boolean
+            Dim flg As Boolean = False
             If (reader(1) <> "" And reader(1) <> "UA" And reader(1) <> nexthop_ip) Then
                 nxtdev_ip = reader(1)
                 nxtdev_int = reader(2)
@@ -454,7 +462,7 @@ Partial Public Class frmroutsim
         If cmd_query_reader_conf.HasRows = True Then
             cmd_query_reader_conf.Read()
             subnetmask = cmd_query_reader_conf(0)
-            If (cmd_query_reader_conf(1) <> "" Or cmd_query_reader_conf(2) <> "") And (cmd_query_reader_conf(1) <> "UA" Or cmd_query_reader_conf(2) <> "UA") Then
+            If (cmd_query_reader_conf(1) <> "" And cmd_query_reader_conf(2) <> "") And (cmd_query_reader_conf(1) <> "UA" And cmd_query_reader_conf(2) <> "UA") Then
 
                 nexthop_ip_rt = cmd_query_reader_conf(1)
 
