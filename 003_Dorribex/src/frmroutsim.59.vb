@@ -126,7 +126,9 @@ Partial Public Class frmroutsim
             ' colons: 9 characters is two groups, so six zero groups go in to make eight. 14 is
             ' three groups (five zeros), and so on up to 34, which is seven groups and one zero
             ' group.
-            If Len(ipendfull1) = 9 Then
+            If Len(ipendfull1) = 4 Then
+                ipendfull = ":0000:0000:0000:0000:0000:0000:0000:"
+            ElseIf Len(ipendfull1) = 9 Then
                 ipendfull = ":0000:0000:0000:0000:0000:0000:"
             ElseIf Len(ipendfull1) = 14 Then
                 ipendfull = ":0000:0000:0000:0000:0000:"
