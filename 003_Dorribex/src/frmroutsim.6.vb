@@ -211,6 +211,7 @@ Partial Public Class frmroutsim
                 End If
             End While
         End If
+        loadreader.Close()
         Return value_returned
     End Function
     Private Function condfor_bgpipaddressexists(ByVal peer_ip As String) As Boolean
@@ -230,8 +231,10 @@ Partial Public Class frmroutsim
         cmd.Parameters.AddWithValue("@next_hopip", peer_ip)
         reader = cmd.ExecuteReader()
         If reader.HasRows Then
+            reader.Close()
             Return True
         Else
+            reader.Close()
             ' The text begins with " or " and is appended after whatever cmd_status already holds.
             cmd_status = cmd_status & " or neighbor ip address is not configured"
             Return False
@@ -719,11 +722,11 @@ Partial Public Class frmroutsim
             ' Rows that do not split into four dot parts are never chosen. If the seed address
             ' itself does not, nothing replaces it.
             If UBound(ip1) = 3 And UBound(ip2) = 3 Then
-                str1 = ip1(0)
-                str2 = ip2(0)
+                str1 = ip1(0).PadLeft(3, "0"c)
+                str2 = ip2(0).PadLeft(3, "0"c)
                 For i As Integer = 1 To 3
-                    str1 += ip1(i)
-                    str2 += ip2(i)
+                    str1 += ip1(i).PadLeft(3, "0"c)
+                    str2 += ip2(i).PadLeft(3, "0"c)
                 Next
                 If str1 < str2 Then
                     selected_ip = loadreader("interface_ip")
