@@ -36,7 +36,7 @@ Partial Public Class frmroutsim
                     Exit Do
                 End If
             Else
-                Exit Do
+                Continue Do
             End If
         Loop
         dr2.Close()
@@ -129,14 +129,13 @@ Partial Public Class frmroutsim
         Dim cmd As OleDbCommand
         Dim dr As OleDbDataReader
         check_rulesetexists = False
-        ' Only the first row returned for the device is compared with commands(4). A device with
+        ' Every row returned for the device is compared with commands(4). A device with
         ' no rows gives False.
         cmd = New OleDbCommand("select ruleset_name from " & tblname & " where ref=" & intdevnum, con)
         dr = cmd.ExecuteReader
-        If dr.HasRows Then
-            dr.Read()
+        Do While dr.Read()
             If commands(4) = dr(0) Then check_rulesetexists = True
-        End If
+        Loop
         dr.Close()
     End Function
     Private Sub update_destinationnat_table()
@@ -288,7 +287,7 @@ Partial Public Class frmroutsim
                     Exit Do
                 End If
             Else
-                Exit Do
+                Continue Do
             End If
         Loop
         dr2.Close()
@@ -326,7 +325,7 @@ Partial Public Class frmroutsim
         Loop
         dr.Close()
 
-        stripgeneratedfile = Space(5) & "source {" & vbCrLf & poolsubstr & vbCrLf & Space(5) & "}"
+        stripgeneratedfile = Space(5) & "destination {" & vbCrLf & poolsubstr & vbCrLf & Space(5) & "}"
         ' OpenMode.Output replaces config_stmt.txt. save_destnationnatdet_file writes the same
         ' file, so each call overwrites what the other wrote last.
         FileOpen(intfreeFile, App_path() & "\config_stmt.txt", OpenMode.Output)
@@ -385,6 +384,7 @@ Partial Public Class frmroutsim
             ' means it is not set, and no line is written for it.
             destinterface = dr(1)
             destiinterface = dr(2)
+            destinterface_zone = ""
             If destinterface <> "UA" Then
                 destinterface_zone = "from zone " & destinterface & ";"
             End If
@@ -398,7 +398,9 @@ Partial Public Class frmroutsim
                 End If
 
             End If
-            rulesubstr = Space(10) & "rule-set " & dr(0) & "{" & vbCrLf & Space(15) & destinterface_zone & vbCrLf & function_toretruledetails_fordestnat(destiname, devicenumber) & vbCrLf & Space(10) & "}"
+            If InStr(rulesubstr, "rule-set " & dr(0) & "{") = 0 Then
+                rulesubstr = rulesubstr & IIf(rulesubstr <> "", vbCrLf, "") & Space(10) & "rule-set " & dr(0) & "{" & vbCrLf & Space(15) & destinterface_zone & vbCrLf & function_toretruledetails_fordestnat(destiname, devicenumber) & vbCrLf & Space(10) & "}"
+            End If
 
         Loop
         dr.Close()
