@@ -116,22 +116,24 @@ Partial Public Class frmroutsim
     End Sub
     Private Sub update_staticnatfor_rule(ByVal intdevnum As Integer)
         Dim updatestaticnatcmd As OleDbCommand
-        ' This must run first: the updates below match on ref and rule_name only, so they change
-        ' nothing unless a row exists. They also change every row with this rule name on the
-        ' device, whatever its rule-set.
+        ' This must run first: the updates below match on ref, ruleset_name and rule_name, so they
+        ' change nothing unless a row exists. Rules with the same name in other rule-sets are
+        ' left alone.
         Call check_rulename_existsforstaticnat(intdevnum)
         If commands(7) = "match" Then
             If commands(8) = "destination-address" Then
-                updatestaticnatcmd = New OleDbCommand("update staticnat_temp set dest_addr=? where ref=" & intdevnum & " and rule_name=?", con)
+                updatestaticnatcmd = New OleDbCommand("update staticnat_temp set dest_addr=? where ref=" & intdevnum & " and ruleset_name=? and rule_name=?", con)
                 updatestaticnatcmd.Parameters.AddWithValue("@dest_addr", If(commands(9), ""))
+                updatestaticnatcmd.Parameters.AddWithValue("@ruleset_name", If(commands(4), ""))
                 updatestaticnatcmd.Parameters.AddWithValue("@rule_name", If(commands(6), ""))
                 updatestaticnatcmd.ExecuteNonQuery()
             End If
         ElseIf commands(7) = "then" Then
             ' The value follows "prefix" at commands(10). The rule name is always commands(6).
             If commands(9) = "prefix" Then
-                updatestaticnatcmd = New OleDbCommand("update staticnat_temp set staticnat_prefix=? where ref=" & intdevnum & " and rule_name=?", con)
+                updatestaticnatcmd = New OleDbCommand("update staticnat_temp set staticnat_prefix=? where ref=" & intdevnum & " and ruleset_name=? and rule_name=?", con)
                 updatestaticnatcmd.Parameters.AddWithValue("@staticnat_prefix", If(commands(10), ""))
+                updatestaticnatcmd.Parameters.AddWithValue("@ruleset_name", If(commands(4), ""))
                 updatestaticnatcmd.Parameters.AddWithValue("@rule_name", If(commands(6), ""))
                 updatestaticnatcmd.ExecuteNonQuery()
             End If
@@ -139,8 +141,8 @@ Partial Public Class frmroutsim
     End Sub
     ''' <summary>
     ''' Item(2) is the column printed as the rule name by function_toretruledetails_forstaticnat,
-    ''' and it is compared here with the typed rule name. The scan ends at the first row of another
-    ''' rule-set, so rows after it are never looked at.
+    ''' and it is compared here with the typed rule name. Only rows of the typed rule-set are
+    ''' read.
     ''' </summary>
     Private Sub check_rulename_existsforstaticnat(ByVal intdevnum As Integer)
         Dim rulenamecmd As OleDbCommand
@@ -149,7 +151,8 @@ Partial Public Class frmroutsim
         Dim dest_addr As String
         Dim insertcmd As OleDbCommand
         Dim rfound As Boolean
-        rulenamecmd = New OleDbCommand("select * from staticnat_temp where ref=" & intdevnum, con)
+        rulenamecmd = New OleDbCommand("select * from staticnat_temp where ref=" & intdevnum & " and ruleset_name=?", con)
+        rulenamecmd.Parameters.AddWithValue("@ruleset_name", If(commands(4), ""))
         rulenames = rulenamecmd.ExecuteReader
         While rulenames.Read
             ' IsDBNull guards turn null columns into "", so such a row never equals a typed name
@@ -196,19 +199,22 @@ Partial Public Class frmroutsim
         Dim srczone As String
         Dim rulesetcmd As OleDbCommand
         Dim rulesets As OleDbDataReader
+        Dim donerulesets As New System.Collections.Generic.List(Of String)
 
 
         findfilenum = FileSystem.FreeFile()
         srczone = ""
         intdevnum = function_toretdevicenumber(system_device)
 
-        ' One rule-set block is written per staticnat_temp row, not per distinct rule-set name.
+        ' One rule-set block is written per distinct rule-set name.
         rulesetcmd = New OleDbCommand("select * from staticnat_temp where ref=" & intdevnum, con)
         rulesets = rulesetcmd.ExecuteReader
         While rulesets.Read
             ' These reads have no IsDBNull guard, so columns 0, 1 and 6 must hold a value such as
             ' "UA" or the string assignment fails.
             rulesetname = rulesets.Item(0)
+            If donerulesets.Contains(rulesetname) Then Continue While
+            donerulesets.Add(rulesetname)
             intfname = rulesets.Item(1)
             zname = rulesets.Item(6)
             srczone = ""
