@@ -78,6 +78,7 @@ Partial Public Class frmroutsim
         Dim objcmd As OleDbCommand
         intFileNo = FreeFile()
         FileOpen(intFileNo, strFileName, OpenMode.Input)
+        Try
         linecount = 1
         first_line = True
         Do While Not EOF(intFileNo)
@@ -89,9 +90,9 @@ Partial Public Class frmroutsim
                     objcmd = New OleDbCommand("INSERT INTO " & strHeading & " (NewCol) VALUES (" & linecount & ")", con)
                     objcmd.ExecuteNonQuery()
                 Else
-                    ' Only the text between the first and second colon becomes the value. A line
-                    ' with no colon throws when ary(1) is read.
-                    ary = Split(strText, ":")
+                    ' Everything after the first colon becomes the value. A line with no colon
+                    ' throws when ary(1) is read.
+                    ary = Split(strText, ":", 2)
                     ary(0) = Trim(ary(0))
                     ary(1) = Trim(ary(1))
                     ' True and False are written into the SQL as boolean literals; any other value
@@ -169,7 +170,9 @@ Partial Public Class frmroutsim
 
             End If
         End If
-        FileClose(intFileNo)
+        Finally
+            FileClose(intFileNo)
+        End Try
 
     End Sub
 
@@ -207,11 +210,11 @@ Partial Public Class frmroutsim
             tmparytwo = Split(reader.Item("interface_ip"), ".")
             If UBound(tmparyone) = 3 And UBound(tmparytwo) = 3 Then
                 '--------Converting IP address into 12 digit number------------
-                concat_addrone = tmparyone(0)
-                concat_addrtwo = tmparytwo(0)
+                concat_addrone = Strings.Right("00" & tmparyone(0), 3)
+                concat_addrtwo = Strings.Right("00" & tmparytwo(0), 3)
                 For i = 1 To 3
-                    concat_addrone = concat_addrone & tmparyone(i)
-                    concat_addrtwo = concat_addrtwo & tmparytwo(i)
+                    concat_addrone = concat_addrone & Strings.Right("00" & tmparyone(i), 3)
+                    concat_addrtwo = concat_addrtwo & Strings.Right("00" & tmparytwo(i), 3)
                 Next
                 If concat_addrone < concat_addrtwo Then
                     maximum_routerid = reader.Item("interface_ip")
@@ -409,7 +412,7 @@ Partial Public Class frmroutsim
                             ' 0:0:0:0:0:0:0:1 is accepted. At the first group that is not 0, the
                             ' answer rests on the first group's leading character and
                             ' checkforipv6_hexenry.
-                            If tmpstrary(t) = 0 And tmpstrary(7) = 1 Then
+                            If IsNumeric(tmpstrary(t)) AndAlso IsNumeric(tmpstrary(7)) AndAlso (tmpstrary(t) = 0 And tmpstrary(7) = 1) Then
                                 checkforloopbackaddr = True
                             Else
                                 '-----------use like operator to compare----------
@@ -504,6 +507,7 @@ Partial Public Class frmroutsim
                                 End If
                                 curvalue = Strings.Right(curvalue, Len(curvalue) - 1)
                             Next
+                            If ipv6result = False Then Exit For
                         Else
                             ipv6result = False
                             Exit For

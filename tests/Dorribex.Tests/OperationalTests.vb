@@ -94,6 +94,7 @@ Public Class OperationalTests
         Assert.Contains("PING 20.0.0.2:  56 data bytes" & vbLf & "64 bytes from 20.0.0.2 :", reply)
         Assert.Contains("Trying 30.0.0.1" & vbLf & "% Destination unreachable; gateway or host down", Cmd("ping 30.0.0.1"))
         Assert.Contains("syntax error, expecting <identifier>.", Cmd("ping 300.1.1.1"))
+        Assert.Contains("syntax error, expecting <identifier>.", Cmd("ping fe80:0:0:0:0:0:0:1"))
     End Sub
 
     <Fact>
