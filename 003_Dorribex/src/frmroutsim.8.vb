@@ -138,11 +138,12 @@ Partial Public Class frmroutsim
         Dim reader As OleDb.OleDbDataReader
         If UBound(ipcolumvalues) = 1 Then
             If number_check(ipcolumvalues(1)) Then
-                If ipcolumvalues(1) >= 0 And ipcolumvalues(1) <= 24 Then
+                If ipcolumvalues(1) >= 0 And ipcolumvalues(1) <= 32 Then
                     ipvalues = Split(ipcolumvalues(0), ".")
                     If UBound(ipvalues) = 3 Then
                         For i = 0 To UBound(ipvalues)
                             result = False
+                            If Not number_check(ipvalues(i)) Then Exit For
                             If ipvalues(i) <> "" Then
                                 If ipvalues(i) >= 0 And ipvalues(i) <= 255 And identifier <> "<area-id>" Then
                                     result = True
@@ -180,6 +181,7 @@ Partial Public Class frmroutsim
                     result = False
                     cmd_status = cmd_status & " or neighbor ip address is not configured"
                 End If
+                reader.Close()
             End If
         End If
 
@@ -254,10 +256,12 @@ Partial Public Class frmroutsim
                 Dim str As String = CType(readercheck.Item(0), String)
                 'check whether filter name in db is equal to given filter name
                 If str = identifier_value Then
+                    readercheck.Close()
                     Return True
                 End If
             End While
         End If
+        readercheck.Close()
         Return False
     End Function
     Private Function check_intandneighname(ByVal identifier As String, ByVal identifier_value As String) As Boolean
@@ -352,7 +356,7 @@ Partial Public Class frmroutsim
             ElseIf device_cat = "EX2200-24P-4G" And commands(0) = "poe" Then
                 ' On the EX2200-24P-4G, a middle number above 0 marks an uplink port, so ge-0/1/0
                 ' is rejected.
-                If numstr(1) > 0 Then
+                If UBound(numstr) >= 1 AndAlso numstr(1) > 0 Then
                     result = False
                     cmd_status = "This command is not supported for uplink ports"
 
@@ -361,6 +365,7 @@ Partial Public Class frmroutsim
         Else
             cmd_status = cmd_status & "or particular interface not found for this router/switch"
         End If
+        reader.Close()
         Return result
     End Function
     ''' <summary>

@@ -156,7 +156,7 @@ Public Class OperationalTests
         Open()
         Assert.Equal("user@PC1>", modsim.cli_prompt)
         Assert.Contains("There is no address in the pool", Cmd("ip dhcp"))
-        Assert.Contains("syntax error", Cmd("ip 30.0.0.2/28 30.0.0.1"))
+        Assert.Contains("syntax error", Cmd("ip 30.0.0.2/33 30.0.0.1"))
         Assert.Contains("Incomplete Command", Cmd("ip 30.0.0.2/24"))
         Cmd("ip 30.0.0.2/24 30.0.0.1")
         Assert.Equal(1, Count("interface_details_pmt where dev_num = 4 and interface_ip = '30.0.0.2'"))
