@@ -255,7 +255,7 @@ Partial Public Class frmroutsim
         ElseIf commands(4) = "neighbor" Then
             add_group_name(commands(3), commands(5))
 
-        ElseIf commands(2) = "area" And commands(4) = "interface" Then
+        ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) <> "neighbor" Then
             insert_area_number(commands(3))
             insert_ospf_interfaces(commands(3), commands(5))
             proctostore_ospfdettofile()
@@ -263,6 +263,7 @@ Partial Public Class frmroutsim
             insert_area_number(commands(3))
             insert_ospf_interfaces(commands(3), commands(5))
             insert_ospf_neighbors(commands(3), commands(5), commands(7))
+            proctostore_ospfdettofile()
         ElseIf commands(2) = "area" And commands(4) = "stub" Then
             insert_area_number(commands(3))
             ' "no-summaries" selects stub type "T", and any other form selects "S". A non-empty
@@ -399,6 +400,7 @@ Partial Public Class frmroutsim
             If cmd_obj2.HasRows Then
                 cmd_obj2.Read()
                 cmd_status = "This Address has already been assigned,please Choose another address"
+                cmd_obj2.Close()
                 Exit Sub
             End If
             cmd_obj2.Close()
@@ -422,6 +424,7 @@ Partial Public Class frmroutsim
             ' An existing row for this host is updated, otherwise one is inserted, so each host
             ' keeps one Ethernet0 row.
             If cmd_obj2.HasRows Then
+                cmd_obj2.Close()
                 cmd_obj = New OleDbCommand("update pcipv4prop set ipadd=?,maskadd=?, macaddr=?,defgateway=? where hostname=? and interfacetype=?", con)
                 cmd_obj.Parameters.AddWithValue("@ipadd", strip)
                 cmd_obj.Parameters.AddWithValue("@maskadd", strmask)
@@ -431,6 +434,7 @@ Partial Public Class frmroutsim
                 cmd_obj.Parameters.AddWithValue("@interfacetype", cltinterface)
                 cmd_obj.ExecuteNonQuery()
             Else
+                cmd_obj2.Close()
                 cmd_obj = New OleDbCommand("insert into pcipv4prop(interfacetype,ipadd,maskadd,hostname,macaddr,defgateway) values(?,?,?,?,?,?)", con)
                 cmd_obj.Parameters.AddWithValue("@interfacetype", cltinterface)
                 cmd_obj.Parameters.AddWithValue("@ipadd", strip)
