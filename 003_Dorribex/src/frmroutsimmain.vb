@@ -55,7 +55,6 @@ Partial Public Class frmroutsim
 
         'Preper the commands for printing a quote if statement has a double quote
         cmd_typed_banner = Replace(cmd_typed_banner, "'", "''")
-        cmd_typed_banner = Replace(cmd_typed_banner, "[", "''")
         cmd_typed_split = Split(cmd_typed_banner)
         ' The first word is never looked up; it only decides, through the "edit" test, whether
         ' leaf statements are offered.
@@ -94,7 +93,7 @@ Partial Public Class frmroutsim
                 cmd_typed_words = UBound(cmd_typed_split) - 1
             Else
                 split_bracket = Split(cmd_typed_banner, "[")
-                If InStr(cmd_check_bracket, "]") <> 0 Then
+                If InStr(split_bracket(1), "]") <> 0 Then
 
                     split_bracket1 = Split(split_bracket(1), "]")
                     ' Spaces inside [ ] become SPACE so the bracketed text stays one word; "a [x
