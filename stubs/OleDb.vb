@@ -111,6 +111,7 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbDataReader
+        Implements IDisposable
         Private ReadOnly rdr As SqliteDataReader
 
         Friend Sub New(ByVal reader As SqliteDataReader)
@@ -169,6 +170,10 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Close()
             rdr.Close()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Close()
         End Sub
     End Class
 

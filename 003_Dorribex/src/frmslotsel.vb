@@ -70,7 +70,7 @@ Public Class frmslotsel
                 ' OLE DB binds parameters by position to the ? marker, so the name given here is
                 ' ignored.
                 cmdquery22.Parameters.AddWithValue("@device_model", drag_device_cat)
-                Dim sdrquery As OleDbDataReader = cmdquery22.ExecuteReader()
+                Using sdrquery As OleDbDataReader = cmdquery22.ExecuteReader()
                 slotcount = 0
                 While sdrquery.Read()
                     pimslottype = sdrquery.Item(1)
@@ -79,8 +79,10 @@ Public Class frmslotsel
                         noofports = sdrquery.Item(4)
                         noofpimslots = sdrquery.Item(2)
                         mediatype = sdrquery.Item(3)
+                    Else
+                        Continue While
                     End If
-                    ' Every row adds its description to each slot's list, so each slot offers the
+                    ' Every modular-slot row adds its description to each slot's list, so each slot offers the
                     ' same set of modules.
                     For slotcount = 0 To noofpimslots - 1
                         cmbpimslotsel(slotcount).Items.Add(pimdes)
@@ -94,7 +96,7 @@ Public Class frmslotsel
                         End If
                     Next
                 End While
-                sdrquery.Close()
+                End Using
 
                 For slotcount = 0 To UBound(lblpimslotsel)
                     lblpimslotsel(slotcount).Text = "PIM" & CStr(slotcount + 1)
@@ -118,7 +120,7 @@ Public Class frmslotsel
                 Next
                 Dim cmdquery22 As New OleDbCommand("SELECT [Device_Models].[device_model], [PIM_SlotInfo].[pim_des],[PIM_SlotInfo].[noof_pimslots], [Media_Info].[media_type], [Media_Info].[noofports] FROM (Device_Models INNER JOIN PIM_SlotInfo ON [Device_Models].[device_id]=[PIM_SlotInfo].[devmodel_id]) INNER JOIN Media_Info ON [PIM_SlotInfo].[pim_id]=[Media_Info].[pimslot_id] where [Device_Models].[device_model] = ?", con)
                 cmdquery22.Parameters.AddWithValue("@device_model", drag_device_cat)
-                Dim sdrquery As OleDbDataReader = cmdquery22.ExecuteReader()
+                Using sdrquery As OleDbDataReader = cmdquery22.ExecuteReader()
 
                 While sdrquery.Read()
                     pimslottype = sdrquery.Item(1)
@@ -127,6 +129,8 @@ Public Class frmslotsel
                         noofports = sdrquery.Item(4)
                         noofpimslots = sdrquery.Item(2)
                         mediatype = sdrquery.Item(3)
+                    Else
+                        Continue While
                     End If
                     For slotcount = 0 To CInt(noofpimslots) - 1
                         cmbpimslotsel(slotcount).Items.Add(pimdes)
@@ -143,7 +147,7 @@ Public Class frmslotsel
                 lblnote.Visible = False
                 lblpimslotsel1.Text = "PIC Slot Selection for " & devicenet & "(" & ipassign_dev & "). It has " & CStr(noofpimslots) & " PIC slots"
 
-                sdrquery.Close()
+                End Using
 
             End If
             ' Clears all 16 entries, so slots left unchosen do not keep earlier selections.
