@@ -150,14 +150,15 @@ Public Class frmslotsel1
                 ctr = 0
                 Do While drstocklist.Read()
                     typeresult = drstocklist(1)
-                    ' A Fixed-Slot row leaves these variables as they were, so the slot loop below
-                    ' uses the values from the last row that was not Fixed-Slot.
+                    ' A Fixed-Slot row leaves these variables as they were and adds nothing to the
+                    ' slot lists.
                     If typeresult <> "Fixed-Slot" Then
                         retmedi = drstocklist(1)
                         noofports = drstocklist(4)
                         noofpimslots = drstocklist(2)
                         strx = drstocklist(3)
                     End If
+                    If typeresult <> "Fixed-Slot" Then
                     ' Every module row is added to every slot's list, so each slot offers all
                     ' modules for the model. A noof_pimslots above 6 would run past the six combo
                     ' boxes and end in the Catch.
@@ -172,6 +173,7 @@ Public Class frmslotsel1
                             lblpimslotsel(ctr).Visible = False
                         End If
                     Next
+                    End If
                 Loop
                 drstocklist.Close()
                 For ctr = 0 To UBound(lblpimslotsel)
@@ -326,11 +328,11 @@ Public Class frmslotsel1
     End Sub
     Private Sub procto_sel_pimslot()
 
-        ' Slot prefixes run 1/0 to 6/0 for SRX550, one per PIM row. Example: row index 2 set to
+        ' Slot prefixes run 1/0 to 6/0 for SRX550 and SRX650, one per PIM row. Example: row index 2 set to
         ' "2-port T1 PIM" stores "3/0#2-t1".
         Dim arrpim(5) As String
         Dim mtitlepim As Integer
-        If drag_device_cat = "SRX550" Then
+        If drag_device_cat = "SRX550" Or drag_device_cat = "SRX650" Then
             mtitlepim = 1
             For indx_n As Integer = 0 To lblpimslotsel.Count - 1
                 arrpim(indx_n) = mtitlepim & "/" & 0
