@@ -38,11 +38,11 @@ Module modjunosnetdes
         Return macaddr
     End Function
     Function AtoF() As String
-        AtoF = Chr(97 + Rnd() * 862150000 Mod 6)
+        AtoF = Chr(97 + Int(Rnd() * 862150000 Mod 6))
     End Function
 
     Function zerotoNine() As String
-        zerotoNine = Chr(48 + Rnd() * 862150000 Mod 10)
+        zerotoNine = Chr(48 + Int(Rnd() * 862150000 Mod 10))
     End Function
 
     Function ScaleImage(ByVal OldImage As Image, ByVal TargetHeight As Integer, ByVal TargetWidth As Integer) As Image
