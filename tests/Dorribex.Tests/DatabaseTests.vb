@@ -150,7 +150,7 @@ Public Class DatabaseTests
     Public Sub VlanWithoutUnitIsLeftOutOfTheUnitConfiguration()
         Exec("insert into dev_names values(1, 'R1')")
         Exec("insert into vlan_details_pmt(vlan_id, vlan_name, dev_ref) values(10, 'v10', 1)")
-        ' The unit is written as the typed word, as frmroutsim.15 binds it.
+        ' The unit is written as the typed word, as frmroutsim.StatementLevels1To2 binds it.
         Exec("insert into vlan_details_pmt(vlan_id, vlan_name, dev_ref, logical_interface_number, address) values(20, 'v20', 1, '20', '10.0.20.1')")
         modsim.system_device = "R1"
         Dim conf As String = OnConsole("functo_retvlanintdet")
@@ -161,7 +161,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub InterfaceWithOnlyAnInputFilterPassesOutboundTraffic()
         Exec("insert into interface_details_pmt(interface_name, interface_ip, dev_num) values('ge-0/0/0', '10.0.0.1', 1)")
-        ' The row as frmroutsim.12 writes it for "input": filter_output is left to its default. The
+        ' The row as frmroutsim.AclFilters writes it for "input": filter_output is left to its default. The
         ' lookup binds @int_name and @ref to its two "?" by position.
         Exec("insert into ACLfilterinout_pmt(int_name, filter_input, ref) values('ge-0/0/0', 'f1', 1)")
         Assert.True(OnConsole("input_output_filtercheck", "10.0.0.1", "outbound_check"))
@@ -171,7 +171,7 @@ Public Class DatabaseTests
     Public Sub VstpNoRootPortShowsTheWordStoredOrUnassigned()
         Exec("insert into interface_details_pmt(interface_name, dev_num) values('ge-0/0/1', 1)")
         Exec("insert into interface_details_pmt(interface_name, dev_num) values('ge-0/0/2', 1)")
-        ' As frmroutsim.14 stores "no-root-port" (word 6) for ge-0/0/1; ge-0/0/2 keeps the default.
+        ' As frmroutsim.SpanningTreeUpdates stores "no-root-port" (word 6) for ge-0/0/1; ge-0/0/2 keeps the default.
         Exec("insert into vstp_interfacedet_pmt(dev_name, vlan_name, int_name, norootport) values('R1', 'v10', 'ge-0/0/1', 'no-root-port')")
         Exec("insert into vstp_interfacedet_pmt(dev_name, vlan_name, int_name) values('R1', 'v10', 'ge-0/0/2')")
         modsim.system_device = "R1"
