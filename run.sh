@@ -4,8 +4,8 @@
 # (MiveMex) instead, whose launcher starts the simulator from its own folder.
 set -e
 cd "$(dirname "$0")"
-if [ "$1" = exam ]; then out=001_MiveMex/src/bin/Debug/net48 exe=MiveMex.exe project=001_MiveMex/src/MiveMex.vbproj
-else out=003_Dorribex/src/bin/Debug/net48 exe=Dorribex.exe project=003_Dorribex/src/Dorribex.vbproj; fi
+if [ "$1" = exam ]; then out=MiveMex/bin/Debug/net48 exe=MiveMex.exe project=MiveMex/MiveMex.vbproj
+else out=Dorribex/bin/Debug/net48 exe=Dorribex.exe project=Dorribex/Dorribex.vbproj; fi
 [ -f $out/$exe ] || dotnet build $project
 key="/etc/mono/registry/LocalMachine/software/adobe/acrobat reader/stand-in/installpath"
 mkdir -p "$key" && printf '<values>\n<value name="" type="string">%s</value>\n</values>\n' "$PWD/$out" > "$key/values.xml"
