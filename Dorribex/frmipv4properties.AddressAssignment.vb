@@ -50,7 +50,7 @@ Partial Public Class frmipv4properties
 
         dr = cmd.ExecuteReader
         Dim strtempsubnet As String = ""
-        Dim strtempstartipadd, strtempendipadd, strtempdefgateway As String
+        Dim strtempstartipadd, strtempdefrouter, strtempdefgateway As String
         Dim strtempdnsaddr, strtempmaskadd, strtempservername, strivstartip, strivendip As String
         Dim intserverdevnum As Integer
         Dim blnivstartip As Boolean
@@ -59,7 +59,7 @@ Partial Public Class frmipv4properties
             dr.Read()
             strtempsubnet = dr.Item(0)
             strtempstartipadd = dr.Item(3)
-            strtempendipadd = dr.Item(4)
+            strtempdefrouter = dr.Item(4)
             strtempdefgateway = dr.Item(5)
             strtempdnsaddr = dr.Item(13)
             blnivstartip = dr.Item(16)
@@ -169,7 +169,7 @@ Partial Public Class frmipv4properties
             cmd = New OleDbCommand("update pcipv4prop set ipadd=?,maskadd=?,defgateway=?,ipautomatic=?,macaddr=? where hostname=? and interfacetype=?", con)
             addparameter(cmd, strtempip)
             addparameter(cmd, strtempmaskadd)
-            addparameter(cmd, strtempendipadd)
+            addparameter(cmd, strtempdefrouter)
             addparameter(cmd, blnautomaticip)
             addparameter(cmd, strmacaddr)
             addparameter(cmd, system_device)
@@ -180,7 +180,7 @@ Partial Public Class frmipv4properties
             addparameter(cmd, strint)
             addparameter(cmd, strtempip)
             addparameter(cmd, strtempmaskadd)
-            addparameter(cmd, strtempendipadd)
+            addparameter(cmd, strtempdefrouter)
             addparameter(cmd, system_device)
             addparameter(cmd, blnautomaticip)
             addparameter(cmd, strmacaddr)
