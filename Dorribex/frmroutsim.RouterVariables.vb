@@ -240,30 +240,7 @@ Partial Public Class frmroutsim
         cmd7 = New OleDbCommand(strsql, con)
         router_command_read7 = cmd7.ExecuteReader
         router_command_read7.Read()
-
-        If IIf(IsDBNull(router_command_read7.Item("routvar1")), "", router_command_read7.Item("routvar1")) <> "" Then
-            routvbles(0) = router_command_read7.Item("routvar1")
-        Else
-            routvbles(0) = ""
-        End If
-
-        If IIf(IsDBNull(router_command_read7.Item("routvar2")), "", router_command_read7.Item("routvar2")) <> "" Then
-            routvbles(1) = router_command_read7.Item("routvar2")
-        Else
-            routvbles(1) = ""
-        End If
-
-        If IIf(IsDBNull(router_command_read7.Item("routvar3")), "", router_command_read7.Item("routvar3")) <> "" Then
-            routvbles(2) = router_command_read7.Item("routvar3")
-        Else
-            routvbles(2) = ""
-        End If
-
-        If IIf(IsDBNull(router_command_read7.Item("routvar4")), "", router_command_read7.Item("routvar4")) <> "" Then
-            routvbles(3) = router_command_read7.Item("routvar4")
-        Else
-            routvbles(3) = ""
-        End If
+        read_rout_vbles(router_command_read7)
 
         router_command_read7.Close()
     End Sub
