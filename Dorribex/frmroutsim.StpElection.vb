@@ -207,24 +207,6 @@ Partial Public Class frmroutsim
 
     End Sub
     ''' <summary>
-    ''' Returns the first switch whose bridge priority matches. The result is Nothing when no row
-    ''' matches.
-    ''' </summary>
-    Private Function functofinddevname(ByVal priority As Int64) As String
-
-        Dim cmd As OleDbCommand
-        Dim dr As OleDbDataReader
-        Dim tmpdvname As String
-        cmd = New OleDbCommand("select dev_name from stp_details_pmt where bridge_priority=" & priority, con)
-        dr = cmd.ExecuteReader()
-        If dr.HasRows Then
-            dr.Read()
-            tmpdvname = dr(0)
-        End If
-        dr.Close()
-        Return tmpdvname
-    End Function
-    ''' <summary>
     ''' Returns 32768, the default bridge priority, for a switch with no stp_details_pmt row.
     ''' </summary>
     Private Function findswitchpriority(ByVal tmpdevname As String) As Long
