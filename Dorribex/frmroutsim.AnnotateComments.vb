@@ -180,9 +180,9 @@ T:
         fhnd_t1 = FreeFile()
         FileOpen(fhnd_t1, App_path() & "\jconfig_tmp.jcf", OpenMode.Output)
         ' A comment line (one starting with a double quote) directly followed by another comment
-        ' line is dropped, so a new comment
-        ' inserted above a statement that already had one replaces the old comment. The second
-        ' line of such a pair is printed without being checked against the line after it.
+        ' line is dropped, so a new comment inserted above a statement that already had one
+        ' replaces the old comment. The second line of such a pair is printed without being
+        ' checked against the line after it.
         While Not EOF(fhnd_t)
             check_line = LineInput(fhnd_t)
             If Microsoft.VisualBasic.Left(Trim(check_line), 1) = Chr(34) Then

@@ -82,8 +82,8 @@ Public Class frmslotsel
                     Else
                         Continue While
                     End If
-                    ' Every modular-slot row adds its description to each slot's list, so each slot offers the
-                    ' same set of modules.
+                    ' Every modular-slot row adds its description to each slot's list, so each slot
+                    ' offers the same set of modules.
                     For slotcount = 0 To noofpimslots - 1
                         cmbpimslotsel(slotcount).Items.Add(pimdes)
                         cmbpimslotsel(slotcount).Visible = True

@@ -328,8 +328,8 @@ Public Class frmslotsel1
     End Sub
     Private Sub procto_sel_pimslot()
 
-        ' Slot prefixes run 1/0 to 6/0 for SRX550 and SRX650, one per PIM row. Example: row index 2 set to
-        ' "2-port T1 PIM" stores "3/0#2-t1".
+        ' Slot prefixes run 1/0 to 6/0 for SRX550 and SRX650, one per PIM row. Example: row index
+        ' 2 set to "2-port T1 PIM" stores "3/0#2-t1".
         Dim arrpim(5) As String
         Dim mtitlepim As Integer
         If drag_device_cat = "SRX550" Or drag_device_cat = "SRX650" Then
