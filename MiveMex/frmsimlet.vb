@@ -852,8 +852,7 @@ Public Class frmsimlet
     End Sub
 
     ''' <summary>
-    ''' Clears the stored selection for the current sub-question only, but sets score 0 for every
-    ''' sub-question of this Qid.
+    ''' Clears the stored selection and the score of the current sub-question only.
     ''' </summary>
     Private Sub procto_unchecksimletans()
         If simsubqtyp = "S" Then
@@ -887,7 +886,8 @@ Public Class frmsimlet
         'updation in table AnsSel=0
         Dim cmdstatefdupdation As New OleDbCommand("update Simlet_Ans set AnsSel=0 where Qid=" & gintqid & " and SubQid=" & simsubqid, con)
         cmdstatefdupdation.ExecuteNonQuery()
-        Dim cmdupdatescore As New OleDbCommand("update Simlet_SubQus set score=0 where Qid=" & gintqid, con)
+        Dim cmdupdatescore As New OleDbCommand("update Simlet_SubQus set score=0 where Qid=" & gintqid & " and SubQid=?", con)
+        cmdupdatescore.Parameters.AddWithValue("?", simsubqid)
         cmdupdatescore.ExecuteNonQuery()
     End Sub
 

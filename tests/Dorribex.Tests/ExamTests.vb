@@ -295,7 +295,7 @@ Public Class ExamTests
         Options(Of RadioButton)(simlet)(0).Checked = True
         Assert.Equal({"Do you want to reset the answer?"}, WithDialogs(Sub() simlet.butreset.PerformClick(), DialogResult.Yes))
         Assert.False(Options(Of RadioButton)(simlet)(0).Checked)
-        Assert.Equal("", Exam("select SubQid, score from Simlet_SubQus where Qid=4 and score<>0"))
+        Assert.Equal("1,1", Exam("select SubQid, score from Simlet_SubQus where Qid=4 and score<>0"))
     End Sub
 
     <Fact>
