@@ -151,9 +151,7 @@ Partial Public Class frmroutsim
         ' area number is -1.
         intarea_num_old = -1
         areacommand = New OleDbCommand("select distinct area_num from area_pmt inner join dev_names on dev_names.dev_num =area_pmt.dev_num where dev_names.dev_name=?", con)
-        ' Here the parameter is the device name with one trailing space appended. The other
-        ' lookups in this file pass system_device unchanged.
-        areacommand.Parameters.AddWithValue("@dev_name", system_device & " ")
+        areacommand.Parameters.AddWithValue("@dev_name", system_device)
         areareader = areacommand.ExecuteReader
         intaddcnt = 0
         ' The array always keeps one unused slot at the end. After three areas it has four
@@ -174,18 +172,17 @@ Partial Public Class frmroutsim
         While (interfaceipreader.Read)
             strinterface_ip = interfaceipreader.Item(0)
             ' Areas and OSPF interfaces are paired by position, so the nth interface row is
-            ' reported under the nth area in reqarray. There must be no more interface rows than
-            ' the area count plus one. The one spare slot holds 0, so one extra interface is shown
-            ' under area 0.
+            ' reported under the nth area in reqarray. Interface rows past the area count stay
+            ' under the last area; with no areas they are shown under area 0, the spare slot.
             If reqarray(intaddcnt) <> intarea_num_old Then
                 str_display = str_display & vbCrLf & "OSPF link state database, Area 0.0.0." & reqarray(intaddcnt) & vbCrLf & _
                 "Type      ID                    Adv Rtr               Seq            Age   Opt   Cksum   Len" & vbCrLf & _
     "Router    *" & strinterface_ip & Space(22 - Len(strinterface_ip) - 1) & strinterface_ip & Space(22 - Len(strinterface_ip)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             Else
-                str_display = str_display & "Router    *" & strinterface_ip & Space(22 - Len(strinterface_ip) - 1) & strinterface_ip & Space(22 - Len(strinterface_ip)) & "0x80000002     215   0x20  0xfeec  28"
+                str_display = str_display & "Router    *" & strinterface_ip & Space(22 - Len(strinterface_ip) - 1) & strinterface_ip & Space(22 - Len(strinterface_ip)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             End If
             intarea_num_old = reqarray(intaddcnt)
-            intaddcnt = intaddcnt + 1
+            If intaddcnt < UBound(reqarray) - 1 Then intaddcnt = intaddcnt + 1
         End While
         interfaceipreader.Close()
 

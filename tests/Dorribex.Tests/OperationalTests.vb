@@ -85,6 +85,13 @@ Public Class OperationalTests
         Assert.Contains("router-id 1.1.1.1" & vbLf & "          static{" & vbLf & "               route 30.0.0.0/24 next-hop 10.0.0.2" & vbLf &
                         "               route 40.0.0.0/24 next-hop 10.0.0.2", conf)
         Assert.Contains("neighbor 10.0.0.2" & vbLf & "               }" & vbLf & "               group g2{", conf)
+        Sql("insert into area_pmt (area_index, area_num, dev_num) values (1, 1, 1)",
+            "update interface_details_pmt set interface_ip='11.0.0.1' where dev_num=1 and interface_name='ge-0/0/1'",
+            "update interface_details_pmt set interface_protocol='o' where dev_num=1")
+        Dim ospf = Cmd("show ospf database")
+        Assert.Contains("Area 0.0.0.1" & vbLf & "Type ", ospf)
+        Assert.Matches("Router +\*10\.0\.0\.1 .*28" & vbLf & "Router +\*11\.0\.0\.1 .*28" & vbLf, ospf)
+        Assert.DoesNotContain("Area 0.0.0.0", ospf)
     End Sub
 
     <Fact>
