@@ -67,7 +67,6 @@ Partial Public Class frmroutsim
         Next
         ' Single quotes are doubled, so don't becomes don''t.
         cmd_typed = Replace(cmd_typed, "'", "''")
-        cmd_typed = Replace(cmd_typed, "[", "''")
         ' In operational mode the word list gains a leading word, so "show route" becomes "omcmd
         ' show route" and every later word moves up one slot.
         If modsim.mode = "om" Then
