@@ -231,7 +231,7 @@ Partial Public Class frmnetdes
             host_name = useddev(3, k)
         End If
         'SECOND_LABEL MOVE
-        cmd = New OleDbCommand("select * from IP_Info where lineno = " & label_line + 1 & " and hostname = ? ", con)
+        cmd = New OleDbCommand("select * from IP_Info where lineno = " & line_no & " and hostname = ? ", con)
         cmd.Parameters.AddWithValue("?", If(host_name, ""))
         dr = cmd.ExecuteReader()
         frame_connection = False

@@ -246,6 +246,25 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub DraggingADeviceLabelsBothEndsOfEachOfItsLinesWithTheirOwnPorts()
+        Dim f = Linked()
+        WithDialogs(Sub()
+                        Drop(f, "Ethernet", 110, 110)
+                        Press(f, MouseButtons.Left, 310, 110)
+                    End Sub, Pick("ge-0/0/0"), Pick("ge-0/0/1"))
+        ' The labels painted while the lines follow R1, before they are reloaded from IP_Info:
+        ' the four already placed, then R1's and R2's ends of line 1 and of line 2.
+        Dim labels = GetType(frmnetdes).GetField("strint_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim painted As New List(Of String())
+        AddHandler f.picnetwork.Paint, Sub() painted.Add(CType(labels.GetValue(f), String()).ToArray())
+        Press(f, MouseButtons.Left, 105, 105)
+        Raise(f.picnetwork, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 150, 200, 0))
+        Assert.Equal({"se-1/0/0#194#156", "se-1/0/0#266#152", "ge-0/0/0#194#156", "ge-0/0/1#266#152"},
+                     painted.OrderBy(Function(p) p.Length).Last().Skip(4).Take(4))
+        Finish(f)
+    End Sub
+
+    <Fact>
     Public Sub ClickedDeviceShowsItsModelAndEnlargedPicture()
         Dim f = Routers()
         Press(f, MouseButtons.Left, 305, 105)
