@@ -206,8 +206,8 @@ Partial Public Class frmnetdes
             host_name1 = dr(0) 'FROM theHOST_NAME BUT CONDITION
             mt_name = dr(5) 'TO devicenet
             to_device = dr(6) 'TO Media_type
-            dr.Close()
         End If
+        dr.Close()
 
         Dim label_line As Integer, k As Integer
         Dim con_x As Integer
@@ -240,8 +240,8 @@ Partial Public Class frmnetdes
             host_name1 = dr(0) 'FROM theHOST_NAME BUT CONDITION
             mt_name = dr(5) 'TO devicenet
             to_device = dr(6) 'TO Media_type
-            dr.Close()
         End If
+        dr.Close()
 
         'DRAWS THE LABEL ON ANOTHER CONNECTED DEVICE
         con_x = useddev(0, k)
