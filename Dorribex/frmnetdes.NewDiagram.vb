@@ -70,10 +70,11 @@ a:
         Dim intanswer As Integer
         If picedit = True And mnusave_file = False Then
             intanswer = MsgBox("Do you want to save the network", vbYesNoCancel + vbQuestion, "Save the Network?")
-            ' 6 is vbYes; only Yes saves before the diagram is cleared.
+            ' 6 is vbYes; only Yes saves before the diagram is cleared, and Cancel keeps it.
             If intanswer = 6 Then
                 procto_quitwithsaving()
-
+            ElseIf intanswer = vbCancel Then
+                Exit Sub
             End If
         End If
         picnetwork.Image = Nothing

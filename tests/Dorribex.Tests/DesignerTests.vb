@@ -293,6 +293,8 @@ Public Class DesignerTests
         f.txtnetdes.Text = "Two routers"
         Dim tables = Function() Rows("select * from hostnames").Concat(Rows("select * from IP_Info")).Concat(Rows("select * from linestart_endx")).ToList()
         Dim before = tables()
+        Assert.Equal({"Do you want to save the network"}, WithDialogs(Sub() f.mnunew.PerformClick(), DialogResult.Cancel))
+        Assert.Equal(before, tables())
         Dim seen = WithDialogs(Sub() f.mnunew.PerformClick(), DialogResult.Yes, FileAnswer("designtest"))
         Assert.Equal({"Do you want to save the network"}, seen)
         Assert.Empty(Rows("select * from hostnames"))
