@@ -436,14 +436,6 @@ Partial Public Class frmipv4properties
     End Sub
 
     ''' <summary>
-    ''' Leaving the last address box sends focus to the first mask box, which runs the mask
-    ''' suggestion in txtsubnetmask1_GotFocus.
-    ''' </summary>
-    Private Sub txtstartipadd4_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtstartipadd4.Leave
-        txtsubnetmask1.Focus()
-    End Sub
-
-    ''' <summary>
     ''' A full last address box advances to the first mask box, which also triggers the mask
     ''' suggestion.
     ''' </summary>

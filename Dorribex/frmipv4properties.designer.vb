@@ -494,7 +494,7 @@ Partial Class frmipv4properties
         Me.grpdnsserveraddress.Location = New System.Drawing.Point(17, 329)
         Me.grpdnsserveraddress.Name = "grpdnsserveraddress"
         Me.grpdnsserveraddress.Size = New System.Drawing.Size(338, 106)
-        Me.grpdnsserveraddress.TabIndex = 5
+        Me.grpdnsserveraddress.TabIndex = 24
         Me.grpdnsserveraddress.TabStop = False
         '
         'grpaltdnsserver

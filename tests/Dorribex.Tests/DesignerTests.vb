@@ -409,6 +409,23 @@ Public Class DesignerTests
     End Sub
 
     <Fact>
+    Public Sub IPv4PropertiesLastAddressBoxLetsLeftAClickAndTabGoWhereTheyPoint()
+        Dim f As New frmipv4properties
+        f.Show()
+        f.optusefolloipadd.PerformClick()
+        f.txtstartipadd4.Focus()
+        PressKey(f.txtstartipadd4, Keys.Left)
+        Assert.Equal("txtstartipadd3", f.ActiveControl.Name)
+        f.txtstartipadd4.Focus()
+        f.txtstartipadd1.Focus()
+        Assert.Equal("txtstartipadd1", f.ActiveControl.Name)
+        f.txtstartipadd4.Focus()
+        f.SelectNextControl(f.txtstartipadd4, True, True, True, True)
+        Assert.Equal("txtsubnetmask1", f.ActiveControl.Name)
+        Finish(f)
+    End Sub
+
+    <Fact>
     Public Sub IPv4PropertiesOkSavesATypedAddressOnceItIsValid()
         Rows("delete from dev_names")
         Rows("delete from interface_details_temp")
