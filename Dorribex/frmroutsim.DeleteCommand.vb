@@ -321,9 +321,9 @@ Partial Public Class frmroutsim
             cmd.ExecuteNonQuery()
         ElseIf InStr(search_string, "ospf") > 0 Then
 
-            cmd = New OleDbCommand("delete * from OSPF_interfaces_temp where ref=" & dev_num, con)
+            cmd = New OleDbCommand("delete * from OSPF_interfaces_temp where dev_num=" & dev_num, con)
             cmd.ExecuteNonQuery()
-            cmd = New OleDbCommand("delete * from OSPF_neighbors_temp where ref=" & dev_num, con)
+            cmd = New OleDbCommand("delete * from OSPF_neighbors_temp where dev_num=" & dev_num, con)
             cmd.ExecuteNonQuery()
         ElseIf InStr(search_string, "mpls") > 0 Or InStr(search_string, "ldp") > 0 Then
 

@@ -147,9 +147,10 @@ Partial Public Class frmroutsim
         End If
         rdr.Close()
         intOSPF_ind = intOSPF_ind + 1
-        cmd = New OleDbCommand("INSERT INTO ospf_interfaces_temp (ospf_index,interface_name,ref) VALUES " & _
-        "(" & intOSPF_ind & ", ?," & intAreaInd & ")", con)
+        cmd = New OleDbCommand("INSERT INTO ospf_interfaces_temp (ospf_index,interface_name,ref,dev_num) VALUES " & _
+        "(" & intOSPF_ind & ", ?," & intAreaInd & ", ?)", con)
         cmd.Parameters.AddWithValue("@interface_name", If(strIFace, ""))
+        cmd.Parameters.AddWithValue("?", intDevNum)
         cmd.ExecuteNonQuery()
         cmd = New OleDbCommand("UPDATE interface_details_temp SET interface_protocol = ? where interface_name = ? and dev_num = " & intDevNum, con)
         cmd.Parameters.AddWithValue("@interface_protocol", If(strIntProt, ""))
@@ -256,9 +257,10 @@ Partial Public Class frmroutsim
         End If
         rdr.Close()
         intOSPF_ind = intOSPF_ind + 1
-        cmd = New OleDbCommand("INSERT INTO ospf_neighbors_temp (ospf_index,neighbor,ref) VALUES " & _
-        "(" & intOSPF_ind & ", ?," & intOSPF_Int_ind & ")", con)
+        cmd = New OleDbCommand("INSERT INTO ospf_neighbors_temp (ospf_index,neighbor,ref,dev_num) VALUES " & _
+        "(" & intOSPF_ind & ", ?," & intOSPF_Int_ind & ", ?)", con)
         cmd.Parameters.AddWithValue("@neighbor", If(strNeighbor, ""))
+        cmd.Parameters.AddWithValue("?", intDevNum)
         cmd.ExecuteNonQuery()
 
         config_modified = True

@@ -22,9 +22,9 @@ Partial Public Class frmroutsim
         If dev_used_ind = 1 Then
 
 
-            ' Tables differ in their key column: most filter on dev_num, the OSPF, IPv6, ACL and
-            ' NAT tables on ref, and the VLAN and PoE detail tables on dev_ref. A new statement
-            ' must use the column its table actually has.
+            ' Tables differ in their key column: most filter on dev_num, the IPv6, ACL and NAT
+            ' tables on ref, and the VLAN and PoE detail tables on dev_ref. A new statement must
+            ' use the column its table actually has.
             cmmd = New Data.OleDb.OleDbCommand("delete * from static_routes_temp where dev_num=" & ref, con)
             ' Each statement runs on its own with no transaction. If one throws, the tables before
             ' it stay cleared and those after it are untouched.
@@ -59,11 +59,11 @@ Partial Public Class frmroutsim
             cmmd.ExecuteNonQuery()
 
             'delete from ospf_interrfaces _temp
-            cmmd = New Data.OleDb.OleDbCommand("delete * from OSPF_interfaces_temp where ref=" & ref, con)
+            cmmd = New Data.OleDb.OleDbCommand("delete * from OSPF_interfaces_temp where dev_num=" & ref, con)
             cmmd.ExecuteNonQuery()
 
             'delete from ospf_neighbor_temp
-            cmmd = New Data.OleDb.OleDbCommand("delete * from OSPF_neighbors_temp where ref=" & ref, con)
+            cmmd = New Data.OleDb.OleDbCommand("delete * from OSPF_neighbors_temp where dev_num=" & ref, con)
             cmmd.ExecuteNonQuery()
 
             'delete from BGP_DETAILS

@@ -170,6 +170,9 @@ Public Class ConsoleTests
     Public Sub DeleteAsksAndResetsTheDeviceOnYes()
         Configure()
         File.WriteAllText(Path.Combine(AppDir, "jconfig_tmp1.jcf"), AppFile("jconfig_def.jcf").Replace("hostname = R1", "hostname = X1"))
+        Sql("insert into area_temp (area_index, area_num, dev_num) values (1, 0, 2), (2, 0, 1)").ExecuteNonQuery()
+        Sql("insert into ospf_interfaces_temp values (1, 'ge-0/0/0', 1, 2), (2, 'ge-0/0/0', 2, 1)").ExecuteNonQuery()
+        Sql("insert into ospf_neighbors_temp values (1, '10.0.0.1', 1, 2), (2, '10.0.0.2', 2, 1)").ExecuteNonQuery()
         Assert.EndsWith(vbLf & "Delete everything under this level? [yes/no] (no) ", Cmd("delete"))
         Cmd("no")
         Assert.False(modsim.config_modified)
@@ -181,6 +184,8 @@ Public Class ConsoleTests
         Assert.EndsWith("yes" & vbLf & vbLf & "[edit]" & vbLf & "user@R1#", Cmd("yes"))
         Assert.True(modsim.config_modified)
         Assert.DoesNotContain("X1", AppFile("jconfig_tmp.jcf"))
+        Assert.Equal("1,2", QueryRows(modsim.con, "select ospf_index, dev_num from ospf_interfaces_temp"))
+        Assert.Equal("1,2", QueryRows(modsim.con, "select ospf_index, dev_num from ospf_neighbors_temp"))
     End Sub
 
     <Fact>
