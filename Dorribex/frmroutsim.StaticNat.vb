@@ -262,7 +262,7 @@ Partial Public Class frmroutsim
             Space(10) & "pool " & dhcpdet.Item(0) & " {" & vbCrLf & _
             Space(15) & "address-range low " & dhcpdet.Item(1) & ";" & vbCrLf & _
             Space(15) & "address-range high " & dhcpdet.Item(2) & ";" & vbCrLf & _
-            Space(15) & "maximum-lease-time " & dhcpdet.Item(9) & ";" & vbCrLf & _
+            Space(15) & "maximum-lease-time " & dhcpdet.Item(8) & ";" & vbCrLf & _
             Space(15) & "default-lease-time " & dhcpdet.Item(6) & ";" & vbCrLf & _
             Space(15) & "name-server {" & vbCrLf & _
             Space(20) & dhcpdet.Item(3) & ";" & vbCrLf & _
