@@ -445,10 +445,10 @@ Partial Public Class frmroutsim
                 routvbles(map_index) = ""
             Next
             find_rout_vbles(commandineleven)
-            routpath_string = cmd_typed_split(1) + " " + cmd_typed_split(2) + " " + cmd_typed_split(3) + " " + cmd_typed_split(4) + " " + cmd_typed_split(5) + " " + cmd_typed_split(6) + " " + cmd_typed_split(7)
+            routpath_string = cmd_typed_split(1) + " " + cmd_typed_split(2) + " " + cmd_typed_split(3) + " " + cmd_typed_split(4) + " " + cmd_typed_split(5) + " " + cmd_typed_split(6) + " " + cmd_typed_split(7) + " " + cmd_typed_split(8)
 
-            If cmd_smae_hier(6) = True Or blnLeafStmt(7) = False Then
-                routpath_string = routpath_string + " " + cmd_typed_split(8)
+            If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
+                routpath_string = routpath_string + " " + cmd_typed_split(9)
             End If
             ' it will check if the command is of rename or annotate. since in case of rename the old path should not be mentioned which annotate requires, therefoe there needs to be
             'sparate functions which will modify the file
