@@ -111,15 +111,15 @@ Partial Public Class frmroutsim
                         rdr = cmd.ExecuteReader()
 
                         While rdr.Read
-                            ' This scans every interface in the table, not only the neighbours of
-                            ' ref_ip; any row whose ip equals des_ip with its interface up counts
-                            ' as reached. flag is not reset per row here, so a row that is skipped
-                            ' keeps the previous row's result.
+                            ' This scans every interface in the table, but only a row of next_hop,
+                            ' the device that owns ref_ip, whose ip equals des_ip with its
+                            ' interface up counts as reached. flag is not reset per row here, so a
+                            ' row that is skipped keeps the previous row's result.
                             If (rdr.Item(1) <> "" And rdr.Item(1) <> "UA") And rdr.Item(1) <> ref_ip Then
                                 next_ip = rdr.Item(1)
                                 flag = interfaceup_check(next_ip)
                             End If
-                            If rdr.Item(1) = des_ip And flag = True Then
+                            If rdr.Item(1) = des_ip And flag = True And rdr.Item(0) = next_hop Then
                                 calculate_path()                               'final des ip is reached then end path finding
                                 ' GoTo loop1 moves on to the next source ip, while the Exit For at
                                 ' the direct-hit check ends the search over all sources.
