@@ -250,6 +250,7 @@ Public Class OperationalTests
                         Dispatch("security address-book b1 address-set s1 address a1"))
         Assert.Equal("protocols {" & vbLf & "    mpls {" & vbLf & "        interface ge-0/0/0;" & vbLf & "    }" & vbLf & "}" & vbLf,
                      Dispatch("protocols mpls interface ge-0/0/0"))
+        Assert.Contains("maximum-lease-time 600;", Dispatch("system services dhcp pool 30.0.0.0/24 maximum-lease-time 600"))
     End Sub
 
     <Fact>
