@@ -116,6 +116,14 @@ Public Class DesignerTests
         Return f
     End Function
 
+    ''' <summary>An Ethernet link dropped on R1's ge-0/0/0 and ended on R2's given port.</summary>
+    Private Shared Sub Ethernet(ByVal f As frmnetdes, ByVal port As String)
+        WithDialogs(Sub()
+                        Drop(f, "Ethernet", 110, 110)
+                        Press(f, MouseButtons.Left, 310, 110)
+                    End Sub, Pick("ge-0/0/0"), Pick(port))
+    End Sub
+
     <Fact>
     Public Sub DroppedDevicesGetTheirBuiltInAndChosenPorts()
         Dim f = Routers()
@@ -233,10 +241,7 @@ Public Class DesignerTests
     <Fact>
     Public Sub RemovingADeviceClearsTheEndsOfItsLines()
         Dim f = Linked()
-        WithDialogs(Sub()
-                        Drop(f, "Ethernet", 110, 110)
-                        Press(f, MouseButtons.Left, 310, 110)
-                    End Sub, Pick("ge-0/0/0"), Pick("ge-0/0/0"))
+        Ethernet(f, "ge-0/0/0")
         WithDialogs(Sub()
                         Press(f, MouseButtons.Right, 305, 105)
                         f.mnuremdev.PerformClick()
@@ -248,10 +253,7 @@ Public Class DesignerTests
     <Fact>
     Public Sub DraggingADeviceLabelsBothEndsOfEachOfItsLinesWithTheirOwnPorts()
         Dim f = Linked()
-        WithDialogs(Sub()
-                        Drop(f, "Ethernet", 110, 110)
-                        Press(f, MouseButtons.Left, 310, 110)
-                    End Sub, Pick("ge-0/0/0"), Pick("ge-0/0/1"))
+        Ethernet(f, "ge-0/0/1")
         ' The labels painted while the lines follow R1, before they are reloaded from IP_Info:
         ' the four already placed, then R1's and R2's ends of line 1 and of line 2.
         Dim labels = GetType(frmnetdes).GetField("strint_text", BindingFlags.NonPublic Or BindingFlags.Instance)
