@@ -209,7 +209,7 @@ Partial Public Class frmnetdes
         End If
         dr.Close()
 
-        Dim label_line As Integer, k As Integer
+        Dim k As Integer
         Dim con_x As Integer
         Dim con_y As Integer
 
